@@ -1,0 +1,14 @@
+#!/bin/bash
+# Builds the whole solution and runs every test under Mono in a virtual display.
+set -e -o pipefail
+cd "$(dirname "$0")/.."
+dotnet build XslMapper.slnx -nologo -v q
+export MONO_IOMAP=all
+runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
+xvfb-run -a mono "$runner" tests/bin/Debug/net48/Tests.dll -noappdomain -parallel none "$@" | tee /tmp/xunit-out.txt
+python3 - <<'PY'
+import re
+m = re.search(r"Total: (\d+), Errors: (\d+), Failed: (\d+), Skipped: (\d+)", open("/tmp/xunit-out.txt").read())
+t, e, f, s = map(int, m.groups())
+print(f"{t - e - f - s} passed, {e + f} failed, {s} skipped")
+PY
