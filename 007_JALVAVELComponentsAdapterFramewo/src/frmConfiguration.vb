@@ -1,6 +1,6 @@
 Imports System.Reflection
 Imports System.Resources
-Imports DradeVik.XAF.Public
+Imports SoftProject.XAF.Public
 Imports System.Windows.Forms
 Imports System.Xml
 Imports System.Drawing
