@@ -1,0 +1,91 @@
+Imports System.IO
+Imports System.Xml
+Imports JALVAVEL.Components.AdapterFramework
+Imports JALVAVEL.Libraries.Adapters
+Imports Xunit
+
+Public Class AdapterFrameworkTests
+
+    <Fact>
+    Public Sub PluginSearchFindsTheCifWriter()
+        Dim found As ArrayList = New PlugginFinder().SearchPath(Path.GetDirectoryName(GetType(CIFWriter).Assembly.Location))
+        Dim hit As ValidImpl = found.Cast(Of ValidImpl)().Single(Function(v) v.ClassName = GetType(CIFWriter).FullName)
+        Assert.Equal("JALVAVELLibrariesAdapters.dll", hit.AssemblyFileName)
+        Assert.Null(New PlugginFinder().SearchPath("/no/such/folder"))
+    End Sub
+
+    <Fact>
+    Public Sub SavedConfigurationLoadsBackIntoTheCurrentAdapter()
+        Dim xac As String = Path.GetTempFileName()
+        Dim cfg As New CIFWriterConfig With {.Currency = "USD", .UseComments = False, .FileType = 1, .PathToSaveResult = "/tmp/out.cif"}
+        frmConfiguration.SaveConfiguration("JALVAVELLibrariesAdapters.dll", GetType(CIFWriter).FullName, cfg, File.Create(xac))
+        Using frm As New frmConfiguration
+            Dim loaded As AdapterInstance = frm.LoadConfiguration(xac)
+            Assert.IsType(Of CIFWriter)(loaded.instance)
+            Assert.Same(loaded.instance, frm.m_CurrentAdapter.instance)
+            Assert.Equal("JALVAVELLibrariesAdapters.dll", frm.m_CurrentAdapter.AssemblyName)
+            Dim back As CIFWriterConfig = CType(loaded.instance.GetConfiguration(), CIFWriterConfig)
+            Assert.Equal({"USD", "False", "1", "/tmp/out.cif"}, {back.Currency, CStr(back.UseComments), CStr(back.FileType), back.PathToSaveResult})
+            Assert.True(frm.FillExistingAdapter())
+        End Using
+        File.Delete(xac)
+
+        ' A file that cannot be read is reported through ErrorOccured.
+        Using frm As New frmConfiguration
+            Dim failed As String = Nothing
+            AddHandler frm.ErrorOccured, Sub(m, f, ex) failed = f
+            Assert.Null(frm.LoadConfiguration(xac).instance)
+            Assert.Equal("LoadConfiguration", failed)
+        End Using
+    End Sub
+
+End Class
+
+Public Class CIFWriterTests
+
+    Private Const Item As String = "<SupplierID>9428</SupplierID><SupplierPartID>34A11</SupplierPartID><ManufacturerPartID/><ItemDescription>Blue pen</ItemDescription><SPSC_Code>44121704</SPSC_Code><UnitPrice>1.50</UnitPrice><UnitOfMeasure>EA</UnitOfMeasure>"
+
+    Private Shared Function Writer(ByVal target As String) As CIFWriter
+        Dim w As New CIFWriter
+        w.Init(New CIFWriterConfig With {.PathToSaveResult = target, .UseCharset = False, .UseDUNS = False, .UseLoadMode = False, _
+            .UseSupplierId_Domain = False, .UseUNUOM = False, .TimeStampAutomatic = False, .TimeStamp = "2024-05-01 10:00:00"})
+        Return w
+    End Function
+
+    Private Shared Function Catalogue(ByVal body As String) As XmlDocument
+        Dim doc As New XmlDocument
+        doc.LoadXml("<?xml version=""1.0""?><Index><CIF_I_V3.0><Header><COMMENTS>pens</COMMENTS></Header>" & body & "</CIF_I_V3.0></Index>")
+        Return doc
+    End Function
+
+    <Fact>
+    Public Sub WritesTheCatalogueAsCifLines()
+        Dim target As String = Path.GetTempFileName()
+        Writer(target).PerformAction(Catalogue("<Body>" & Item & "</Body><Body>" & Item.Replace("34A11", "56B22") & "</Body>"))
+        Assert.Equal({"CIF_I_V3.0", "CURRENCY: EUR", "CODEFORMAT: UNSPSC", "TIMESTAMP: 2024-05-01 10:00:00", "ITEMCOUNT: 2", "COMMENTS: pens", "DATA", _
+                      "9428,34A11,,Blue pen,44121704,1.50,EA", "9428,56B22,,Blue pen,44121704,1.50,EA", "ENDOFDATA"}, _
+                     File.ReadAllText(target).Split({vbCrLf}, StringSplitOptions.None))
+        File.Delete(target)
+    End Sub
+
+    <Fact>
+    Public Sub MissingRequiredBodyFieldIsReportedAndNothingWritten()
+        Dim target As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".cif")
+        Dim ex As Exception = Assert.Throws(Of ApplicationException)(Sub() Writer(target).PerformAction(Catalogue("<Body>" & Item.Replace("Blue pen", "") & "</Body>")))
+        Assert.Contains("'ItemDescription' has no value", ex.Message)
+        Assert.False(File.Exists(target))
+    End Sub
+
+    <Fact>
+    Public Sub EmptyStructurePassesTheGenerator()
+        Dim target As String = Path.GetTempFileName()
+        Dim w As CIFWriter = Writer(target)
+        CType(w.GetConfiguration(), CIFWriterConfig).Version = "2.1"
+        Dim empty As XmlDocument = w.PerformAction(Nothing)
+        Assert.Equal("<Index><CIF_I_V2.1><Header /><Body /></CIF_I_V2.1></Index>", empty.OuterXml)
+        w.PerformAction(empty)
+        Assert.StartsWith("CIF_I_V2.1" & vbCrLf, File.ReadAllText(target))
+        File.Delete(target)
+    End Sub
+
+End Class
