@@ -52,7 +52,7 @@ namespace GUIManager
             }
         }
 
-        public void AddRange(NewPaneParameters[] PaneParams)
+        public void AddRange(params NewPaneParameters[] PaneParams)
         {
             // Adds a range of panes
             Infragistics.Win.UltraWinDock.DockAreaPane ActDockAreaPane;
@@ -115,7 +115,7 @@ namespace GUIManager
             }
         }
 
-        public void ClosePanes(string[] Keys)
+        public void ClosePanes(params string[] Keys)
         {
             // Close all panes that match the specified Keys
             Infragistics.Win.UltraWinDock.DockAreaPane ActDockAreaPane = null;
