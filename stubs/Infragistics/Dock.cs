@@ -139,6 +139,7 @@ namespace Infragistics.Win.UltraWinDock
         internal void ShowPanes()
         {
             var open = AllControlPanes(Panes).Where(p => !p.Closed).ToList();
+            var selected = Tabs.SelectedTab;
             foreach (var p in AllControlPanes(Panes)) p.Refresh();
             foreach (TabPage page in Tabs.TabPages.Cast<TabPage>().ToList())
                 if (!open.Contains((DockableControlPane)page.Tag)) Tabs.TabPages.Remove(page);
@@ -148,6 +149,8 @@ namespace Infragistics.Win.UltraWinDock
                     if (Tabs.TabPages.Contains(open[i].Page)) Tabs.TabPages.Remove(open[i].Page);
                     Tabs.TabPages.Insert(i, open[i].Page);
                 }
+            // Closing or showing another pane leaves the chosen tab chosen.
+            if (selected != null && Tabs.TabPages.Contains(selected)) Tabs.SelectedTab = selected;
             Layout();
         }
 

@@ -12,7 +12,7 @@ namespace Infragistics.Win.Misc
     {
         private GroupBoxBorderStyle border;
         /// <summary>None hides the frame and caption, as a plain container.</summary>
-        public new GroupBoxBorderStyle BorderStyle { get => border; set { border = value; FlatStyle = value == GroupBoxBorderStyle.None ? FlatStyle.Flat : FlatStyle.Standard; } }
+        public GroupBoxBorderStyle BorderStyle { get => border; set { border = value; FlatStyle = value == GroupBoxBorderStyle.None ? FlatStyle.Flat : FlatStyle.Standard; } }
         public GroupBoxViewStyle ViewStyle { get; set; }
         public UIElementBorderStyle HeaderBorderStyle { get; set; }
         public void BeginInit() { }
