@@ -121,16 +121,23 @@ namespace Infragistics.Win.UltraWinTabbedMdi
                 mdiParent = value;
                 mdiParent.Controls.Add(strip);
                 mdiParent.MdiChildActivate += (s, e) => OnChildActivate(mdiParent.ActiveMdiChild);
-                var client = mdiParent.Controls.OfType<MdiClient>().FirstOrDefault();
-                if (client != null)
-                {
-                    client.ControlAdded += (s, e) => { if (e.Control is Form f) TabFor(f, true); };
-                    mdiParent.Controls.SetChildIndex(client, 0);
-                }
+                Attach();
                 strip.Selecting += (s, e) => { if (e.TabPage?.Tag is MdiTab t && t.Form != mdiParent.ActiveMdiChild) t.Form.Activate(); };
                 strip.MouseUp += (s, e) => { if (e.Button == MouseButtons.Right) ShowMenu(e.Location); };
             }
         }
+
+        /// <summary>Puts the tab strip just above the MDI area (the form may become an MDI container later).</summary>
+        private void Attach()
+        {
+            var client = mdiParent.Controls.OfType<MdiClient>().FirstOrDefault();
+            if (client == null || client == this.client) return;
+            this.client = client;
+            client.ControlAdded += (s, e) => { if (e.Control is Form f) TabFor(f, true); };
+            mdiParent.Controls.SetChildIndex(strip, 0);
+            mdiParent.Controls.SetChildIndex(client, 0);
+        }
+        private MdiClient client;
 
         /// <summary>The tab of the active MDI child (the last one activated while none is).</summary>
         public MdiTab ActiveTab => TabFromForm(mdiParent?.ActiveMdiChild) ?? (lastActive != null && lastActive.IsFormVisible ? lastActive : null);
@@ -168,6 +175,7 @@ namespace Infragistics.Win.UltraWinTabbedMdi
         private void OnChildActivate(Form child)
         {
             if (child == null || child.IsDisposed) return;
+            Attach();
             var tab = TabFor(child, true);
             if (tab == lastActive) return;
             lastActive = tab;
