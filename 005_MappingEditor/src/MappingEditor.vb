@@ -186,7 +186,7 @@ Partial Public Class MappingEditor
         Me.CtrlXSLEasy1.TextEditor_DisplayedTabWidth = 0
         Me.CtrlXSLEasy1.TextEditor_Font = New System.Drawing.Font("Courier New", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
         Me.CtrlXSLEasy1.TextEditor_Indentation = 1
-        Me.CtrlXSLEasy1.TextEditor_IndentChar = XMLeditorControl.ctrlXMLeditor.E_IndentCharacters.TABULATOR
+        Me.CtrlXSLEasy1.TextEditor_IndentChar = XMLeditorControl.ctrlXMLeditor.E_IndentCharacters.eTab
         Me.CtrlXSLEasy1.TextEditor_SyntaxColoring = False
         Me.CtrlXSLEasy1.ToolbarsDesign = System.Windows.Forms.ToolBarAppearance.Normal
         Me.CtrlXSLEasy1.UsedProcessor = XSL_Easy_Control.modMain.ProcessorType.ALLIANCE_2_0

@@ -12,7 +12,10 @@ namespace JALVAVEL.Libraries.Common
         {
             FromFile = 1,
             FromString = 2,
-            FromBytes = 3
+            FromBytes = 3,
+            // The same sources under the names the editors use.
+            UseSchemaValidation = FromBytes, LoadEditor = FromBytes, eLoadXMLFromStream = FromBytes,
+            eLoadXMLFromString = FromString
         }
         /// <summary>
         /// Process-wide switch shared by all callers. When true, loading goes straight through

@@ -42,7 +42,7 @@ Partial Class XMLEditor
         Me.CtrlXMLeditor1.DisplayedTabWidth = 4
         Me.CtrlXMLeditor1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.CtrlXMLeditor1.Indentation = 1
-        Me.CtrlXMLeditor1.IndentChar = XMLeditorControl.ctrlXMLeditor.E_IndentCharacters.Blank
+        Me.CtrlXMLeditor1.IndentChar = XMLeditorControl.ctrlXMLeditor.E_IndentCharacters.eSpace
         Me.CtrlXMLeditor1.InputXML = ""
         Me.CtrlXMLeditor1.Language = "EN"
         Me.CtrlXMLeditor1.Language_File = ""
@@ -55,7 +55,7 @@ Partial Class XMLEditor
         Me.CtrlXMLeditor1.TabIndex = 0
         Me.CtrlXMLeditor1.Text_ReadOnly = False
         Me.CtrlXMLeditor1.TextColouring = False
-        Me.CtrlXMLeditor1.UsedProcessor = XMLeditorControl.ctrlXMLeditor.ProcessorType.Default
+        Me.CtrlXMLeditor1.UsedProcessor = XMLeditorControl.ctrlXMLeditor.ProcessorType.Microsoft_MSXML
         Me.CtrlXMLeditor1.WaitForXALANTransform = 1500
         Me.CtrlXMLeditor1.WorkText = ""
         Me.CtrlXMLeditor1.XALAN_FullPath = Nothing

@@ -536,7 +536,7 @@ Public Class XMLEditor
         ' be deployed next to the executable.
         Me.CtrlXMLeditor1.PathToXMLLexer = (Application.StartupPath & "\ActiproSoftware.XML.xml")
         ' This overrides the BROWSE style set in the designer, so the control is editable.
-        Me.CtrlXMLeditor1.Style = XMLeditorControl.modEditor.EditorStyle.EDIT
+        Me.CtrlXMLeditor1.Style = XMLeditorControl.modEditor.EditorStyle.XML_editor
 
     End Sub
 

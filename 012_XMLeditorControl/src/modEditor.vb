@@ -14,6 +14,7 @@ Public Module modEditor
     Public Enum EditorStyle
         XML_editor = 1
         XSLT_editor = 2
+        BROWSE = 3 ' read-only viewing; XMLEditor_Load replaces it to edit
     End Enum
     Public Enum Status 'Wird benötigt falls mehrere Editoren offen sind und der Rechner lahm ist
         Ready = 0
