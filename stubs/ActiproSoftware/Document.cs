@@ -78,8 +78,9 @@ namespace ActiproSoftware.SyntaxEditor
             if (from.Count == 0) return;
             DocumentModification m = from[from.Count - 1];
             from.RemoveAt(from.Count - 1);
+            // Puts back what the step deleted; the inverse goes on the other stack.
             DocumentModification back = doc.Apply(type, m.Offset, m.InsertedText.Length, m.DeletedText, false);
-            to.Add(new DocumentModification(m.Type, m.Offset, m.DeletedText, m.InsertedText));
+            to.Add(new DocumentModification(m.Type, m.Offset, m.InsertedText, m.DeletedText));
             doc.Raise(back);
         }
 

@@ -1,0 +1,127 @@
+Imports System.Text
+Imports ActiproSoftware.SyntaxEditor
+Imports XMLeditorControl
+Imports Xunit
+
+Public Class XMLeditorControlTests
+
+    <Fact>
+    Public Sub IndentKeepsTheDeclaredEncoding()
+        Dim editor As ctrlXMLeditor = NewEditor()
+        editor.WorkText = "<?xml version=""1.0"" encoding=""windows-1250""?><a><b>" & ChrW(&H10D) & "</b></a>"
+        editor.Text_Indent()
+        Assert.Equal("<?xml version=""1.0"" encoding=""windows-1250""?>" & vbCrLf & "<a>" & vbCrLf & " <b>" & ChrW(&H10D) & "</b>" & vbCrLf & "</a>", editor.WorkText)
+        editor.IndentChar = ctrlXMLeditor.E_IndentCharacters.eTab
+        editor.Text_Indent()
+        Assert.Contains(vbLf & vbTab & "<b>", editor.WorkText)
+        editor.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub WellFormednessCheckReportsGoodAndBrokenDocuments()
+        Dim editor As ctrlXMLeditor = NewEditor()
+        editor.WorkText = "<a><b/></a>"
+        Dim seen As List(Of String) = WithDialogs(Sub() editor.Text_CheckWell_Formedness())
+        Assert.Equal({"Validation: Document is valid."}, seen)
+        editor.WorkText = "<a><b></a>"
+        seen = WithDialogs(Sub() editor.Text_CheckWell_Formedness())
+        Assert.Single(seen)
+        Assert.StartsWith("Error: ", seen(0))
+        editor.ShowOkMessage = False
+        Assert.Equal(ctrlXMLeditor.CheckSyntaxResult.Invalid, editor.TextIsValid(editor.WorkText))
+        editor.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub XsltCheckTransformsThroughTheTempFolder()
+        Dim editor As ctrlXMLeditor = NewEditor(modEditor.EditorStyle.XSLT_editor)
+        Dim result As ctrlXMLeditor.CheckSyntaxResult
+        Dim xslt As String = "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:template match=""/""><out/></xsl:template></xsl:stylesheet>"
+        Dim seen As List(Of String) = WithDialogs(Sub() result = editor.TextIsValid(xslt, True))
+        Assert.Equal(ctrlXMLeditor.CheckSyntaxResult.FullDocumentValid, result)
+        Assert.Equal({"Validation: XSLT stylesheet is valid."}, seen)
+        Assert.True(IO.File.Exists(IO.Path.Combine(IO.Path.GetTempPath(), "InputXML.xml")))
+        seen = WithDialogs(Sub() result = editor.TextIsValid(xslt.Replace("match=""/""", "match=""/["""), True))
+        Assert.Equal(ctrlXMLeditor.CheckSyntaxResult.OnlySyntaxValid, result)
+        Assert.Single(seen)
+        editor.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub ClipboardDeleteUndoAndRedo()
+        Dim editor As ctrlXMLeditor = NewEditor()
+        editor.WorkText = "<a>text</a>"
+        editor.SelectAll()
+        Assert.True(editor.Copy())
+        Assert.Equal("<a>text</a>", Clipboard.GetText())
+        Assert.True(editor.Cut())
+        Assert.Equal("", editor.WorkText)
+        Assert.True(editor.Paste())
+        Assert.True(editor.Paste())
+        Assert.Equal("<a>text</a><a>text</a>", editor.WorkText)
+        editor.SelectAll()
+        editor.Delete()
+        Assert.Equal("", editor.WorkText)
+        editor.Undo(1)
+        Assert.Equal("<a>text</a><a>text</a>", editor.WorkText)
+        editor.Undo(1)
+        editor.Undo(1)
+        Assert.Equal("", editor.WorkText)
+        editor.Redo()
+        Assert.Equal("<a>text</a>", editor.WorkText)
+        Assert.True(editor.CanRedo)
+        editor.Undo(1)
+        editor.Undo(1)
+        Assert.Equal("<a>text</a>", editor.WorkText)
+        editor.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub MemberListAfterLessThanAndSpaceInXslt()
+        Dim editor As ctrlXMLeditor = NewEditor(modEditor.EditorStyle.XSLT_editor)
+        TypeText(editor.SyntaxEditor, "<xsl:value")
+        Pump(200)
+        Dim list As IntelliPromptMemberList = editor.SyntaxEditor.IntelliPrompt.MemberList
+        Assert.True(list.Visible)
+        Assert.Equal("xsl:value-of", list.SelectedItem.Text)
+        list.Complete()
+        Assert.Equal("<xsl:value-of", editor.WorkText)
+        TypeText(editor.SyntaxEditor, " s")
+        Pump(200)
+        Assert.Equal({"select"}, Enumerable.Range(0, list.Count).Select(Function(i) list(i).Text))
+        list.Complete()
+        Assert.Equal("<xsl:value-of select=""""", editor.WorkText)
+        Assert.Equal(editor.WorkText.Length - 1, editor.SyntaxEditor.Caret.Offset)
+        editor.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTagListSkipsCommentsAndCData()
+        Dim editor As ctrlXMLeditor = NewEditor()
+        editor.WorkText = "<a>" & vbCrLf & "<b><!-- <c> --><![CDATA[<d>]]>"
+        editor.SyntaxEditor.Caret.Offset = editor.SyntaxEditor.Document.Length
+        TypeText(editor.SyntaxEditor, "</")
+        Pump(200)
+        Dim list As IntelliPromptMemberList = editor.SyntaxEditor.IntelliPrompt.MemberList
+        Assert.Equal(1, list.Count)
+        Assert.Equal("b", list(0).Text)
+        list.Complete()
+        Assert.EndsWith("]]></b>", editor.WorkText)
+        editor.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub PrintPreviewShowsTheTitledDocument()
+        Dim editor As ctrlXMLeditor = NewEditor()
+        editor.WorkText = "<a/>"
+        Dim title As String = Nothing
+        WithDialogs(Sub() editor.PrintPreview(New String("x"c, 60)),
+                    Sub(f)
+                        title = DirectCast(f, PrintPreviewDialog).Document.DocumentName
+                        f.Close()
+                    End Sub)
+        Assert.Equal("..." & New String("x"c, 50), title)
+        editor.FindForm().Close()
+    End Sub
+
+End Class
