@@ -74,7 +74,7 @@ Public Class XMLEditor
 #Region " Methods "
 
 #Region " Document Methods "
-    Public Function LoadDocument(ByVal FileName As String) As Boolean
+    Public Function LoadDocument(ByVal FileName As String) As Boolean Implements IEditor.LoadDocument
         Dim bLoad As Boolean
         Dim bInEncoding As Boolean
         Dim EncodingWrapper As EncodingDetector
@@ -93,7 +93,7 @@ Public Class XMLEditor
         Try
             EncodingWrapper = New EncodingDetector()
 
-            Document = New XMLDocument
+            Document = New Interfaces.Document
 
             Document.XML = New System.Xml.XmlDocument
             readbuffer = My.Computer.FileSystem.ReadAllBytes(FileName)
@@ -148,10 +148,10 @@ Public Class XMLEditor
         End Try
     End Function
 
-    Public Function NewDocument(ByVal FileName As String) As Boolean
+    Public Function NewDocument(ByVal FileName As String) As Boolean Implements IEditor.NewDocument
         m_bLoadingProgress = True
 
-        Document = New XMLDocument
+        Document = New Interfaces.Document
         Document.FullFilename = FileName
         Document.XML = New System.Xml.XmlDocument
         ' Without this, LoadXml would drop the newline between the declaration and the root
@@ -641,7 +641,7 @@ Public Class XMLEditor
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
-        DocumentValue = New XMLDocument
+        DocumentValue = New Interfaces.Document
 
     End Sub
 
