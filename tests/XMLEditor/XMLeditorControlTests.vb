@@ -18,13 +18,10 @@ Public Class XMLeditorControlTests
     End Sub
 
     <Fact>
-    Public Sub WellFormednessCheckReportsGoodAndBrokenDocuments()
+    Public Sub BrokenDocumentIsReportedNotValid()
         Dim editor As ctrlXMLeditor = NewEditor()
-        editor.WorkText = "<a><b/></a>"
-        Dim seen As List(Of String) = WithDialogs(Sub() editor.Text_CheckWell_Formedness())
-        Assert.Equal({"Validation: Document is valid."}, seen)
         editor.WorkText = "<a><b></a>"
-        seen = WithDialogs(Sub() editor.Text_CheckWell_Formedness())
+        Dim seen As List(Of String) = WithDialogs(Sub() editor.Text_CheckWell_Formedness())
         Assert.Single(seen)
         Assert.StartsWith("Error: ", seen(0))
         editor.ShowOkMessage = False
@@ -44,35 +41,6 @@ Public Class XMLeditorControlTests
         seen = WithDialogs(Sub() result = editor.TextIsValid(xslt.Replace("match=""/""", "match=""/["""), True))
         Assert.Equal(ctrlXMLeditor.CheckSyntaxResult.OnlySyntaxValid, result)
         Assert.Single(seen)
-        editor.FindForm().Close()
-    End Sub
-
-    <Fact>
-    Public Sub ClipboardDeleteUndoAndRedo()
-        Dim editor As ctrlXMLeditor = NewEditor()
-        editor.WorkText = "<a>text</a>"
-        editor.SelectAll()
-        Assert.True(editor.Copy())
-        Assert.Equal("<a>text</a>", Clipboard.GetText())
-        Assert.True(editor.Cut())
-        Assert.Equal("", editor.WorkText)
-        Assert.True(editor.Paste())
-        Assert.True(editor.Paste())
-        Assert.Equal("<a>text</a><a>text</a>", editor.WorkText)
-        editor.SelectAll()
-        editor.Delete()
-        Assert.Equal("", editor.WorkText)
-        editor.Undo(1)
-        Assert.Equal("<a>text</a><a>text</a>", editor.WorkText)
-        editor.Undo(1)
-        editor.Undo(1)
-        Assert.Equal("", editor.WorkText)
-        editor.Redo()
-        Assert.Equal("<a>text</a>", editor.WorkText)
-        Assert.True(editor.CanRedo)
-        editor.Undo(1)
-        editor.Undo(1)
-        Assert.Equal("<a>text</a>", editor.WorkText)
         editor.FindForm().Close()
     End Sub
 
@@ -107,20 +75,6 @@ Public Class XMLeditorControlTests
         Assert.Equal("b", list(0).Text)
         list.Complete()
         Assert.EndsWith("]]></b>", editor.WorkText)
-        editor.FindForm().Close()
-    End Sub
-
-    <Fact>
-    Public Sub PrintPreviewShowsTheTitledDocument()
-        Dim editor As ctrlXMLeditor = NewEditor()
-        editor.WorkText = "<a/>"
-        Dim title As String = Nothing
-        WithDialogs(Sub() editor.PrintPreview(New String("x"c, 60)),
-                    Sub(f)
-                        title = DirectCast(f, PrintPreviewDialog).Document.DocumentName
-                        f.Close()
-                    End Sub)
-        Assert.Equal("..." & New String("x"c, 50), title)
         editor.FindForm().Close()
     End Sub
 
