@@ -127,6 +127,13 @@ Public Class TreeViewWithPaint : Inherits System.Windows.Forms.TreeView
     End Sub
 #End Region
 
+#Region "Paint without user32"
+    Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+        MyBase.OnPaint(e)
+        RaiseEvent Paint(Me, e)
+    End Sub
+#End Region
+
 #Region "WndProc"
 	Protected Overrides Sub WndProc(ByRef message As System.Windows.Forms.Message)
         ' A failing step is skipped and the next line still runs, so EndPaint and MyBase.WndProc
@@ -134,6 +141,8 @@ Public Class TreeViewWithPaint : Inherits System.Windows.Forms.TreeView
         On Error Resume Next
         Select Case message.Msg
             Case WM_PAINT
+                ' Without user32 (Mono) the base TreeView paints itself and OnPaint raises Paint.
+                If Environment.OSVersion.Platform = PlatformID.Unix Then Exit Select
                 'This ensures the Graphics-Object is created
                 If internalGraphics Is Nothing Then OnResize(System.EventArgs.Empty)
 
