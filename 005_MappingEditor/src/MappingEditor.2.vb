@@ -28,7 +28,6 @@ Partial Public Class MappingEditor
 
 #Region "Events"
 
-    Public Event DocumentStatusChanged As Interfaces.IEditor.DocumentStatusChangedEventHandler Implements Interfaces.IEditor.DocumentStatusChanged
 
 #End Region
 
@@ -228,7 +227,7 @@ Partial Public Class MappingEditor
                         dlg.FileName = .FullFilename
 
                         If (dlg.ShowDialog() = DialogResult.OK) Then
-                            If (Me.MdiParent.CheckForTheSameDocument(Me, .FullFilename) = True) Then
+                            If (CType(Me.MdiParent, Object).CheckForTheSameDocument(Me, .FullFilename) = True) Then
                                 .FullFilename = dlg.FileName
                                 DocumentValue.IsNew = False
                             Else

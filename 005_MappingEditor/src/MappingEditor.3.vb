@@ -419,14 +419,5 @@ Partial Public Class MappingEditor : Inherits System.Windows.Forms.Form
 
 	End Sub
 
-       ''' <summary>
-       ''' Exposes the toolbar manager through IEditor. It is the same object ToolClick uses to
-       ''' read and set button states.
-       ''' </summary>
-       Public ReadOnly Property UltraToolbarManager() As Infragistics.Win.UltraWinToolbars.UltraToolbarsManager Implements Interfaces.IEditor.UltraToolbarManager
-           Get
-               Return UltraToolbarManagerValue
-           End Get
-       End Property
 
 End Class

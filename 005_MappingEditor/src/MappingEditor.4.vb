@@ -46,7 +46,7 @@ Partial Public Class MappingEditor
         End Set
     End Property
 
-    Public Property UltraDockManager() As Infragistics.Win.UltraWinDock.UltraDockManager Implements Interfaces.IEditor.UltraDockManager
+    Public Property UltraDockManager() As Infragistics.Win.UltraWinDock.UltraDockManager
 
         Get
             Return UltraDockManagerValue

@@ -12,7 +12,11 @@ namespace JALVAVEL.Libraries.Common
         {
             FromFile = 1,
             FromString = 2,
-            FromBytes = 3
+            FromBytes = 3,
+            // the names the mapping editor uses
+            LoadEditor = FromBytes,
+            eLoadXMLFromStream = FromBytes,
+            eLoadXMLFromString = FromString
         }
         /// <summary>
         /// Process-wide switch shared by all callers. When true, loading goes straight through
