@@ -106,6 +106,7 @@ Partial Public Class ctrlXSLEasy
         ClearDocument(FileFor.eTarget)
         ClearMapping()
         Dim doc As New XmlDocument
+        doc.PreserveWhitespace = True
         doc.LoadXml("<?xml version=""1.0"" encoding=""UTF-8""?>" & vbCrLf &
                     "<xsl:stylesheet version=""1.0"" xmlns:xsl=""" & XSLT_NAMESPACE & """>" & vbCrLf &
                     "<xsl:output/>" & vbCrLf &

@@ -1,0 +1,86 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports System.Xml
+Imports Xunit
+
+''' <summary>The mapping editor (005) around the mapping control, joined the way the main program joins it.</summary>
+Public Class MappingEditorTests
+
+    <Fact>
+    Public Sub NewStylesheetSavedAndReopenedBringsBackSourceAndTarget()
+        Dim dir As String = MappingControlTests.TempDir()
+        Dim src As String = Path.Combine(dir, "orders.xml"), dst As String = Path.Combine(dir, "list.xml")
+        File.WriteAllText(src, MappingControlTests.SOURCE_XML)
+        File.WriteAllText(dst, MappingControlTests.TARGET_XML)
+        Dim xsl As String = Path.Combine(dir, "map.xsl")
+        Using host As New EditorHost()
+            Dim ed As MappingEditor.MappingEditor = host.NewEditor()
+            ed.NewDocument("new document.xsl")
+            ed.CtrlXSLEasy1.SourceXMLFile = src
+            ed.CtrlXSLEasy1.DestinationXMLFile(Nothing) = dst
+            ed.Document.IsNew = False
+            ed.Document.FullFilename = xsl
+            Assert.True(ed.SaveDocument(False))
+            Assert.False(ed.Document.IsChanged)
+            Assert.Equal("map.xsl", ed.Title)
+            ed.Close()
+
+            Dim again As MappingEditor.MappingEditor = host.NewEditor()
+            Assert.True(again.LoadDocument(xsl))
+            Assert.Equal(src, again.CtrlXSLEasy1.SourceXMLFile)
+            Assert.Equal(dst, again.CtrlXSLEasy1.DestinationXMLFile(Nothing))
+            Assert.Equal("list", again.CtrlXSLEasy1.trvDestination.Nodes(0).Text)
+            ' the control's element is not part of the stylesheet shown
+            Assert.DoesNotContain(modMainNamespace, again.CtrlXSLEasy1.CtrlXMLeditor1.WorkText)
+        End Using
+        ' an XSLT processor ignores the control's element
+        Dim xslt As New Xsl.XslCompiledTransform
+        xslt.Load(xsl)
+    End Sub
+
+    Private Shared ReadOnly modMainNamespace As String = XSL_Easy_Control.modMain.MAPPING_NAMESPACE
+
+    <Fact>
+    Public Sub XsdGivesItsSampleXmlAsTheSource()
+        Dim dir As String = MappingControlTests.TempDir()
+        Dim xsd As String = Path.Combine(dir, "orders.xsd")
+        File.WriteAllText(xsd, "<xs:schema xmlns:xs=""http://www.w3.org/2001/XMLSchema""><xs:element name=""orders""><xs:complexType><xs:sequence>" &
+                               "<xs:element name=""order"" maxOccurs=""unbounded""><xs:complexType><xs:sequence><xs:element name=""item"" type=""xs:string""/></xs:sequence>" &
+                               "<xs:attribute name=""id"" type=""xs:int""/></xs:complexType></xs:element></xs:sequence></xs:complexType></xs:element></xs:schema>")
+        Dim old As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = dir
+        Try
+            Using host As New EditorHost()
+                Dim ed As MappingEditor.MappingEditor = host.NewEditor()
+                ed.NewDocument("new document.xsl")
+                Dim xs As New MappingEditor.XSDSupport()
+                Using d As New DialogDriver(Sub(f As Form) CType(f, MappingEditor.frmRootElements).btnOk.PerformClick())
+                    Assert.True(xs.GenerateXml(xsd, ""))
+                    Assert.Equal(New String() {"Generating of sample XML from schema"}, d.Captions.ToArray())
+                End Using
+                ed.CtrlXSLEasy1.SourceXMLFile = xs.OutputFileName
+                Dim root As TreeNode = ed.CtrlXSLEasy1.trvSource.Nodes(0)
+                Assert.Equal("orders", root.Text)
+                Assert.Equal("order", root.Nodes(0).Text)
+                Assert.Equal(New String() {"@id", "item"}, root.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+            End Using
+        Finally
+            Environment.CurrentDirectory = old
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub StylesheetParametersPaneWritesTheOutputSettings()
+        Using host As New EditorHost()
+            Dim ed As MappingEditor.MappingEditor = host.NewEditor()
+            ed.NewDocument("new document.xsl")
+            Dim pane As Object = GetType(MappingEditor.MappingEditor).GetField("ctlStylesheetProperties", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ed)
+            Dim method As Object = pane.GetType().GetField("UltraCmbMethod", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).GetValue(pane)
+            method.Text = "html"
+            Assert.Equal(XSL_Easy_Control.modMain.Metod.html, ed.CtrlXSLEasy1.Output_Metod)
+            Assert.Contains("method=""html""", ed.CtrlXSLEasy1.CtrlXMLeditor1.WorkText)
+            Assert.True(ed.Document.IsChanged)
+        End Using
+    End Sub
+
+End Class
