@@ -13,9 +13,8 @@ namespace JALVAVEL.Libraries.Common
             FromFile = 1,
             FromString = 2,
             FromBytes = 3,
-            // the names the mapping editor uses
-            LoadEditor = FromBytes,
-            eLoadXMLFromStream = FromBytes,
+            // The same sources under the names the editors use.
+            UseSchemaValidation = FromBytes, LoadEditor = FromBytes, eLoadXMLFromStream = FromBytes,
             eLoadXMLFromString = FromString
         }
         /// <summary>
