@@ -441,7 +441,7 @@ Partial Public Class MappingEditor
 
   Public Sub SetOptions()
     'options from MDI parent
-    Me.CtrlXSLEasy1.CtrlXMLeditor1.RichTextBox_Font = New Font(Me.OwnerForm.MyOptions.FontName, _
+    Me.CtrlXSLEasy1.CtrlXMLeditor1.RichTextBox_Font = New Font(CStr(Me.OwnerForm.MyOptions.FontName), _
           Me.OwnerForm.MyOptions.FontSize, CType(Me.OwnerForm.MyOptions.FontStyle, FontStyle), GraphicsUnit.Point)
   End Sub
 #End Region

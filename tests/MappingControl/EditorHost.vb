@@ -62,7 +62,10 @@ Public NotInheritable Class EditorHost
             .ListViewScripts = New ListView
             .OwnerForm = OwnerForm
             .SetOptions()
-            .Show()
+            ' the text editor's lexer file lies beside the program, not beside the test runner: its message is closed
+            Using New DialogDriver()
+                .Show()
+            End Using
         End With
         Return ed
     End Function

@@ -69,17 +69,39 @@ Public Class MappingEditorTests
         End Try
     End Sub
 
+    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
+        Return o.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(o)
+    End Function
+
     <Fact>
     Public Sub StylesheetParametersPaneWritesTheOutputSettings()
         Using host As New EditorHost()
             Dim ed As MappingEditor.MappingEditor = host.NewEditor()
             ed.NewDocument("new document.xsl")
-            Dim pane As Object = GetType(MappingEditor.MappingEditor).GetField("ctlStylesheetProperties", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ed)
-            Dim method As Object = pane.GetType().GetField("UltraCmbMethod", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).GetValue(pane)
-            method.Text = "html"
+            ed.Document.IsChanged = False
+            Dim pane As Object = ed.GetType().GetField("ctlStylesheetProperties", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ed)
+            Dim combo As Infragistics.Win.UltraWinEditors.UltraComboEditor = CType(Member(pane, "UltraCmbMethod"), Infragistics.Win.UltraWinEditors.UltraComboEditor)
+            combo.SelectedIndex = combo.FindStringExact("html")
             Assert.Equal(XSL_Easy_Control.modMain.Metod.html, ed.CtrlXSLEasy1.Output_Metod)
             Assert.Contains("method=""html""", ed.CtrlXSLEasy1.CtrlXMLeditor1.WorkText)
             Assert.True(ed.Document.IsChanged)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TransformShowsTheResultInTheResultPane()
+        Dim dir As String = MappingControlTests.TempDir()
+        File.WriteAllText(Path.Combine(dir, "orders.xml"), MappingControlTests.SOURCE_XML)
+        Using host As New EditorHost()
+            Dim ed As MappingEditor.MappingEditor = host.NewEditor()
+            ed.NewDocument("new document.xsl")
+            ed.CtrlXSLEasy1.SourceXMLFile = Path.Combine(dir, "orders.xml")
+            ed.CtrlXSLEasy1.CtrlXMLeditor1.WorkText = "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform"">" &
+                "<xsl:template match=""/""><items><xsl:for-each select=""//item""><i><xsl:value-of select="".""/></i></xsl:for-each></items></xsl:template></xsl:stylesheet>"
+            ed.ToolClick(host.Toolbars.Tools("mnuXSL_Transform"))
+            Dim result As Object = Member(ed, "ctlResult")
+            Assert.Equal("<items><i>pen</i><i>ink</i></items>", CStr(Member(result, "TextContent")).Substring(CStr(Member(result, "TextContent")).IndexOf("<items>")))
+            Assert.EndsWith(".xml", CStr(Member(result, "BrowserURL")))
         End Using
     End Sub
 
