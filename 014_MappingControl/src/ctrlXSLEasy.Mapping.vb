@@ -53,15 +53,6 @@ Partial Public Class ctrlXSLEasy
         End Set
     End Property
 
-    Public Property ConfigureAdapterVisible() As Boolean
-        Get
-            Return m_ConfigureAdapterVisible
-        End Get
-        Set(ByVal value As Boolean)
-            m_ConfigureAdapterVisible = value
-        End Set
-    End Property
-
     ''' <summary>Removes every layer's items and leaves one empty layer.</summary>
     Private Sub ClearMapping()
         m_Layers.RemoveRange(1, m_Layers.Count - 1)
@@ -138,18 +129,6 @@ Partial Public Class ctrlXSLEasy
     Public Property SelectedConstant_Type() As Object
     Public Property SelectedConstant_Value() As String
     Public Sub CreateXSLTBox(ByVal Type As BoxType, ByVal Position As Point)
-    End Sub
-
-    '--- adapters (declared) ---
-    Public Sub CreateSourceAdapter()
-    End Sub
-    Public Sub CreateDestAdapter()
-    End Sub
-    Public Sub LoadSourceAdapter(ByVal ConfigFile As String, ByVal ShowSteps As Boolean)
-    End Sub
-    Public Sub LoadDestAdapter(ByVal ConfigFile As String, ByVal ShowSteps As Boolean)
-    End Sub
-    Public Sub WriteTransformedXMLToAdapter()
     End Sub
 
 End Class

@@ -296,6 +296,7 @@ Partial Public Class ctrlXSLEasy
             txtDestinationPreview.Text = ""
         End If
         TreeOf(Side).Nodes.Clear()
+        ClearAdapter(Side)
     End Sub
 
     Private Function TreeOf(ByVal Side As FileFor) As TreeViewWithPaint.TreeViewWithPaint
@@ -404,9 +405,11 @@ Partial Public Class ctrlXSLEasy
         For Each el As XmlElement In mapping.ChildNodes.OfType(Of XmlElement)()
             Select Case el.LocalName
                 Case "source"
+                    If el.GetAttribute("config") <> "" Then LoadSourceAdapter(AdapterConfigOf(el), False) : Continue For
                     Dim f As String = ResolveFile(el.GetAttribute("file"), FileFor.eSource)
                     If f <> "" Then SourceXMLFile = f
                 Case "target"
+                    If el.GetAttribute("config") <> "" Then LoadDestAdapter(AdapterConfigOf(el), False) : Continue For
                     Dim f As String = ResolveFile(el.GetAttribute("file"), FileFor.eTarget)
                     If f <> "" Then DestinationXMLFile(Nothing) = f
             End Select
