@@ -19,6 +19,10 @@ Partial Public Class CIFWriter
         {"SUPPLIERID_DOMAIN", "UseSupplierId_Domain", "SupplierId_Domain"}, _
         {"TIMESTAMP", "UseTimeStamp", "TimeStamp"}, {"UNUOM", "UseUNUOM", "UNUOM"}}
 
+    ' The Body fields CIFgenerator reads by position: the fields a mapping links to.
+    Private Const BodyFields As String = "<SupplierID/><SupplierPartID/><ManufacturerPartID/><ItemDescription/><SPSC_Code/><UnitPrice/>" & _
+        "<UnitOfMeasure/><LeadTime/><ManufacturerName/><SupplierURL/><ManufacturerURL/><MarketPrice/>"
+
     Public Event ToggleNextButton(ByVal enabled As Boolean) Implements IXmlAdapter.ToggleNextButton
 
     Public ReadOnly Property Name() As String Implements IXmlAdapter.Name
@@ -122,7 +126,7 @@ Partial Public Class CIFWriter
     Public Function PerformAction(ByVal InputDocument As XmlDocument) As XmlDocument Implements IXmlAdapter.PerformAction
         Dim doc As New XmlDocument
         If InputDocument Is Nothing Then
-            doc.LoadXml("<Index><CIF_I_V" & m_Config.Version & "><Header/><Body/></CIF_I_V" & m_Config.Version & "></Index>")
+            doc.LoadXml("<Index><CIF_I_V" & m_Config.Version & "><Header/><Body>" & BodyFields & "</Body></CIF_I_V" & m_Config.Version & "></Index>")
             Return doc
         End If
         ' Only the catalogue element goes on: the generator takes the first node as its root.

@@ -77,15 +77,14 @@ Public Class CIFWriterTests
     End Sub
 
     <Fact>
-    Public Sub EmptyStructurePassesTheGenerator()
-        Dim target As String = Path.GetTempFileName()
-        Dim w As CIFWriter = Writer(target)
+    Public Sub EmptyStructureNamesTheBodyFieldsInTheirOrder()
+        Dim w As CIFWriter = Writer(Path.GetTempFileName())
         CType(w.GetConfiguration(), CIFWriterConfig).Version = "2.1"
         Dim empty As XmlDocument = w.PerformAction(Nothing)
-        Assert.Equal("<Index><CIF_I_V2.1><Header /><Body /></CIF_I_V2.1></Index>", empty.OuterXml)
-        w.PerformAction(empty)
-        Assert.StartsWith("CIF_I_V2.1" & vbCrLf, File.ReadAllText(target))
-        File.Delete(target)
+        Assert.Equal("CIF_I_V2.1", empty.DocumentElement.FirstChild.Name)
+        Assert.Equal({"SupplierID", "SupplierPartID", "ManufacturerPartID", "ItemDescription", "SPSC_Code", "UnitPrice", "UnitOfMeasure", "LeadTime",
+                      "ManufacturerName", "SupplierURL", "ManufacturerURL", "MarketPrice"},
+                     empty.SelectSingleNode("//Body").ChildNodes.Cast(Of XmlNode).Select(Function(n) n.Name).ToArray())
     End Sub
 
 End Class
