@@ -108,3 +108,39 @@ Public Class MappingAdapterTests
     End Sub
 
 End Class
+
+Public Class MappingEditorAdapterTests
+
+    <Fact>
+    Public Sub LinkedProductListWritesTheCifFileThroughTheTargetAdapter()
+        Dim dir As String = MappingControlTests.TempDir()
+        Dim xac As String = Path.Combine(dir, "cif.xac"), cif As String = Path.Combine(dir, "out.cif"), xsl As String = Path.Combine(dir, "products.xsl")
+        File.WriteAllText(Path.Combine(dir, "products.xml"), MappingAdapterTests.PRODUCTS_XML)
+        MappingAdapterTests.WriteCifConfig(xac, cif)
+        Using host As New EditorHost()
+            Dim ed As MappingEditor.MappingEditor = host.NewEditor()
+            ed.NewDocument("new document.xsl")
+            ed.CtrlXSLEasy1.SourceXMLFile = Path.Combine(dir, "products.xml")
+            ' what the editor does with a .xac picked as the target document
+            ed.CtrlXSLEasy1.LoadDestAdapter(xac, False)
+            Assert.Equal("Index", ed.CtrlXSLEasy1.trvDestination.Nodes(0).Text)
+            Assert.True(host.Toolbars.Tools("mnuWriteToAdapter").SharedProps.Enabled)
+            Assert.True(host.Toolbars.Tools("mnuNewDest_ExistAdapter").SharedProps.Enabled)
+            ed.CtrlXSLEasy1.CtrlXMLeditor1.WorkText = "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:template match=""/""><Index><CIF_I_V3.0><Header/><xsl:for-each select=""//product""><Body><SupplierID><xsl:value-of select=""supplier""/></SupplierID><SupplierPartID><xsl:value-of select=""part""/></SupplierPartID><ManufacturerPartID/><ItemDescription><xsl:value-of select=""name""/></ItemDescription><SPSC_Code><xsl:value-of select=""spsc""/></SPSC_Code><UnitPrice><xsl:value-of select=""price""/></UnitPrice><UnitOfMeasure><xsl:value-of select=""unit""/></UnitOfMeasure></Body></xsl:for-each></CIF_I_V3.0></Index></xsl:template></xsl:stylesheet>"
+            ed.ToolClick(host.Toolbars.Tools("mnuWriteToAdapter"))
+            Assert.Equal(MappingAdapterTests.CIF_DATA, MappingAdapterTests.CifData(cif))
+            ed.Document.IsNew = False
+            ed.Document.FullFilename = xsl
+            Assert.True(ed.SaveDocument(False))
+            ed.Close()
+            File.Delete(cif)
+
+            Dim again As MappingEditor.MappingEditor = host.NewEditor()
+            Assert.True(again.LoadDocument(xsl))
+            Assert.Equal(xac, again.CtrlXSLEasy1.DestinationConfigFile)
+            again.ToolClick(host.Toolbars.Tools("mnuWriteToAdapter"))
+            Assert.Equal(MappingAdapterTests.CIF_DATA, MappingAdapterTests.CifData(cif))
+        End Using
+    End Sub
+
+End Class
