@@ -68,71 +68,26 @@ Partial Public Class ctrlXSLEasy
         m_Layers(0).Items.Clear()
         m_ActiveLayer = m_Layers(0)
         m_SelectedItem = SelItem.NONE
+        m_Selection.Clear() : m_Undo.Clear() : m_Redo.Clear()
+        RefreshLayerTabs()
         pnlWorkArea.Invalidate()
     End Sub
 
     ''' <summary>The source or target nodes the mapping items use.</summary>
     Private Function MappedNodes(ByVal Side As FileFor) As List(Of XmlNode)
-        Return New List(Of XmlNode)
+        Dim paths As New HashSet(Of String)(AllItems().OfType(Of MappingLink)().SelectMany(Function(l) {l.Source, l.Target}).
+                                            Where(Function(e) e.IsNode AndAlso e.Side = Side).Select(Function(e) e.Path))
+        Dim used As New List(Of XmlNode)
+        Dim todo As New Stack(Of TreeNode)(TreeOf(Side).Nodes.Cast(Of TreeNode)())
+        While todo.Count > 0
+            Dim tn As TreeNode = todo.Pop()
+            If paths.Contains(NodePath(tn)) Then used.Add(CType(tn.Tag, XmlNode))
+            For Each c As TreeNode In tn.Nodes
+                todo.Push(c)
+            Next
+        End While
+        Return used
     End Function
-
-    ''' <summary>Writes the layers and their items into the saved mapping element.</summary>
-    Private Sub WriteMappingItems(ByVal mapping As XmlElement)
-    End Sub
-
-    ''' <summary>Reads the layers and their items back from the mapping element.</summary>
-    Private Sub ReadMappingItems(ByVal mapping As XmlElement)
-    End Sub
-
-    '--- links, selection and the mapping's undo (declared) ---
-    Public Property Line_DoesForEach() As Boolean
-    Public Property Line_PassesValue() As Boolean
-    Public Property Line_UsesTemplate() As Boolean
-    Public ReadOnly Property PredicatesEnabled() As Boolean
-        Get
-            Return False
-        End Get
-    End Property
-    Public ReadOnly Property UndoneItemCount() As Integer
-        Get
-            Return 0
-        End Get
-    End Property
-    Public ReadOnly Property ParameterCount() As Integer
-        Get
-            Return 0
-        End Get
-    End Property
-    Public ReadOnly Property ParameterName(ByVal Index As Integer) As String
-        Get
-            Return ""
-        End Get
-    End Property
-    Public ReadOnly Property ParameterValue(ByVal Index As Integer) As String
-        Get
-            Return ""
-        End Get
-    End Property
-    Public Sub EditPredicates()
-    End Sub
-    Public Sub ActiveItem_Delete()
-    End Sub
-    Private Sub Mapping_Undo(ByVal StepsCount As Integer)
-    End Sub
-    Private Sub Mapping_Redo()
-    End Sub
-    Private Sub Mapping_Cut()
-    End Sub
-    Private Sub Mapping_Copy()
-    End Sub
-    Private Sub Mapping_Paste()
-    End Sub
-    Public Sub LayerAdd()
-    End Sub
-    Public Sub LayerRename()
-    End Sub
-    Public Sub LayerDelete()
-    End Sub
 
     '--- boxes (declared) ---
     Public Property SelectedConstant_Type() As Object

@@ -92,6 +92,7 @@ Partial Public Class ctrlXSLEasy
         m_ProductName = ProductName
         m_Layers.Add(New MappingLayer("Layer 1", Me))
         m_ActiveLayer = m_Layers(0)
+        InitLinks()
         CtrlXMLeditor1.Style = XMLeditorControl.EditorStyle.XSLT_editor
         ApplyView()
     End Sub
@@ -153,7 +154,7 @@ Partial Public Class ctrlXSLEasy
                 ReadOutputSettings(doc)
                 CtrlXMLeditor1.WorkText = doc.OuterXml
                 m_HasDocument = True
-                If mapping IsNot Nothing Then ReadMappingElement(mapping)
+                If mapping IsNot Nothing Then ReadMappingElement(mapping) Else XSLView = E_XSLView.eCodeView
                 RaiseEvent UpdateStylesheetProperties()
             Catch ex As Exception
                 OnError(ex)
@@ -501,6 +502,7 @@ Partial Public Class ctrlXSLEasy
     End Sub
 
     Private Sub MappingChanged()
+        GenerateStylesheet()
         If m_HasDocument AndAlso Not m_Loading Then RaiseEvent Document_Change(True)
     End Sub
 
