@@ -54,7 +54,9 @@ Partial Public Class ctrlXSLEasy
         If tn Is Nothing Then Return Nothing
         Dim r As Rectangle = tn.Bounds
         Dim p As New Point(If(e.Side = FileFor.eSource, r.Right + 2, r.Left - 2), r.Top + r.Height \ 2)
-        p.Y = Math.Max(0, Math.Min(tree.ClientSize.Height, p.Y))
+        If p.Y < 0 OrElse p.Y > tree.ClientSize.Height Then ' scrolled out of sight: at the tree's edge toward the work area
+            p = New Point(If(e.Side = FileFor.eSource, tree.ClientSize.Width, 0), Math.Max(0, Math.Min(tree.ClientSize.Height, p.Y)))
+        End If
         Return PointToClient(tree.PointToScreen(p))
     End Function
 #End Region
@@ -65,6 +67,8 @@ Partial Public Class ctrlXSLEasy
         trvSource.Invalidate()
         trvDestination.Invalidate()
         pnlWorkArea.Invalidate()
+        splSource.Invalidate()
+        splDestination.Invalidate()
     End Sub
 
     Private Sub trvSource_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles trvSource.Paint
@@ -73,6 +77,10 @@ Partial Public Class ctrlXSLEasy
 
     Private Sub trvDestination_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles trvDestination.Paint
         DrawLinks(trvDestination, e.Graphics)
+    End Sub
+
+    Private Sub Splitter_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles splSource.Paint, splDestination.Paint
+        DrawLinks(CType(sender, Control), e.Graphics)
     End Sub
 
     Private Sub pnlWorkArea_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles pnlWorkArea.Paint
@@ -116,7 +124,7 @@ Partial Public Class ctrlXSLEasy
         g.ResetTransform()
         If anchors.ToString <> m_LastAnchors Then
             m_LastAnchors = anchors.ToString
-            For Each other As Control In New Control() {trvSource, trvDestination, pnlWorkArea}
+            For Each other As Control In New Control() {trvSource, trvDestination, pnlWorkArea, splSource, splDestination}
                 If other IsNot Surface Then other.Invalidate()
             Next
         End If
