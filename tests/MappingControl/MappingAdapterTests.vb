@@ -117,6 +117,8 @@ Public Class MappingEditorAdapterTests
         Dim xac As String = Path.Combine(dir, "cif.xac"), cif As String = Path.Combine(dir, "out.cif"), xsl As String = Path.Combine(dir, "products.xsl")
         File.WriteAllText(Path.Combine(dir, "products.xml"), MappingAdapterTests.PRODUCTS_XML)
         MappingAdapterTests.WriteCifConfig(xac, cif)
+        ' one data line per product, the unlinked Body fields empty
+        Dim data As String() = MappingAdapterTests.CIF_DATA.Select(Function(l) If(l.StartsWith("9428"), l & ",,,,,", l)).ToArray()
         Using host As New EditorHost()
             Dim ed As MappingEditor.MappingEditor = host.NewEditor()
             ed.NewDocument("new document.xsl")
@@ -126,9 +128,17 @@ Public Class MappingEditorAdapterTests
             Assert.Equal("Index", ed.CtrlXSLEasy1.trvDestination.Nodes(0).Text)
             Assert.True(host.Toolbars.Tools("mnuWriteToAdapter").SharedProps.Enabled)
             Assert.True(host.Toolbars.Tools("mnuNewDest_ExistAdapter").SharedProps.Enabled)
-            ed.CtrlXSLEasy1.CtrlXMLeditor1.WorkText = "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:template match=""/""><Index><CIF_I_V3.0><Header/><xsl:for-each select=""//product""><Body><SupplierID><xsl:value-of select=""supplier""/></SupplierID><SupplierPartID><xsl:value-of select=""part""/></SupplierPartID><ManufacturerPartID/><ItemDescription><xsl:value-of select=""name""/></ItemDescription><SPSC_Code><xsl:value-of select=""spsc""/></SPSC_Code><UnitPrice><xsl:value-of select=""price""/></UnitPrice><UnitOfMeasure><xsl:value-of select=""unit""/></UnitOfMeasure></Body></xsl:for-each></CIF_I_V3.0></Index></xsl:template></xsl:stylesheet>"
+            ' output driven: the Header and every Body field are written, the linked ones with the product's values
+            Dim c As XSL_Easy_Control.ctrlXSLEasy = ed.CtrlXSLEasy1
+            c.XSL_CreateFullDocument = True
+            LinksTests.Drop(c, "/products/product", "/Index/CIF_I_V3.0/Body")
+            c.Line_DoesForEach = True
+            c.Line_PassesValue = False
+            For Each f As String() In {({"supplier", "SupplierID"}), ({"part", "SupplierPartID"}), ({"name", "ItemDescription"}), ({"spsc", "SPSC_Code"}), ({"price", "UnitPrice"}), ({"unit", "UnitOfMeasure"})}
+                LinksTests.Drop(c, "/products/product/" & f(0), "/Index/CIF_I_V3.0/Body/" & f(1))
+            Next
             ed.ToolClick(host.Toolbars.Tools("mnuWriteToAdapter"))
-            Assert.Equal(MappingAdapterTests.CIF_DATA, MappingAdapterTests.CifData(cif))
+            Assert.Equal(data, MappingAdapterTests.CifData(cif))
             ed.Document.IsNew = False
             ed.Document.FullFilename = xsl
             Assert.True(ed.SaveDocument(False))
@@ -138,8 +148,9 @@ Public Class MappingEditorAdapterTests
             Dim again As MappingEditor.MappingEditor = host.NewEditor()
             Assert.True(again.LoadDocument(xsl))
             Assert.Equal(xac, again.CtrlXSLEasy1.DestinationConfigFile)
+            Assert.True(host.Toolbars.Tools("mnuWriteToAdapter").SharedProps.Enabled)
             again.ToolClick(host.Toolbars.Tools("mnuWriteToAdapter"))
-            Assert.Equal(MappingAdapterTests.CIF_DATA, MappingAdapterTests.CifData(cif))
+            Assert.Equal(data, MappingAdapterTests.CifData(cif))
         End Using
     End Sub
 
