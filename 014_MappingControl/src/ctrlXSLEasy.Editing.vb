@@ -67,11 +67,12 @@ Partial Public Class ctrlXSLEasy
 #End Region
 
 #Region " Delete, cut, copy, paste "
-    ''' <summary>Deletes the selected items of the active layer.</summary>
+    ''' <summary>Deletes the selected items of the active layer (and the links of deleted boxes).</summary>
     Public Sub ActiveItem_Delete()
         If m_Selection.Count = 0 Then Exit Sub
         BeginChange()
-        m_ActiveLayer.Items.RemoveAll(Function(i) m_Selection.Contains(i))
+        m_ActiveLayer.Items.RemoveAll(Function(i) m_Selection.Contains(i) OrElse (TypeOf i Is MappingLink AndAlso
+            (m_Selection.Contains(CType(i, MappingLink).Source.Box) OrElse m_Selection.Contains(CType(i, MappingLink).Target.Box))))
         SelectItem(Nothing, False)
         EndChange()
     End Sub
@@ -162,7 +163,10 @@ Partial Public Class ctrlXSLEasy
     End Function
 
     Private Sub RaiseCounts()
-        RaiseEvent XPathItems_CountChanged(AllItems().OfType(Of MappingLink)().Count(), 0, 0, 0, 0, 0, 0, 0)
+        Dim kinds As IEnumerable(Of SelItem) = AllItems().OfType(Of MappingBox)().Select(Function(b) b.Kind).ToArray()
+        RaiseEvent XPathItems_CountChanged(AllItems().OfType(Of MappingLink)().Count(), kinds.Count(Function(k) k = SelItem.FUNCTIONS),
+            kinds.Count(Function(k) k = SelItem.OPERATORS), kinds.Count(Function(k) k = SelItem.CONSTANTS), kinds.Count(Function(k) k = SelItem.EXTERNFUNCTIONS),
+            0, kinds.Count(Function(k) k = SelItem.IFTHENELSE_TESTER), kinds.Count(Function(k) k = SelItem.IF_TESTER))
     End Sub
 #End Region
 
@@ -199,10 +203,11 @@ Partial Public Class ctrlXSLEasy
 
     ''' <summary>
     ''' &lt;map:link source target forEach value template predicate/&gt;; an end at a box is written as
-    ''' sourceBox/targetBox (the box's place among the items) and sourcePin/targetPin.
+    ''' sourceBox/targetBox (the box's place among the items) and sourcePin/targetPin; a box as &lt;map:box&gt;.
     ''' </summary>
     Private Sub WriteItems(ByVal parent As XmlElement, ByVal Items As IList(Of Object))
         For Each item As Object In Items
+            If TypeOf item Is MappingBox Then WriteBox(parent, CType(item, MappingBox))
             Dim l As MappingLink = TryCast(item, MappingLink)
             If l Is Nothing Then Continue For
             Dim el As XmlElement = parent.OwnerDocument.CreateElement("map", "link", MAPPING_NAMESPACE)
@@ -234,6 +239,8 @@ Partial Public Class ctrlXSLEasy
                 item = New MappingLink With {.Source = ReadEnd(el, "source", FileFor.eSource), .Target = ReadEnd(el, "target", FileFor.eTarget),
                     .DoesForEach = (el.GetAttribute("forEach") = "true"), .PassesValue = (el.GetAttribute("value") = "true"),
                     .UsesTemplate = (el.GetAttribute("template") = "true"), .Condition = el.GetAttribute("predicate")}
+            ElseIf el.LocalName = "box" Then
+                item = ReadBox(el)
             End If
             items.Add(item)
         Next

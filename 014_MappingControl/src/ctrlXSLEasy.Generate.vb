@@ -49,6 +49,7 @@ Partial Public Class ctrlXSLEasy
             Loop
         Next
 
+        WriteScripts(root)
         Dim main As XmlElement = XslElement(root, "template")
         main.SetAttribute("match", "/")
         Emit(main, m_DestinationDoc.DocumentElement, "/" & m_DestinationDoc.DocumentElement.Name, "")
@@ -93,6 +94,7 @@ Partial Public Class ctrlXSLEasy
             Host.SetAttribute("select", SelectPath(forEach, Context))
             Context = forEach.Source.Path
         End If
+        Host = ConditionHost(Host, links, Context)
         Dim out As XmlElement
         If Node.NodeType = XmlNodeType.Attribute Then
             If links.Count = 0 Then
@@ -110,15 +112,16 @@ Partial Public Class ctrlXSLEasy
             Emit(out, a, Path & "/@" & a.Name, Context)
         Next
         For Each l As MappingLink In links.Where(Function(x) x.PassesValue)
-            XslElement(out, "value-of").SetAttribute("select", If(l Is forEach, ".", SelectPath(l, Context)))
+            EmitValue(out, l, forEach, Context)
         Next
         For Each e As XmlNode In kids.Where(Function(k) k.NodeType = XmlNodeType.Element)
             Emit(out, e, Path & "/" & e.Name, Context)
         Next
     End Sub
 
-    ''' <summary>The link's source as a select path relative to Context, with its condition as a predicate.</summary>
-    Private Shared Function SelectPath(ByVal Link As MappingLink, ByVal Context As String) As String
+    ''' <summary>The link's source as a select path relative to Context, with its condition as a predicate; a box's XPath.</summary>
+    Private Function SelectPath(ByVal Link As MappingLink, ByVal Context As String) As String
+        If Not Link.Source.IsNode Then Return BoxExpression(CType(Link.Source.Box, MappingBox), Context)
         Dim p As String = RelativePath(Link.Source.Path, Context)
         If Link.Condition <> "" Then
             If p = "." Then

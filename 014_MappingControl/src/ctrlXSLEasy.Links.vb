@@ -47,7 +47,7 @@ Partial Public Class ctrlXSLEasy
 
     ''' <summary>Where a link end is drawn, in the control's coordinates; Nothing when it is not shown.</summary>
     Friend Function EndPoint(ByVal e As LinkEnd) As Point?
-        If Not e.IsNode Then Return Nothing ' the boxes' inputs and outputs: the boxes' part
+        If Not e.IsNode Then Return BoxEndPoint(e)
         Dim tree As TreeView = TreeOf(e.Side)
         If Not tree.Visible Then Return Nothing
         Dim tn As TreeNode = NodeAt(tree, e.Path, True)
@@ -91,6 +91,7 @@ Partial Public Class ctrlXSLEasy
                 Next
             Next
         End If
+        DrawBoxes(e.Graphics)
         DrawLinks(pnlWorkArea, e.Graphics)
     End Sub
 
@@ -170,11 +171,14 @@ Partial Public Class ctrlXSLEasy
             Dim tn As TreeNode = trvDestination.GetNodeAt(trvDestination.PointToClient(New Point(e.X, e.Y)))
             If tn IsNot Nothing Then Return New LinkEnd With {.Side = FileFor.eTarget, .Path = NodePath(tn)}
         End If
+        If Surface Is pnlWorkArea Then Return InputEndAt(pnlWorkArea.PointToClient(New Point(e.X, e.Y)), Nothing)
         Return Nothing
     End Function
 
     Friend Sub AddLink(ByVal Link As MappingLink)
         BeginChange()
+        ' a box input takes one link: a new one replaces the old
+        If Not Link.Target.IsNode Then m_ActiveLayer.Items.RemoveAll(Function(i) TypeOf i Is MappingLink AndAlso CType(i, MappingLink).Target.Box Is Link.Target.Box AndAlso CType(i, MappingLink).Target.Pin = Link.Target.Pin)
         m_ActiveLayer.Items.Add(Link)
         EndChange()
         SelectItem(Link, False)
@@ -199,7 +203,9 @@ Partial Public Class ctrlXSLEasy
     End Function
 
     Private Sub pnlWorkArea_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles pnlWorkArea.MouseDown
-        SelectItem(LinkAt(PointToClient(pnlWorkArea.PointToScreen(e.Location))), (ModifierKeys And Keys.Control) = Keys.Control)
+        Dim box As MappingBox = BoxAt(e.Location)
+        SelectItem(If(box, CObj(LinkAt(PointToClient(pnlWorkArea.PointToScreen(e.Location))))), (ModifierKeys And Keys.Control) = Keys.Control)
+        If box IsNot Nothing AndAlso e.Button = MouseButtons.Left Then BoxMouseDown(box, e.Location)
     End Sub
 
     Private Sub pnlWorkArea_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles pnlWorkArea.DoubleClick
@@ -234,6 +240,7 @@ Partial Public Class ctrlXSLEasy
     Private Function KindOf(ByVal Item As Object) As SelItem
         Dim l As MappingLink = TryCast(Item, MappingLink)
         If l IsNot Nothing Then Return If(l.Source.IsNode AndAlso l.Target.IsNode, SelItem.EASYLINES, SelItem.XPATHLINES)
+        If TypeOf Item Is MappingBox Then Return CType(Item, MappingBox).Kind
         Return SelItem.NONE
     End Function
 #End Region
@@ -302,6 +309,7 @@ Partial Public Class ctrlXSLEasy
                 Case SelItem.EASYLINES : Return 2
                 Case SelItem.XPATHLINES : Return 4
             End Select
+            If ActiveBox IsNot Nothing Then Return BoxParameters(ActiveBox).Count
             Return 0
         End Get
     End Property
@@ -312,6 +320,7 @@ Partial Public Class ctrlXSLEasy
                 Case SelItem.EASYLINES : Return {"Source", "Target"}(Index - 1)
                 Case SelItem.XPATHLINES : Return {"SourceType", "Source", "TargetType", "Target"}(Index - 1)
             End Select
+            If ActiveBox IsNot Nothing Then Return BoxParameters(ActiveBox)(Index - 1).Key
             Return ""
         End Get
     End Property
@@ -323,6 +332,7 @@ Partial Public Class ctrlXSLEasy
                 Case SelItem.EASYLINES : Return {l.Source.Path, l.Target.Path}(Index - 1)
                 Case SelItem.XPATHLINES : Return {l.Source.Kind, l.Source.Name, l.Target.Kind, l.Target.Name}(Index - 1)
             End Select
+            If ActiveBox IsNot Nothing Then Return BoxParameters(ActiveBox)(Index - 1).Value
             Return ""
         End Get
     End Property
@@ -354,7 +364,7 @@ Public Class LinkEnd
     Public ReadOnly Property Kind() As String
         Get
             If IsNode Then Return If(Side = FileFor.eSource, "Source node", "Target node")
-            Return Box.GetType().Name
+            Return CType(Box, MappingBox).KindName
         End Get
     End Property
 

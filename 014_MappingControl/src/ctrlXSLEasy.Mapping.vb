@@ -43,10 +43,10 @@ Partial Public Class ctrlXSLEasy
         End Set
     End Property
 
-    ''' <summary>Scripts run as extension functions defined in the stylesheet.</summary>
+    ''' <summary>Scripts run as extension functions defined in the stylesheet (always when script boxes are placed).</summary>
     Public Property ScriptFunctionsActive() As Boolean
         Get
-            Return m_ScriptFunctionsActive
+            Return m_ScriptFunctionsActive OrElse AllItems().OfType(Of MappingBox)().Any(Function(b) b.Kind = SelItem.EXTERNFUNCTIONS)
         End Get
         Set(ByVal value As Boolean)
             m_ScriptFunctionsActive = value
@@ -88,12 +88,6 @@ Partial Public Class ctrlXSLEasy
         End While
         Return used
     End Function
-
-    '--- boxes (declared) ---
-    Public Property SelectedConstant_Type() As Object
-    Public Property SelectedConstant_Value() As String
-    Public Sub CreateXSLTBox(ByVal Type As BoxType, ByVal Position As Point)
-    End Sub
 
     '--- adapters (declared) ---
     Public Sub CreateSourceAdapter()

@@ -555,7 +555,7 @@ Partial Public Class ctrlXSLEasy
             Dim xsl As XmlDocument = XSL_FullCode
             If xsl Is Nothing Then Return False
             Dim xslt As New XslCompiledTransform
-            xslt.Load(xsl, New XsltSettings(True, m_ScriptFunctionsActive), New XmlUrlResolver)
+            xslt.Load(xsl, New XsltSettings(True, ScriptFunctionsActive), New XmlUrlResolver)
             Dim input As XmlDocument = m_SourceDoc
             If input Is Nothing Then input = New XmlDocument : input.LoadXml("<empty/>")
             Using fs As New FileStream(FullFileName, FileMode.Create)
@@ -962,7 +962,7 @@ Partial Public Class ctrlXSLEasy
         RaiseEvent DestinationXML_ChangeRequired()
     End Sub
 
-    Private Sub pnlWorkArea_DragEnter(ByVal sender As Object, ByVal e As DragEventArgs) Handles pnlWorkArea.DragEnter
+    Private Sub pnlWorkArea_DragEnter(ByVal sender As Object, ByVal e As DragEventArgs) Handles pnlWorkArea.DragEnter, pnlWorkArea.DragOver
         If e.Data.GetDataPresent(DataFormats.Text) Then e.Effect = DragDropEffects.Copy
     End Sub
 
