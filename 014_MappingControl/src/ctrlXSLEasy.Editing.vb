@@ -10,6 +10,7 @@ Partial Public Class ctrlXSLEasy
     ''' <summary>Items cut or copied, as a layer element; shared by every mapping control.</summary>
     Private Shared s_Clipboard As String
     Private m_TabsUpdating As Boolean
+    Private m_Counts As String = ""
 
 #Region " Undo "
     ''' <summary>Before a change of the mapping: the layers as they are become an undo step.</summary>
@@ -162,11 +163,15 @@ Partial Public Class ctrlXSLEasy
         Return m_Layers.SelectMany(Function(l) l.Items)
     End Function
 
+    ''' <summary>Raises XPathItems_CountChanged when the number of links or of boxes of a kind has changed.</summary>
     Private Sub RaiseCounts()
         Dim kinds As IEnumerable(Of SelItem) = AllItems().OfType(Of MappingBox)().Select(Function(b) b.Kind).ToArray()
-        RaiseEvent XPathItems_CountChanged(AllItems().OfType(Of MappingLink)().Count(), kinds.Count(Function(k) k = SelItem.FUNCTIONS),
+        Dim counts As Integer() = {AllItems().OfType(Of MappingLink)().Count(), kinds.Count(Function(k) k = SelItem.FUNCTIONS),
             kinds.Count(Function(k) k = SelItem.OPERATORS), kinds.Count(Function(k) k = SelItem.CONSTANTS), kinds.Count(Function(k) k = SelItem.EXTERNFUNCTIONS),
-            0, kinds.Count(Function(k) k = SelItem.IFTHENELSE_TESTER), kinds.Count(Function(k) k = SelItem.IF_TESTER))
+            0, kinds.Count(Function(k) k = SelItem.IFTHENELSE_TESTER), kinds.Count(Function(k) k = SelItem.IF_TESTER)}
+        If String.Join(",", counts) = m_Counts Then Exit Sub
+        m_Counts = String.Join(",", counts)
+        RaiseEvent XPathItems_CountChanged(counts(0), counts(1), counts(2), counts(3), counts(4), counts(5), counts(6), counts(7))
     End Sub
 #End Region
 

@@ -10,7 +10,7 @@ Public Class LinksTests
     Private Const TARGET As String = "<list><entry name=""""><qty/></entry><note/></list>"
     Private Const EXPECTED As String = "<list><entry name=""pen""><qty>2</qty></entry><entry name=""ink""><qty>5</qty></entry></list>"
 
-    Private Shared Function Find(ByVal tree As TreeView, ByVal path As String) As TreeNode
+    Friend Shared Function Find(ByVal tree As TreeView, ByVal path As String) As TreeNode
         Dim todo As New Stack(Of TreeNode)(tree.Nodes.Cast(Of TreeNode)())
         While todo.Count > 0
             Dim tn As TreeNode = todo.Pop()
@@ -35,7 +35,7 @@ Public Class LinksTests
     End Function
 
     ''' <summary>An editor with orders.xml as the source and list.xml as the target, in dir.</summary>
-    Private Shared Function NewMapping(ByVal host As EditorHost, ByVal dir As String) As MappingEditor.MappingEditor
+    Friend Shared Function NewMapping(ByVal host As EditorHost, ByVal dir As String) As MappingEditor.MappingEditor
         File.WriteAllText(Path.Combine(dir, "orders.xml"), MappingControlTests.SOURCE_XML)
         File.WriteAllText(Path.Combine(dir, "list.xml"), TARGET)
         Dim ed As MappingEditor.MappingEditor = host.NewEditor()
@@ -54,7 +54,7 @@ Public Class LinksTests
         Drop(c, "/orders/order/qty", "/list/entry/qty")
     End Sub
 
-    Private Shared Function Transformed(ByVal c As ctrlXSLEasy) As String
+    Friend Shared Function Transformed(ByVal c As ctrlXSLEasy) As String
         Dim result As String = Path.Combine(MappingControlTests.TempDir(), "out.xml")
         Assert.True(c.GetTransformedFile(result))
         Dim doc As New XmlDocument
@@ -62,7 +62,7 @@ Public Class LinksTests
         Return doc.DocumentElement.OuterXml
     End Function
 
-    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
+    Friend Shared Function Member(ByVal o As Object, ByVal name As String) As Object
         Return o.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(o)
     End Function
 
@@ -220,7 +220,7 @@ Public Class LinksTests
 
     '--- rules of the generated stylesheet (through the control alone) ---
 
-    Private Shared Function NewControl(ByVal target As String) As ctrlXSLEasy
+    Friend Shared Function NewControl(ByVal target As String) As ctrlXSLEasy
         Dim dir As String = MappingControlTests.TempDir()
         File.WriteAllText(Path.Combine(dir, "s.xml"), "<shop date=""d1"">" & MappingControlTests.SOURCE_XML & "</shop>")
         File.WriteAllText(Path.Combine(dir, "t.xml"), target)
