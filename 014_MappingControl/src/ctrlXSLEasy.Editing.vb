@@ -10,6 +10,7 @@ Partial Public Class ctrlXSLEasy
     ''' <summary>Items cut or copied, as a layer element; shared by every mapping control.</summary>
     Private Shared s_Clipboard As String
     Private m_TabsUpdating As Boolean
+    Private m_Counts As String = ""
 
 #Region " Undo "
     ''' <summary>Before a change of the mapping: the layers as they are become an undo step.</summary>
@@ -67,11 +68,12 @@ Partial Public Class ctrlXSLEasy
 #End Region
 
 #Region " Delete, cut, copy, paste "
-    ''' <summary>Deletes the selected items of the active layer.</summary>
+    ''' <summary>Deletes the selected items of the active layer (and the links of deleted boxes).</summary>
     Public Sub ActiveItem_Delete()
         If m_Selection.Count = 0 Then Exit Sub
         BeginChange()
-        m_ActiveLayer.Items.RemoveAll(Function(i) m_Selection.Contains(i))
+        m_ActiveLayer.Items.RemoveAll(Function(i) m_Selection.Contains(i) OrElse (TypeOf i Is MappingLink AndAlso
+            (m_Selection.Contains(CType(i, MappingLink).Source.Box) OrElse m_Selection.Contains(CType(i, MappingLink).Target.Box))))
         SelectItem(Nothing, False)
         EndChange()
     End Sub
@@ -161,8 +163,15 @@ Partial Public Class ctrlXSLEasy
         Return m_Layers.SelectMany(Function(l) l.Items)
     End Function
 
+    ''' <summary>Raises XPathItems_CountChanged when the number of links or of boxes of a kind has changed.</summary>
     Private Sub RaiseCounts()
-        RaiseEvent XPathItems_CountChanged(AllItems().OfType(Of MappingLink)().Count(), 0, 0, 0, 0, 0, 0, 0)
+        Dim kinds As IEnumerable(Of SelItem) = AllItems().OfType(Of MappingBox)().Select(Function(b) b.Kind).ToArray()
+        Dim counts As Integer() = {AllItems().OfType(Of MappingLink)().Count(), kinds.Count(Function(k) k = SelItem.FUNCTIONS),
+            kinds.Count(Function(k) k = SelItem.OPERATORS), kinds.Count(Function(k) k = SelItem.CONSTANTS), kinds.Count(Function(k) k = SelItem.EXTERNFUNCTIONS),
+            0, kinds.Count(Function(k) k = SelItem.IFTHENELSE_TESTER), kinds.Count(Function(k) k = SelItem.IF_TESTER)}
+        If String.Join(",", counts) = m_Counts Then Exit Sub
+        m_Counts = String.Join(",", counts)
+        RaiseEvent XPathItems_CountChanged(counts(0), counts(1), counts(2), counts(3), counts(4), counts(5), counts(6), counts(7))
     End Sub
 #End Region
 
@@ -199,10 +208,11 @@ Partial Public Class ctrlXSLEasy
 
     ''' <summary>
     ''' &lt;map:link source target forEach value template predicate/&gt;; an end at a box is written as
-    ''' sourceBox/targetBox (the box's place among the items) and sourcePin/targetPin.
+    ''' sourceBox/targetBox (the box's place among the items) and sourcePin/targetPin; a box as &lt;map:box&gt;.
     ''' </summary>
     Private Sub WriteItems(ByVal parent As XmlElement, ByVal Items As IList(Of Object))
         For Each item As Object In Items
+            If TypeOf item Is MappingBox Then WriteBox(parent, CType(item, MappingBox))
             Dim l As MappingLink = TryCast(item, MappingLink)
             If l Is Nothing Then Continue For
             Dim el As XmlElement = parent.OwnerDocument.CreateElement("map", "link", MAPPING_NAMESPACE)
@@ -234,6 +244,8 @@ Partial Public Class ctrlXSLEasy
                 item = New MappingLink With {.Source = ReadEnd(el, "source", FileFor.eSource), .Target = ReadEnd(el, "target", FileFor.eTarget),
                     .DoesForEach = (el.GetAttribute("forEach") = "true"), .PassesValue = (el.GetAttribute("value") = "true"),
                     .UsesTemplate = (el.GetAttribute("template") = "true"), .Condition = el.GetAttribute("predicate")}
+            ElseIf el.LocalName = "box" Then
+                item = ReadBox(el)
             End If
             items.Add(item)
         Next
