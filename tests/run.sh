@@ -5,7 +5,10 @@ cd "$(dirname "$0")/.."
 dotnet build XslMapper.slnx -nologo -v q
 export MONO_IOMAP=all
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
-xvfb-run -a mono "$runner" tests/bin/Debug/net48/Tests.dll -noappdomain -parallel none "$@" | tee /tmp/xunit-out.txt
+# The runner starts from the test output folder, so the data files copied next to the built
+# program are found beside the running program (Application.StartupPath), as in a real run.
+cp -u "$(dirname "$runner")"/* tests/bin/Debug/net48/
+xvfb-run -a mono tests/bin/Debug/net48/xunit.console.exe tests/bin/Debug/net48/Tests.dll -noappdomain -parallel none "$@" | tee /tmp/xunit-out.txt
 python3 - <<'PY'
 import re
 m = re.search(r"Total: (\d+), Errors: (\d+), Failed: (\d+), Skipped: (\d+)", open("/tmp/xunit-out.txt").read())

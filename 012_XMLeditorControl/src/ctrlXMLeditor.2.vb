@@ -519,7 +519,7 @@ Partial Public Class ctrlXMLeditor
 
             ' With autoConvert False, only data stored in the plain text format counts, not
             ' formats that could be converted to text.
-            Return dataObject.GetDataPresent(DataFormats.Text, False)
+            Return dataObject IsNot Nothing AndAlso dataObject.GetDataPresent(DataFormats.Text, False)
 
         End Get
     End Property

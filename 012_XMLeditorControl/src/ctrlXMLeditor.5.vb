@@ -496,7 +496,7 @@ Partial Public Class ctrlXMLeditor
         End If
 
         'Paste menu is enabled 
-        If System.Windows.Forms.Clipboard.GetDataObject().GetDataPresent(System.Windows.Forms.DataFormats.Text, False) = True Then
+        If System.Windows.Forms.Clipboard.GetDataObject() IsNot Nothing AndAlso System.Windows.Forms.Clipboard.GetDataObject().GetDataPresent(System.Windows.Forms.DataFormats.Text, False) = True Then
             Me.mnuPaste.Enabled = True
         Else
             Me.mnuPaste.Enabled = False
