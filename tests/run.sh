@@ -6,7 +6,10 @@ dotnet build XslMapper.slnx -nologo -v q
 export MONO_IOMAP=all
 out=$(mktemp)
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
-xvfb-run -a mono "$runner" tests/bin/Debug/net48/Tests.dll -noappdomain -parallel none "$@" | tee "$out"
+# The runner starts from the test output folder, so the data files copied next to the built
+# program are found beside the running program (Application.StartupPath), as in a real run.
+cp -u "$(dirname "$runner")"/* tests/bin/Debug/net48/
+xvfb-run -a mono tests/bin/Debug/net48/xunit.console.exe tests/bin/Debug/net48/Tests.dll -noappdomain -parallel none "$@" | tee "$out"
 OUT="$out" python3 - <<'PY'
 import os, re
 m = re.search(r"Total: (\d+), Errors: (\d+), Failed: (\d+), Skipped: (\d+)", open(os.environ["OUT"]).read())
