@@ -262,12 +262,13 @@ namespace ActiproSoftware.SyntaxEditor
                 e.Graphics.DrawString(pd.DocumentName, font, Brushes.Black, e.MarginBounds.Left, y);
                 y += 2 * h;
                 string[] lines = document.RawText.Split('\n');
+                int first = next;
                 while (next < lines.Length && y + h <= e.MarginBounds.Bottom)
                 {
                     e.Graphics.DrawString(lines[next++].Replace("\t", new string(' ', document.TabSize)), font, Brushes.Black, e.MarginBounds.Left, y);
                     y += h;
                 }
-                e.HasMorePages = next < lines.Length;
+                e.HasMorePages = next < lines.Length && next > first; // a page with no room for a line ends it
             };
             return pd;
         }

@@ -6,7 +6,7 @@ Imports XMLeditorControl
 Imports Xunit
 
 ''' <summary>Stands in for the main window: the late-bound call a first save makes on it.</summary>
-Public Class EditorHost
+Public Class XmlEditorHost
     Inherits Form
     Public Function CheckForTheSameDocument(ByVal editor As Form, ByVal fileName As String) As Boolean
         Return True
@@ -27,7 +27,7 @@ Public Class XMLEditorFormTests
     ''' <summary>The XML editor window as the main window sets it up: MDI child with the shared
     ''' toolbar tools and status panels.</summary>
     Private Function NewXmlEditor() As XMLEditor.XMLEditor
-        Dim host As New EditorHost With {.IsMdiContainer = True, .ClientSize = New Size(700, 500)}
+        Dim host As New XmlEditorHost With {.IsMdiContainer = True, .ClientSize = New Size(700, 500)}
         Tools = New UltraToolbarsManager()
         Tools.Tools.AddRange(ButtonKeys.Select(Function(k) CType(New ButtonTool(k), ToolBase)).Concat(StateKeys.Select(Function(k) New StateButtonTool(k))).ToArray())
         Dim status As New UltraStatusBar()
