@@ -10,7 +10,7 @@ Friend Class HelpSupport
 #Region " Declarations "
 
     Friend m_sHelpNamespace As String = ""
-    Private m_objXmlHelp As XmlDocument
+    Private m_objXmlHelp As System.Xml.XmlDocument
     Private m_sXmlHelpFilename As String
     Private m_eCurHelpSection As E_HelpSection
 
@@ -92,6 +92,7 @@ Friend Class HelpSupport
         eXslProperties
         sMessagesPreferences
         eOptions_TextEditor
+        eNone = 0
     End Enum
 
     '---------------------------------------------------------------------------------------
@@ -122,7 +123,7 @@ Friend Class HelpSupport
         ' On any load failure this returns False and the document and file name are cleared.
         Try
             LoadHelp = False
-            m_objXmlHelp = New XmlDocument
+            m_objXmlHelp = New System.Xml.XmlDocument
             m_objXmlHelp.Load(sDefHelpFileName)
             m_sXmlHelpFilename = sDefHelpFileName
 

@@ -64,13 +64,13 @@ Public Class RecentFiles
 		init_appdir()
         recent.Clear()
 
-		Dim xmlDoc As XmlDocument
+		Dim xmlDoc As System.Xml.XmlDocument
 		Dim xmlFiles As XmlElement
 		Dim fileList As XmlNodeList
 		Dim fileNode As XmlElement
 
 		Try
-			xmlDoc = New XmlDocument()
+			xmlDoc = New System.Xml.XmlDocument()
             xmlDoc.Load(appdata & "\" & RECENT_FILE_NAME)
 
 			' If there is no /recent/files node, this yields Nothing and the outer Catch leaves
@@ -106,7 +106,7 @@ Public Class RecentFiles
 
 		Try
 
-			Dim xmlDoc As XmlDocument = New XmlDocument()
+			Dim xmlDoc As System.Xml.XmlDocument = New System.Xml.XmlDocument()
 			xmlDoc.LoadXml("<recent><files></files></recent>")
 
 			Dim parentNode As XmlElement = CType(xmlDoc.SelectSingleNode("/recent/files"), XmlElement)

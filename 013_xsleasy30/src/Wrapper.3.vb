@@ -158,7 +158,7 @@ Partial Public Class Wrapper
 
             ErrorReport = New clsErrorReport
             With ErrorReport
-                .Language = clsErrorReport.EnumLanguage.English
+                .Language = clsErrorReport.EnumLanguage.EN
                 .ApplicationName = "xsl:easy"
                 .ApplicationVersion = My.Application.Info.Version.ToString
                 .CompanyName = "DradeVik GmbH"

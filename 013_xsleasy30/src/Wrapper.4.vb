@@ -497,7 +497,7 @@ Partial Public Class Wrapper
             ' A control with a section other than eNone goes straight to that section. Otherwise
             ' the active editor decides.
             If Not (Control Is Nothing) AndAlso Section <> HelpSupport.E_HelpSection.eNone Then
-                m_HelpSupport.DisplayHelp(Control, Section)
+                m_HelpSupport.DisplayHelp(Control, CType(Section, HelpSupport.E_HelpSection))
                 ' Displays help depending of the active document.
             ElseIf Not IsNothing(Me.ActiveMdiChild) Then
                 If Not IsNothing(Me.ActiveMdiChild.GetType.GetInterface("Interfaces.IEditor")) Then
@@ -540,9 +540,9 @@ Partial Public Class Wrapper
         ' Help names other than these two are ignored.
         Select Case sHelpName
             Case "Registration"
-                Me.ShowHelp(Me, HelpSupport.E_HelpSection.eRegister)
+                Me.ShowHelp(Me, HelpSupport.E_HelpSection.eRegistration)
             Case "ExternalFunctions"
-                Me.ShowHelp(Me, HelpSupport.E_HelpSection.eAddFunctions)
+                Me.ShowHelp(Me, HelpSupport.E_HelpSection.eWritingCustomMsxsmlExtensions)
         End Select
 
     End Sub
