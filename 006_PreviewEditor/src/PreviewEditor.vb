@@ -29,7 +29,7 @@ Public Class PreviewEditor
         End Set
     End Property
 
-    Public Event DocumentStatusChanged() Implements Interfaces.IEditor.DocumentStatusChanged
+    Public Event DocumentStatusChanged(ByVal DocContentChanged As Boolean) Implements Interfaces.IEditor.DocumentStatusChanged
 
     ''' <summary>
     ''' By default, each rebuild shows the next tip.
@@ -90,7 +90,7 @@ Public Class PreviewEditor
                 ShowStartPage = OwnerForm.MyOptions.ShowStartPage
                 LoadRecentFiles()
             End If
-            DocumentValue = New PreviewDocument
+            DocumentValue = New Interfaces.Document
             With DocumentValue
                 .FullFilename = FileName
             End With
@@ -150,7 +150,7 @@ Public Class PreviewEditor
         InitializeComponent()
 
         'Agregar cualquier inicialización después de la llamada a InitializeComponent()
-        DocumentValue = New PreviewDocument
+        DocumentValue = New Interfaces.Document
 
     End Sub
     Private Sub WBStartPage_Navigating(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserNavigatingEventArgs) Handles WBStartPage.Navigating

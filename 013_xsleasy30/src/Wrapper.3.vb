@@ -148,7 +148,7 @@ Partial Public Class Wrapper
             ' once across starts. Writing the machine-level variable needs rights to the machine
             ' environment. An exception here ends Load through the outer Catch.
             If Not Environment.GetEnvironmentVariable("path", _
-                                      EnvironmentVariableTarget.Machine).Contains(Application.StartupPath & "\") Then
+                                      EnvironmentVariableTarget.Machine)?.Contains(Application.StartupPath & "\") Then
 
                 Environment.SetEnvironmentVariable("Path", _
                                                    Environment.GetEnvironmentVariable("path", _
