@@ -518,8 +518,8 @@ Partial Public Class ctrlXMLeditor
             Dim dataObject As IDataObject = Clipboard.GetDataObject
 
             ' With autoConvert False, only data stored in the plain text format counts, not
-            ' formats that could be converted to text.
-            Return dataObject.GetDataPresent(DataFormats.Text, False)
+            ' formats that could be converted to text. Mono gives no data object for an empty clipboard.
+            Return dataObject IsNot Nothing AndAlso dataObject.GetDataPresent(DataFormats.Text, False)
 
         End Get
     End Property
