@@ -222,8 +222,8 @@ Public Class MainProgramTests
                 MainWindow.Pump(1500)
             End Using
             Dim opened As String() = File.ReadAllLines(log)
-            Assert.Equal(New String() {"http://www.product-site.example",
-                                       Path.Combine(Path.GetDirectoryName(GetType(Wrapper).Assembly.Location), "License.rtf")}, opened.OrderBy(Function(o) o).ToArray())
+            Assert.Equal(New String() {Path.Combine(Path.GetDirectoryName(GetType(Wrapper).Assembly.Location), "License.rtf"), "http://www.product-site.example"},
+                         opened.OrderBy(Function(o) o, StringComparer.Ordinal).ToArray())
         Finally
             Environment.SetEnvironmentVariable("PATH", oldPath)
         End Try
