@@ -87,6 +87,10 @@ Public NotInheritable Class MainWindow
             f.Dispose()
         Next
         Form.Dispose()
+        ' Fonts left to the finalizer are freed now, while this thread waits: libgdiplus frees fonts
+        ' unsafely while another thread makes new ones.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
     End Sub
 
 End Class
