@@ -148,7 +148,7 @@ Partial Public Class Wrapper
             ' once across starts. Writing the machine-level variable needs rights to the machine
             ' environment. An exception here ends Load through the outer Catch.
             If Not Environment.GetEnvironmentVariable("path", _
-                                      EnvironmentVariableTarget.Machine).Contains(Application.StartupPath & "\") Then
+                                      EnvironmentVariableTarget.Machine)?.Contains(Application.StartupPath & "\") Then
 
                 Environment.SetEnvironmentVariable("Path", _
                                                    Environment.GetEnvironmentVariable("path", _
@@ -158,7 +158,7 @@ Partial Public Class Wrapper
 
             ErrorReport = New clsErrorReport
             With ErrorReport
-                .Language = clsErrorReport.EnumLanguage.English
+                .Language = clsErrorReport.EnumLanguage.EN
                 .ApplicationName = "xsl:easy"
                 .ApplicationVersion = My.Application.Info.Version.ToString
                 .CompanyName = "DradeVik GmbH"
