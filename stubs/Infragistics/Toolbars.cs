@@ -275,12 +275,15 @@ namespace Infragistics.Win.UltraWinToolbars
             foreach (Control c in Controls)
             {
                 if (!(c.Tag is UltraToolbar tb) || !tb.Visible) continue;
-                var pref = c.GetPreferredSize(Size.Empty);
+                // Measured by its items (Mono measures a strip by its items' stretched bounds, so it grew on each layout).
+                var pref = new Size(Across((ToolStrip)c, true), Across((ToolStrip)c, false));
                 if (Vertical) { c.SetBounds(at, 0, pref.Width, Height); at += pref.Width; }
                 else { c.SetBounds(0, at, Width, pref.Height); at += pref.Height; }
             }
             if (Vertical) { if (Width != at) Width = at; } else if (Height != at) Height = at;
         }
+        private static int Across(ToolStrip s, bool vertical) => (vertical ? s.Padding.Horizontal : s.Padding.Vertical) + s.Items.Cast<ToolStripItem>().Where(i => i.Available)
+            .Select(i => { var p = i.GetPreferredSize(Size.Empty); return vertical ? p.Width + i.Margin.Horizontal : p.Height + i.Margin.Vertical; }).DefaultIfEmpty(0).Max();
     }
 
     public class UltraToolbarsManager : Component, ISupportInitialize
