@@ -155,7 +155,7 @@ namespace Infragistics.Win.UltraWinTabbedMdi
             strip.TabPages.Add(tab.Page);
             strip.Visible = true;
             form.WindowState = FormWindowState.Maximized;
-            form.Shown += (s, e) => form.BeginInvoke(new Action(() => { form.WindowState = FormWindowState.Normal; form.WindowState = FormWindowState.Maximized; }));
+            form.Shown += (s, e) => form.BeginInvoke(new Action(() => { if (form.MdiParent?.ActiveMdiChild != form) return; form.WindowState = FormWindowState.Normal; form.WindowState = FormWindowState.Maximized; }));
             form.TextChanged += (s, e) => tab.Text = form.Text;
             form.FormClosed += (s, e) => Remove(tab);
             return tab;
