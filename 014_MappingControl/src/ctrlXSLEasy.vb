@@ -332,7 +332,7 @@ Partial Public Class ctrlXSLEasy
         Return tn
     End Function
 
-    ''' <summary>The preview shows the document's text, taken from the file the host writes for it.</summary>
+    ''' <summary>The preview shows the document's text, taken from the file the host writes for it, one element a line.</summary>
     Private Sub ShowPreview(ByVal Side As FileFor)
         Dim FullName As String = ""
         Dim Cancel As Boolean = False
@@ -352,6 +352,13 @@ Partial Public Class ctrlXSLEasy
         Else
             box.Text = DestinationXMLstring
         End If
+        Dim doc As New XmlDocument With {.XmlResolver = Nothing}
+        doc.LoadXml(box.Text)
+        Using sw As New StringWriter, w As New XmlTextWriter(sw) With {.Formatting = Formatting.Indented}
+            doc.WriteTo(w)
+            w.Flush()
+            box.Text = sw.ToString
+        End Using
     End Sub
 
     ''' <summary>Finds the file a stylesheet names; asks the host when it is not there.</summary>
@@ -864,6 +871,7 @@ Partial Public Class ctrlXSLEasy
         trvSource.Visible = (m_SourceStatus <> ActivIs.ePreview) : txtSourcePreview.Visible = Not trvSource.Visible
         trvDestination.Visible = (m_DestinationStatus <> ActivIs.ePreview) : txtDestinationPreview.Visible = Not trvDestination.Visible
         ResumeLayout()
+        RefreshLinks()
     End Sub
 
     Public Property SourcePanel_Collapsed() As Boolean

@@ -105,4 +105,32 @@ Public Class MappingEditorTests
         End Using
     End Sub
 
+    ''' <summary>Checks a state button of the View menu and hands its click to the editor, as the main window does.</summary>
+    Private Shared Sub Check(ByVal host As EditorHost, ByVal ed As MappingEditor.MappingEditor, ByVal key As String)
+        CType(host.Toolbars.Tools(key), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True
+        ed.ToolClick(host.Toolbars.Tools(key))
+    End Sub
+
+    <Fact>
+    Public Sub SourcePreviewRedrawsTheLinksOnTheTargetTree()
+        Using host As New EditorHost()
+            Dim ed As MappingEditor.MappingEditor = LinksTests.NewMapping(host, MappingControlTests.TempDir())
+            LinksTests.Drop(ed.CtrlXSLEasy1, "/orders/order/item", "/list/entry/@name")
+            Application.DoEvents()
+            Dim redrawn As Boolean = False
+            AddHandler ed.CtrlXSLEasy1.trvDestination.Invalidated, Sub() redrawn = True
+            Check(host, ed, "mnuView_SourcePreview")
+            Assert.True(redrawn)   ' the line's piece over the target tree goes with the source tree
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TargetPreviewShowsOneElementALine()
+        Using host As New EditorHost()
+            Dim ed As MappingEditor.MappingEditor = LinksTests.NewMapping(host, MappingControlTests.TempDir())
+            Check(host, ed, "mnuView_TargetPreview")
+            Assert.Equal(New String() {"<list>", "  <entry name="""">", "    <qty />"}, ed.CtrlXSLEasy1.txtDestinationPreview.Lines.Take(3).ToArray())
+        End Using
+    End Sub
+
 End Class
