@@ -68,7 +68,9 @@ Partial Public Class CIFWriter
             pnl.Controls.Add(cbo)
             pnl.SetFlowBreak(cbo, True)
             Dim txt As TextBox = AddField(pnl, "Save the CIF file in:", Nothing, "PathToSaveResult")
-            AddHandler txt.TextChanged, Sub() RaiseEvent ToggleNextButton(txt.Text <> "")
+            ' Next takes the focus when enabled: not while the user types, but once the box is left or filled by Browse
+            AddHandler txt.TextChanged, Sub() If txt.Text = "" OrElse Not txt.Focused Then RaiseEvent ToggleNextButton(txt.Text <> "")
+            AddHandler txt.Leave, Sub() RaiseEvent ToggleNextButton(txt.Text <> "")
             Dim btn As New Button With {.Text = "Browse"}
             AddHandler btn.Click, Sub()
                                       Dim dlg As New SaveFileDialog With {.Filter = "CSV file (*.csv)|*.csv|Text file (*.txt)|*.txt", .FilterIndex = m_Config.FileType + 1}
@@ -120,8 +122,9 @@ Partial Public Class CIFWriter
 
     ''' <summary>
     ''' With Nothing, returns the empty catalogue CIFgenerator reads (the target document to map
-    ''' onto). With a catalogue, puts the configured header lines first in its Header, converts it
-    ''' and writes the CIF file; the generator's errors are thrown and nothing is written.
+    ''' onto). With a catalogue, puts the configured header lines first in its Header (made when
+    ''' missing), converts it and writes the CIF file in the code page its CHARSET line names (UTF-8
+    ''' without one); the generator's errors are thrown and nothing is written.
     ''' </summary>
     Public Function PerformAction(ByVal InputDocument As XmlDocument) As XmlDocument Implements IXmlAdapter.PerformAction
         Dim doc As New XmlDocument
@@ -132,6 +135,8 @@ Partial Public Class CIFWriter
         ' Only the catalogue element goes on: the generator takes the first node as its root.
         doc.AppendChild(doc.ImportNode(InputDocument.DocumentElement, True))
         Dim header As XmlNode = doc.SelectSingleNode("/*/*[1]/Header")
+        ' An input-driven stylesheet leaves the unmapped Header out: it goes where the generator reads it.
+        If header Is Nothing AndAlso doc.SelectSingleNode("/*/*[1]") IsNot Nothing Then header = doc.SelectSingleNode("/*/*[1]").PrependChild(doc.CreateElement("Header"))
         If header IsNot Nothing Then
             Dim t As Type = GetType(CIFWriterConfig)
             Dim lines As New Collection
@@ -149,7 +154,12 @@ Partial Public Class CIFWriter
         Dim generator As New CIFgenerator
         generator.InputDocument = doc
         If Not generator.DocumentValid Then Throw New ApplicationException(Join(generator.Errors, vbNewLine))
-        File.WriteAllText(m_Config.PathToSaveResult, generator.OutputDocument)
+        ' The bytes follow the CHARSET line (a Java name as Cp1252 is Windows code page 1252), UTF-8 without one.
+        Dim charset As String = generator.OutputDocument.Split({vbNewLine}, StringSplitOptions.None).TakeWhile(Function(l) l <> "DATA") _
+            .Where(Function(l) l.StartsWith("CHARSET: ")).Select(Function(l) l.Substring(9).Trim()).FirstOrDefault()
+        Dim enc As Text.Encoding = New Text.UTF8Encoding(False)
+        If charset IsNot Nothing Then enc = If(charset.StartsWith("Cp", StringComparison.OrdinalIgnoreCase), Text.Encoding.GetEncoding(CInt(charset.Substring(2))), Text.Encoding.GetEncoding(charset))
+        File.WriteAllText(m_Config.PathToSaveResult, generator.OutputDocument, enc)
         Return InputDocument
     End Function
 
