@@ -39,6 +39,41 @@ Public Class AdapterFrameworkTests
         End Using
     End Sub
 
+    ''' <summary>Presses the letter keys: Mono's message loop hands each key to the control that has the focus.</summary>
+    Private Shared Sub TypeKeys(ByVal letters As String)
+        Dim ui As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI"), msg As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.Msg")
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
+        For Each c As Char In letters
+            For Each m As Integer In {&H100, &H101} ' key down (its character follows from it), key up
+                ui.GetMethod("PostMessage", flags, Nothing, {GetType(IntPtr), msg, GetType(IntPtr), GetType(IntPtr)}, Nothing) _
+                    .Invoke(Nothing, {ui.GetMethod("GetFocus", flags).Invoke(Nothing, Nothing), [Enum].ToObject(msg, m), New IntPtr(AscW(Char.ToUpper(c))), IntPtr.Zero})
+            Next
+            MainWindow.Pump(50)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub PathTypedIntoTheCifStepStaysInItsBox()
+        Using frm As New frmConfiguration
+            frm.FillAdapterList(ETypeOfAdapter.Target)
+            frm.Show()
+            frm.lvwAdapters.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "CIF Writer").Selected = True
+            frm.btnNext.PerformClick()
+            Dim box As TextBox = MainWindow.All(frm.pnlConfiguration).OfType(Of TextBox)().Last()
+            Assert.False(frm.btnNext.Enabled)
+            box.Focus()
+            ' an "n" on the Next button would move the wizard on
+            TypeKeys("pens")
+            Assert.Equal("pens", box.Text)
+            Assert.True(box.Focused)
+            ' leaving the box enables Next; emptied, it is disabled again
+            MainWindow.All(frm.pnlConfiguration).OfType(Of Button)().Single().Focus()
+            Assert.True(frm.btnNext.Enabled)
+            box.Text = ""
+            Assert.False(frm.btnNext.Enabled)
+        End Using
+    End Sub
+
 End Class
 
 Public Class CIFWriterTests

@@ -1,6 +1,8 @@
 Imports System.Collections.ObjectModel
 Imports System.IO
 Imports System.Windows.Forms
+Imports JALVAVEL.Components.AdapterFramework
+Imports JALVAVEL.Libraries.Adapters
 Imports Xunit
 Imports xsl_easy3._0
 
@@ -96,6 +98,43 @@ Public Class MainProgramTests
             w.Click(MainWindow.ChooseFile(target), "File", "Open")
             Assert.Equal(New String() {"Start Page", "map.xsl"}, w.Tabs())
             Assert.Equal(target, CType(w.Form.ActiveMdiChild, Interfaces.IEditor).Document.FullFilename)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewTargetAdapterIsTheCifWriterBesideTheProgramAndTakesAnInputDrivenExport()
+        Dim dir As String = MainWindow.TempDir()
+        Dim cif As String = Path.Combine(dir, "out.cif")
+        ' the wizard searches the program's own folder (here the runner's): the main program's build folder holds the CIF writer
+        Dim exeDir As String = Path.Combine(Path.GetDirectoryName(GetType(Wrapper).Assembly.Location), "..", "..", "..", "..", "013_xsleasy30", "src", "bin", "Debug", "net48")
+        Assert.Contains(GetType(CIFWriter).FullName, New PlugginFinder().SearchPath(exeDir).Cast(Of ValidImpl)().Select(Function(v) v.ClassName))
+        Using w As New MainWindow()
+            w.Click(Nothing, "File", "New Stylesheet")
+            Dim c As XSL_Easy_Control.ctrlXSLEasy = CType(w.Form.ActiveMdiChild, MappingEditor.MappingEditor).CtrlXSLEasy1
+            c.SourceXMLFile = NewFile(dir, "products.xml", MappingAdapterTests.PRODUCTS_XML.Replace("Red ink", "Büroklammer 5€"))
+            w.Click(Sub(f As Form)
+                        Dim wiz As frmConfiguration = CType(f, frmConfiguration)
+                        wiz.lvwAdapters.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "CIF Writer").Selected = True
+                        wiz.btnNext.PerformClick()
+                        MainWindow.All(wiz.pnlConfiguration).OfType(Of TextBox)().Last().Text = cif
+                        wiz.btnNext.PerformClick()
+                        wiz.btnNext.PerformClick()
+                        wiz.lblPathToSave.Text = Path.Combine(dir, "cif.xac")
+                        wiz.btnNext.Enabled = True
+                        wiz.btnNext.PerformClick()
+                    End Sub, "File", "Target", "Configure New Adapter")
+            ' input driven (the default): only the linked target nodes are written, no Header
+            LinksTests.Drop(c, "/products/product", "/Index/CIF_I_V3.0/Body")
+            c.Line_DoesForEach = True
+            c.Line_PassesValue = False
+            For Each f As String() In {({"supplier", "SupplierID"}), ({"part", "SupplierPartID"}), ({"part", "ManufacturerPartID"}), ({"name", "ItemDescription"}), ({"spsc", "SPSC_Code"}), ({"price", "UnitPrice"}), ({"unit", "UnitOfMeasure"})}
+                LinksTests.Drop(c, "/products/product/" & f(0), "/Index/CIF_I_V3.0/Body/" & f(1))
+            Next
+            w.Click(Nothing, "Tools", "Export To Target Adapter")
+            ' the bytes in the code page of the CHARSET line
+            Dim lines As String() = File.ReadAllLines(cif, Text.Encoding.GetEncoding(1252))
+            Assert.Contains("CHARSET: Cp1252", lines)
+            Assert.Equal({"DATA", "9428,34A11,34A11,Blue pen,44121704,1.50,EA", "9428,56B22,56B22,Büroklammer 5€,44121716,2.20,BX", "ENDOFDATA"}, lines.SkipWhile(Function(l) l <> "DATA").ToArray())
         End Using
     End Sub
 
