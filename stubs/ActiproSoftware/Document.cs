@@ -103,6 +103,7 @@ namespace ActiproSoftware.SyntaxEditor
     {
         private string text = "";
         private bool readOnly;
+        private int tabSize;
 
         public Document()
         {
@@ -129,7 +130,14 @@ namespace ActiproSoftware.SyntaxEditor
         public UndoRedoManager UndoRedo { get; private set; }
         public OutliningManager Outlining { get; private set; }
         public bool Modified { get; set; }
-        public int TabSize { get; set; }
+
+        /// <summary>Columns per tab; a value below 1 is refused and the old one kept.</summary>
+        public int TabSize
+        {
+            get { return tabSize; }
+            set { if (value < 1) throw new ArgumentOutOfRangeException("value"); tabSize = value; }
+        }
+
         public string LanguageFile { get; private set; }
 
         public bool ReadOnly

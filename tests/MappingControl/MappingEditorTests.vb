@@ -38,6 +38,18 @@ Public Class MappingEditorTests
         xslt.Load(xsl)
     End Sub
 
+    <Fact>
+    Public Sub CaretAfterATabInTheCodeViewShowsItsColumn()
+        Using host As New EditorHost()
+            Dim ed As MappingEditor.MappingEditor = host.NewEditor()
+            ed.NewDocument("new document.xsl")
+            Dim code As ActiproSoftware.SyntaxEditor.SyntaxEditor = ed.CtrlXSLEasy1.CtrlXMLeditor1.SyntaxEditor
+            ed.CtrlXSLEasy1.CtrlXMLeditor1.WorkText = "<a>" & vbCrLf & vbTab & "<b/></a>"
+            code.Caret.Offset = code.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(2, 1))
+            Assert.Equal("Ln 2 Col 4", host.StatusBar.Panels("LineColumn").Text)
+        End Using
+    End Sub
+
     Private Shared ReadOnly modMainNamespace As String = XSL_Easy_Control.modMain.MAPPING_NAMESPACE
 
     <Fact>
