@@ -14,7 +14,7 @@ namespace ActiproSoftware.SyntaxEditor
         private readonly SyntaxEditor ed;
         internal Selection(SyntaxEditor e) { ed = e; }
         public int StartOffset { get { return ed.View.SelectionStart; } }
-        public int Length { get { return ed.View.SelectionLength; } }
+        public int Length { get { return ed.View.SelectedText.Length; } }
         public void SelectAll() { ed.SelectRange(0, ed.Document.Length); }
     }
 
@@ -34,7 +34,7 @@ namespace ActiproSoftware.SyntaxEditor
         /// <summary>Offset in the text, a line end counting as one character.</summary>
         public int Offset
         {
-            get { return ed.View.SelectionStart + ed.View.SelectionLength; }
+            get { return ed.View.SelectionStart + ed.View.SelectedText.Length; }
             set { ed.SelectRange(value, 0); }
         }
         /// <summary>Line and character, both from 0.</summary>
@@ -46,7 +46,7 @@ namespace ActiproSoftware.SyntaxEditor
         private readonly SyntaxEditor ed;
         internal EditorView(SyntaxEditor e) { ed = e; Selection = new Selection(e); }
         public Selection Selection { get; private set; }
-        public string SelectedText { get { return ed.Document.RawText.Substring(ed.View.SelectionStart, ed.View.SelectionLength).Replace("\n", "\r\n"); } }
+        public string SelectedText { get { return ed.View.SelectedText.Replace("\n", "\r\n"); } }
 
         public void CopyToClipboard() { if (Selection.Length > 0) Clipboard.SetText(SelectedText); }
 
@@ -206,9 +206,9 @@ namespace ActiproSoftware.SyntaxEditor
 
         internal void ReportSelection()
         {
-            if (Caret.Offset == lastCaret && View.SelectionLength == lastLength) return;
+            if (Caret.Offset == lastCaret && View.SelectedText.Length == lastLength) return;
             lastCaret = Caret.Offset;
-            lastLength = View.SelectionLength;
+            lastLength = View.SelectedText.Length;
             if (SelectionChanged == null) return;
             DocumentPosition p = Caret.DocumentPosition;
             string line = document.Lines[p.Line].Text;

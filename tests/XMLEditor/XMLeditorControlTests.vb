@@ -18,6 +18,19 @@ Public Class XMLeditorControlTests
     End Sub
 
     <Fact>
+    Public Sub CutAndCopyOverSeveralLines()
+        Dim editor As ctrlXMLeditor = NewEditor()
+        editor.WorkText = "<a>" & vbCrLf & " <b/>" & vbCrLf & "</a>"
+        View(editor.SyntaxEditor).Select(0, 4)
+        Assert.True(editor.Cut())
+        Assert.Equal(" <b/>" & vbCrLf & "</a>", editor.WorkText)
+        editor.SelectAll()
+        Assert.True(editor.Copy())
+        Assert.Equal(editor.WorkText, Clipboard.GetText())
+        editor.FindForm().Close()
+    End Sub
+
+    <Fact>
     Public Sub BrokenDocumentIsReportedNotValid()
         Dim editor As ctrlXMLeditor = NewEditor()
         editor.WorkText = "<a><b></a>"
