@@ -122,7 +122,14 @@ namespace ActiproSoftware.SyntaxEditor
         public string Text
         {
             get { return text.Replace("\n", "\r\n"); }
-            set { Modify(DocumentModificationType.SetText, 0, text.Length, Normalize(value)); }
+            set
+            {
+                // Loading text is no edit: the undo history starts empty.
+                DocumentModification m = Apply(DocumentModificationType.SetText, 0, text.Length, Normalize(value), false);
+                UndoRedo.UndoStack.Clear();
+                UndoRedo.RedoStack.Clear();
+                if (m != null) Raise(m);
+            }
         }
 
         public int Length { get { return text.Length; } }

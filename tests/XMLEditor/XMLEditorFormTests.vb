@@ -126,6 +126,16 @@ Public Class XMLEditorFormTests
     End Sub
 
     <Fact>
+    Public Sub NothingToUndoInANewDocument()
+        Dim editor As XMLEditor.XMLEditor = NewXmlEditor()
+        editor.NewDocument("new document.xml")
+        Assert.False(Tools.Tools("mnuEdit_Undo").SharedProps.Enabled)
+        Click(editor, "mnuEdit_Undo")
+        Assert.EndsWith("<root />", Control(editor).WorkText)
+        CloseAll(editor)
+    End Sub
+
+    <Fact>
     Public Sub FindAndReplace()
         Dim editor As XMLEditor.XMLEditor = NewXmlEditor()
         editor.NewDocument("new document.xml")
