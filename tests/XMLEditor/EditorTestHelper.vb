@@ -39,17 +39,22 @@ Public Module EditorTestHelper
     End Sub
 
     ''' <summary>Runs action while a timer hands every modal window that opens (message boxes,
-    ''' dialogs) to onDialog, which must close it; returns the captions and texts seen.</summary>
+    ''' dialogs) to onDialog, which must close it (it is closed again while still open); returns the
+    ''' captions and texts seen.</summary>
     Public Function WithDialogs(ByVal action As Action, Optional ByVal onDialog As Action(Of Form) = Nothing) As List(Of String)
         Dim seen As New List(Of String)
         Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim handled As New HashSet(Of Form)
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                        If Not known.Contains(f) AndAlso f.Visible AndAlso f.Modal Then
-                                           known.Add(f)
-                                           seen.Add(f.Text & ": " & String.Join(" ", AllTexts(f)))
-                                           If onDialog IsNot Nothing Then onDialog(f) Else f.Close()
+                                           If handled.Add(f) Then
+                                               seen.Add(f.Text & ": " & String.Join(" ", AllTexts(f)))
+                                               If onDialog IsNot Nothing Then onDialog(f) Else f.Close()
+                                           Else
+                                               f.Close() ' Mono ignores a Close while another modal window is up: again until it is gone
+                                           End If
                                        End If
                                    Next
                                End Sub

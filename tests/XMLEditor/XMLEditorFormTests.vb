@@ -166,13 +166,19 @@ Public Class XMLEditorFormTests
     Public Sub PrintPreviewShowsTheFileName()
         Dim editor As XMLEditor.XMLEditor = NewXmlEditor()
         editor.NewDocument("new document.xml")
-        Dim title As String = Nothing
+        ' 80 lines: two pages (a PDF printer as the default one, see README)
+        Control(editor).WorkText = String.Join(vbLf, Enumerable.Repeat("<a/>", 80))
+        Dim doc As Drawing.Printing.PrintDocument = Nothing
         WithDialogs(Sub() Click(editor, "mnuPrintPreview"),
                     Sub(f)
-                        If TypeOf f Is PrintPreviewDialog Then title = DirectCast(f, PrintPreviewDialog).Document.DocumentName
+                        If TypeOf f Is PrintPreviewDialog Then doc = DirectCast(f, PrintPreviewDialog).Document
                         f.Close()
                     End Sub)
-        Assert.Equal("new document.xml", title)
+        Assert.Equal("new document.xml", doc.DocumentName)
+        Dim pages As New Drawing.Printing.PreviewPrintController()
+        doc.PrintController = pages
+        doc.Print()
+        Assert.Equal(2, pages.GetPreviewPageInfo().Length)
         CloseAll(editor)
     End Sub
 
