@@ -41,7 +41,7 @@ Partial Public Class Wrapper
 
     ''' <summary>
     ''' The splash is shown before InitializeComponent so it is visible while the controls are
-    ''' built. Update paints it now, because no message loop runs yet. Wrapper_Load closes it.
+    ''' built. DoEvents paints it now, because no message loop runs yet. Wrapper_Load closes it.
     ''' </summary>
     Public Sub New()
 
@@ -50,7 +50,7 @@ Partial Public Class Wrapper
         splashScreen.TopMost = True
 
         splashScreen.Show(Me)
-        splashScreen.Update()
+        Application.DoEvents()
 
         InitializeComponent()
 
