@@ -43,7 +43,8 @@ namespace Infragistics.Win.UltraWinStatusBar
 
     public class UltraStatusBar : StatusStrip
     {
-        public UltraStatusBar() { Panels = new UltraStatusPanelsCollection(this); SizingGrip = false; }
+        // Not auto-sized: it keeps its designed height, which Mono would shrink while the panels are empty.
+        public UltraStatusBar() { Panels = new UltraStatusPanelsCollection(this); SizingGrip = false; AutoSize = false; }
         public UltraStatusPanelsCollection Panels { get; }
         public ViewStyle ViewStyle { get; set; }
     }
