@@ -336,6 +336,8 @@ Partial Public Class Wrapper
 
             ' Wenn irgendein Filename gefunden werden konnte: Öffnen..
             If Filename <> "" Then
+                ' A name relative to the current folder is made full before an editor changes that folder.
+                Filename = Path.GetFullPath(Filename)
                 ' GetExtension returns the extension with its dot. Any extension not listed
                 ' returns False, so the caller falls back to the start page.
                 Select Case System.IO.Path.GetExtension(FileName)
@@ -389,6 +391,7 @@ Partial Public Class Wrapper
 
             ' Wenn irgendein Filename gefunden werden konnte: Öffnen..
             If Filename <> "" Then
+                Filename = Path.GetFullPath(Filename)
                 Select Case System.IO.Path.GetExtension(FileName)
                     Case ".xml"
                         Dim oXmlBase As New XMLDocument(Me)

@@ -57,6 +57,21 @@ Public Class MainProgramTests
     End Sub
 
     <Fact>
+    Public Sub FileOfTheCommandLineNamedRelativeToTheCurrentFolderOpens()
+        Dim dir As String = MainWindow.TempDir(), old As String = Directory.GetCurrentDirectory()
+        NewFile(dir, "list.xsl", XSL)
+        Directory.SetCurrentDirectory(dir)
+        Try
+            Using w As New MainWindow(), d As New DialogDriver()
+                w.Form.OpenFileFromCommandLineNextInstance(New ReadOnlyCollection(Of String)({"list.xsl"}))
+                Assert.Equal(Path.Combine(dir, "list.xsl"), CType(w.Form.ActiveMdiChild, Interfaces.IEditor).Document.FullFilename)
+            End Using
+        Finally
+            Directory.SetCurrentDirectory(old)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SecondLaunchHandsItsFileToTheFirstAndEnds()
         Dim exe As String = GetType(Wrapper).Assembly.Location
         ' Mono's VB runtime: the first instance listens on a local pipe named after the user and the program's build
