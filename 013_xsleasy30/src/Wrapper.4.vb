@@ -192,7 +192,7 @@ Partial Public Class Wrapper
                     m_UpdateManager.checkNow()
                     Cursor = Cursors.Default
                 Case "mnuTechSupport"
-                    System.Diagnostics.Process.Start("http://vendor.example/en/products/support/")
+                    ShellExecute(Me.Handle.ToInt32(), "Open", "http://vendor.example/en/products/support/", "", "", 1)
 #End Region
 
 #Region " Window "
@@ -214,7 +214,7 @@ Partial Public Class Wrapper
                     XSLEasy = Nothing
 
                 Case "mnuBuyEasy"
-                    System.Diagnostics.Process.Start("http://vendor.example/shop/")
+                    ShellExecute(Me.Handle.ToInt32(), "Open", "http://vendor.example/shop/", "", "", 1)
                 Case "mnuAbout"
                     Dim frm As New frmSplash(False, My.Application.Info.Version)
                     frm.ShowDialog()

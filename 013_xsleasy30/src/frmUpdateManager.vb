@@ -23,7 +23,7 @@ Public Class frmUpdateManager
     Private Sub lnkChangeLog_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkChangeLog.LinkClicked
         ' Opens hyperlink in webbrowser.
         Try
-            Process.Start(e.Link.LinkData.ToString)
+            Wrapper.ShellExecute(Me.Handle.ToInt32(), "Open", e.Link.LinkData.ToString, "", "", 1)
             Close()
         Catch ex As Exception
         End Try

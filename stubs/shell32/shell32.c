@@ -1,5 +1,5 @@
 /* Stand-in for the Windows shell32 function ShellExecuteA (the main program opens its licence
-   file and the splash screen's web link with it). Mono maps "shell32.dll" to this library
+   file and its web links with it). Mono maps "shell32.dll" to this library
    through a <dllmap> in the program's .config. Hands the file or URL to the desktop's opener
    (xdg-open, found on PATH) in the background, as the shell does; Windows path separators
    become '/'. Returns a value above 32 when the opener was started, 2 (file not found) for a

@@ -219,7 +219,7 @@ Public Class MainProgramTests
     End Sub
 
     <Fact>
-    Public Sub LicenceFileAndWebLinkGoToTheDesktopOpener()
+    Public Sub LicenceFileAndWebLinksGoToTheDesktopOpener()
         Dim bin As String = MainWindow.TempDir(), log As String = Path.Combine(bin, "opened.txt")
         File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & log & """" & vbLf)
         Process.Start(New ProcessStartInfo("chmod", "+x " & Path.Combine(bin, "xdg-open")) With {.UseShellExecute = False}).WaitForExit()
@@ -229,6 +229,7 @@ Public Class MainProgramTests
         Try
             Using w As New MainWindow()
                 w.Click(Nothing, "Help", "View License Agreement")
+                w.Click(Nothing, "Help", "Technical Support")
                 ' the web link of the about box
                 w.Click(Sub(f As Form)
                             GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(CType(f, frmSplash).lblHttpLink, {EventArgs.Empty})
@@ -237,7 +238,7 @@ Public Class MainProgramTests
                 MainWindow.Pump(1500)
             End Using
             Dim opened As String() = File.ReadAllLines(log)
-            Assert.Equal(New String() {Path.Combine(Path.GetDirectoryName(GetType(Wrapper).Assembly.Location), "License.rtf"), "http://www.product-site.example"},
+            Assert.Equal(New String() {Path.Combine(Path.GetDirectoryName(GetType(Wrapper).Assembly.Location), "License.rtf"), "http://vendor.example/en/products/support/", "http://www.product-site.example"},
                          opened.OrderBy(Function(o) o, StringComparer.Ordinal).ToArray())
         Finally
             Environment.SetEnvironmentVariable("PATH", oldPath)
