@@ -41,7 +41,7 @@ Partial Public Class Wrapper
 
     ''' <summary>
     ''' The splash is shown before InitializeComponent so it is visible while the controls are
-    ''' built. Update paints it now, because no message loop runs yet. Wrapper_Load closes it.
+    ''' built. DoEvents paints it now, because no message loop runs yet. Wrapper_Load closes it.
     ''' </summary>
     Public Sub New()
 
@@ -50,7 +50,7 @@ Partial Public Class Wrapper
         splashScreen.TopMost = True
 
         splashScreen.Show(Me)
-        splashScreen.Update()
+        Application.DoEvents()
 
         InitializeComponent()
 
@@ -336,6 +336,8 @@ Partial Public Class Wrapper
 
             ' Wenn irgendein Filename gefunden werden konnte: Öffnen..
             If Filename <> "" Then
+                ' A name relative to the current folder is made full before an editor changes that folder.
+                Filename = Path.GetFullPath(Filename)
                 ' GetExtension returns the extension with its dot. Any extension not listed
                 ' returns False, so the caller falls back to the start page.
                 Select Case System.IO.Path.GetExtension(FileName)
@@ -389,6 +391,7 @@ Partial Public Class Wrapper
 
             ' Wenn irgendein Filename gefunden werden konnte: Öffnen..
             If Filename <> "" Then
+                Filename = Path.GetFullPath(Filename)
                 Select Case System.IO.Path.GetExtension(FileName)
                     Case ".xml"
                         Dim oXmlBase As New XMLDocument(Me)

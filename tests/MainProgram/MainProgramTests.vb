@@ -59,6 +59,21 @@ Public Class MainProgramTests
     End Sub
 
     <Fact>
+    Public Sub FileOfTheCommandLineNamedRelativeToTheCurrentFolderOpens()
+        Dim dir As String = MainWindow.TempDir(), old As String = Directory.GetCurrentDirectory()
+        NewFile(dir, "list.xsl", XSL)
+        Directory.SetCurrentDirectory(dir)
+        Try
+            Using w As New MainWindow(), d As New DialogDriver()
+                w.Form.OpenFileFromCommandLineNextInstance(New ReadOnlyCollection(Of String)({"list.xsl"}))
+                Assert.Equal(Path.Combine(dir, "list.xsl"), CType(w.Form.ActiveMdiChild, Interfaces.IEditor).Document.FullFilename)
+            End Using
+        Finally
+            Directory.SetCurrentDirectory(old)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SecondLaunchHandsItsFileToTheFirstAndEnds()
         Dim exe As String = GetType(Wrapper).Assembly.Location
         ' Mono's VB runtime: the first instance listens on a local pipe named after the user and the program's build
@@ -243,7 +258,7 @@ Public Class MainProgramTests
     End Sub
 
     <Fact>
-    Public Sub LicenceFileAndWebLinkGoToTheDesktopOpener()
+    Public Sub LicenceFileAndWebLinksGoToTheDesktopOpener()
         Dim bin As String = MainWindow.TempDir(), log As String = Path.Combine(bin, "opened.txt")
         File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & log & """" & vbLf)
         Process.Start(New ProcessStartInfo("chmod", "+x " & Path.Combine(bin, "xdg-open")) With {.UseShellExecute = False}).WaitForExit()
@@ -253,6 +268,7 @@ Public Class MainProgramTests
         Try
             Using w As New MainWindow()
                 w.Click(Nothing, "Help", "View License Agreement")
+                w.Click(Nothing, "Help", "Technical Support")
                 ' the web link of the about box
                 w.Click(Sub(f As Form)
                             GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(CType(f, frmSplash).lblHttpLink, {EventArgs.Empty})
@@ -261,7 +277,7 @@ Public Class MainProgramTests
                 MainWindow.Pump(1500)
             End Using
             Dim opened As String() = File.ReadAllLines(log)
-            Assert.Equal(New String() {Path.Combine(Path.GetDirectoryName(GetType(Wrapper).Assembly.Location), "License.rtf"), "http://www.product-site.example"},
+            Assert.Equal(New String() {Path.Combine(Path.GetDirectoryName(GetType(Wrapper).Assembly.Location), "License.rtf"), "http://vendor.example/en/products/support/", "http://www.product-site.example"},
                          opened.OrderBy(Function(o) o, StringComparer.Ordinal).ToArray())
         Finally
             Environment.SetEnvironmentVariable("PATH", oldPath)
