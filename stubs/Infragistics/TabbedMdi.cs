@@ -7,6 +7,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinTabbedMdi
@@ -100,6 +101,7 @@ namespace Infragistics.Win.UltraWinTabbedMdi
     {
         private Form mdiParent;
         private MdiTab lastActive;
+        private readonly List<Form> activated = new List<Form>(); // children whose Activated ran and Deactivate not yet
         private readonly TabControl strip = new TabControl { Dock = DockStyle.Top, Height = 24, ShowToolTips = true, Visible = false };
 
         public UltraTabbedMdiManager() { }
@@ -157,6 +159,8 @@ namespace Infragistics.Win.UltraWinTabbedMdi
             form.WindowState = FormWindowState.Maximized;
             form.Shown += (s, e) => form.BeginInvoke(new Action(() => { if (form.MdiParent?.ActiveMdiChild != form) return; form.WindowState = FormWindowState.Normal; form.WindowState = FormWindowState.Maximized; }));
             form.TextChanged += (s, e) => tab.Text = form.Text;
+            form.Activated += (s, e) => { if (!activated.Contains(form)) activated.Add(form); };
+            form.Deactivate += (s, e) => activated.Remove(form);
             form.FormClosed += (s, e) => Remove(tab);
             return tab;
         }
@@ -167,9 +171,18 @@ namespace Infragistics.Win.UltraWinTabbedMdi
             strip.TabPages.Remove(tab.Page);
             if (tab.TabGroup.Tabs.Count == 0) { TabGroups.List.Remove(tab.TabGroup); strip.Visible = false; }
             if (lastActive == tab) lastActive = null;
+            // Mono raises Deactivate of a closing child only when it is the last one.
+            Raise(tab.Form, "RaiseDeactivate");
+            activated.Remove(tab.Form);
             // Raised once the form has left the MDI children.
             EventHandler closed = null;
-            closed = (s, e) => { tab.Form.Disposed -= closed; TabClosed?.Invoke(this, new MdiTabEventArgs(tab)); };
+            closed = (s, e) =>
+            {
+                tab.Form.Disposed -= closed;
+                TabClosed?.Invoke(this, new MdiTabEventArgs(tab));
+                // Mono raises no MdiChildActivate when a child closes (the next one or none is active then).
+                if (!mdiParent.IsDisposed) typeof(Form).GetMethod("OnMdiChildActivate", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(mdiParent, new object[] { EventArgs.Empty });
+            };
             if (tab.Form.IsDisposed) closed(null, null); else tab.Form.Disposed += closed;
         }
 
@@ -178,10 +191,24 @@ namespace Infragistics.Win.UltraWinTabbedMdi
             if (child == null || child.IsDisposed) return;
             Attach();
             var tab = TabFor(child, true);
+            // Mono raises an MDI child's Deactivate and Activated only when the form's active control is as it
+            // expects, which focus in the tab strip or inside the child upsets: the children's MDI window managers
+            // raise what was missed, the others' Deactivate first and this one's Activated (again) after them.
+            var missed = activated.Where(f => f != child && !f.IsDisposed).ToList();
+            foreach (var f in missed) Raise(f, "RaiseDeactivate");
+            if (missed.Count > 0 && activated.Contains(child)) typeof(Form).GetMethod("OnActivated", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(child, new object[] { EventArgs.Empty });
+            else Raise(child, "RaiseActivated");
+            if (!activated.Contains(child)) activated.Add(child);
             if (tab == lastActive) return;
             lastActive = tab;
             strip.SelectedTab = tab.Page;
             TabActivated?.Invoke(this, new MdiTabEventArgs(tab));
+        }
+
+        private static void Raise(Form child, string what)
+        {
+            var wm = typeof(Form).GetProperty("WindowManager", BindingFlags.NonPublic | BindingFlags.Instance)?.GetValue(child);
+            wm?.GetType().GetMethod(what)?.Invoke(wm, null);
         }
 
         private void ShowMenu(Point at)
