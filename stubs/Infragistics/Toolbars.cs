@@ -77,7 +77,9 @@ namespace Infragistics.Win.UltraWinToolbars
         internal ToolBase Root { get { var m = Manager; return m != null && m.Tools.Exists(Key) ? m.Tools[Key] : this; } }
         public SharedProps SharedProps => Root == this ? sharedProps : Root.SharedProps;
         public ToolInstanceProps InstanceProps { get; }
-        public int Index => Collection == null ? -1 : Collection.IndexOf(this);
+        /// <summary>The place in its collection; a tool of the manager's Tools gives its place in the first menu holding it.</summary>
+        public int Index => Collection == null ? -1 : !(Collection is RootToolsCollection) ? Collection.IndexOf(this)
+            : Collection.OfType<PopupMenuTool>().Select(p => p.Tools.IndexOfKey(Key)).Where(i => i >= 0).DefaultIfEmpty(Collection.IndexOf(this)).First();
         internal virtual ToolBase CreateInstance() => (ToolBase)Activator.CreateInstance(GetType(), Key);
     }
 
@@ -151,6 +153,7 @@ namespace Infragistics.Win.UltraWinToolbars
         public ToolBase this[string key] => list.FirstOrDefault(t => t.Key == key) ?? throw new ArgumentException("Key not found: " + key);
         public bool Exists(string key) => list.Any(t => t.Key == key);
         public int IndexOf(ToolBase tool) => list.IndexOf(tool);
+        internal int IndexOfKey(string key) => list.FindIndex(t => t.Key == key);
         public IEnumerator GetEnumerator() => list.ToList().GetEnumerator();
         protected void Insert(int index, ToolBase tool) { tool.Collection = this; list.Insert(index, tool); Manager?.Rebuild(); }
         public void AddRange(ToolBase[] tools) { foreach (var t in tools) { t.Collection = this; list.Add(t); } Manager?.Rebuild(); }
