@@ -227,7 +227,7 @@ Partial Public Class MappingEditor
                         dlg.FileName = .FullFilename
 
                         If (dlg.ShowDialog() = DialogResult.OK) Then
-                            If (CType(Me.MdiParent, Object).CheckForTheSameDocument(Me, .FullFilename) = True) Then
+                            If (CType(Me.MdiParent, Object).CheckForTheSameDocument(Me, dlg.FileName) = True) Then
                                 .FullFilename = dlg.FileName
                                 DocumentValue.IsNew = False
                             Else

@@ -205,7 +205,7 @@ Public Class XMLEditor
                             ' This call is late-bound, so MdiParent must expose
                             ' CheckForTheSameDocument at runtime. If it does not, the exception
                             ' ends in the Catch below and the save returns False.
-                            If CObj(MdiParent).CheckForTheSameDocument(Me, .FullFilename) = True Then
+                            If CObj(MdiParent).CheckForTheSameDocument(Me, SaveFileDialog.FileName) = True Then
                                 .FullFilename = SaveFileDialog.FileName
                                 Document.IsNew = False
                             Else
