@@ -117,6 +117,44 @@ Public Class MainProgramTests
     End Sub
 
     <Fact>
+    Public Sub BackFromTheXmlEditorTheStylesheetIsActivatedAgain()
+        Using w As New MainWindow()
+            w.Form.OpenFileFromStartPage(NewFile(MainWindow.TempDir(), "map.xsl", XSL))
+            w.Click(Nothing, "File", "Source", "Edit")
+            Assert.False(w.Item("XSL").Enabled)
+            w.Item("Window").ShowDropDown()
+            w.Click(Nothing, "Window", "2 map.xsl")
+            Assert.True(w.Item("XSL").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheLastTabTurnsSaveAsOff()
+        Using w As New MainWindow()
+            w.Click(Nothing, "Window", "Close Document")
+            w.Form.OpenFileFromStartPage(NewFile(MainWindow.TempDir(), "orders.xml", XML))
+            w.Click(Nothing, "Window", "Close Document")
+            Assert.False(w.Item("File", "Save As").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SavingANewDocumentOntoAnOpenFileWarns()
+        Dim dir As String = MainWindow.TempDir()
+        Using w As New MainWindow()
+            For Each kind As String() In {New String() {"New XML", "orders.xml", XML}, New String() {"New Stylesheet", "map.xsl", XSL}}
+                Dim target As String = NewFile(dir, kind(1), kind(2))
+                w.Form.OpenFileFromStartPage(target)
+                w.Click(Nothing, "File", kind(0))
+                ' the file dialog asks to overwrite ("Save", a dialog in the dialog: chosen after the driver's tick), then the program warns
+                Dim asked As List(Of String) = w.Click(Sub(f As Form) If f.Text = "Save As" Then f.BeginInvoke(Sub() MainWindow.ChooseFile(target).Invoke(f)) Else MainWindow.Press(If(f.Text = "Warning", "No", "OK")).Invoke(f), "File", "Save")
+                Assert.Equal(New String() {"Save As", "Save", "Warning"}, asked.ToArray())
+                Assert.Equal(kind(2), File.ReadAllText(target))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CloseOthersAndCloseAllAskToSaveChangedDocuments()
         Dim dir As String = MainWindow.TempDir()
         Using w As New MainWindow()
@@ -147,7 +185,9 @@ Public Class MainProgramTests
                 w.Form.OpenFileFromStartPage(f)
             Next
             w.Form.OpenFileFromStartPage(files(2))
-            Dim recent As String() = w.Item("File").DropDownItems.OfType(Of ToolStripMenuItem)().Select(Function(i) i.Text).Where(Function(t) t.StartsWith("&") AndAlso Char.IsDigit(t(1))).ToArray()
+            Dim texts As String() = w.Item("File").DropDownItems.OfType(Of ToolStripMenuItem)().Select(Function(i) i.Text).ToArray()
+            ' the block follows Print Preview
+            Dim recent As String() = texts.Skip(Array.IndexOf(texts, "Print Preview ...") + 1).Take(5).ToArray()
             ' the list keeps Windows separators
             files = files.Select(Function(f) f.Replace("/", "\")).ToArray()
             Assert.Equal(New String() {"&1 " & files(2), "&2 " & files(5), "&3 " & files(4), "&4 " & files(3), "&5 " & files(1)}, recent)
