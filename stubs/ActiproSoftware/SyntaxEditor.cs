@@ -206,9 +206,10 @@ namespace ActiproSoftware.SyntaxEditor
 
         internal void ReportSelection()
         {
-            if (Caret.Offset == lastCaret && View.SelectedText.Length == lastLength) return;
-            lastCaret = Caret.Offset;
-            lastLength = View.SelectedText.Length;
+            int length = View.SelectedText.Length, caret = View.SelectionStart + length;
+            if (caret == lastCaret && length == lastLength) return;
+            lastCaret = caret;
+            lastLength = length;
             if (SelectionChanged == null) return;
             DocumentPosition p = Caret.DocumentPosition;
             string line = document.Lines[p.Line].Text;

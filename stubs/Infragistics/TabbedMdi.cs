@@ -101,7 +101,7 @@ namespace Infragistics.Win.UltraWinTabbedMdi
     {
         private Form mdiParent;
         private MdiTab lastActive;
-        private readonly List<Form> activated = new List<Form>(); // children whose Activated ran and Deactivate not yet
+        private readonly HashSet<Form> activated = new HashSet<Form>(); // children whose Activated ran and Deactivate not yet
         private readonly TabControl strip = new TabControl { Dock = DockStyle.Top, Height = 24, ShowToolTips = true, Visible = false };
 
         public UltraTabbedMdiManager() { }
@@ -159,7 +159,7 @@ namespace Infragistics.Win.UltraWinTabbedMdi
             form.WindowState = FormWindowState.Maximized;
             form.Shown += (s, e) => form.BeginInvoke(new Action(() => { if (form.MdiParent?.ActiveMdiChild != form) return; form.WindowState = FormWindowState.Normal; form.WindowState = FormWindowState.Maximized; }));
             form.TextChanged += (s, e) => tab.Text = form.Text;
-            form.Activated += (s, e) => { if (!activated.Contains(form)) activated.Add(form); };
+            form.Activated += (s, e) => activated.Add(form);
             form.Deactivate += (s, e) => activated.Remove(form);
             form.FormClosed += (s, e) => Remove(tab);
             return tab;
@@ -198,7 +198,7 @@ namespace Infragistics.Win.UltraWinTabbedMdi
             foreach (var f in missed) Raise(f, "RaiseDeactivate");
             if (missed.Count > 0 && activated.Contains(child)) typeof(Form).GetMethod("OnActivated", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(child, new object[] { EventArgs.Empty });
             else Raise(child, "RaiseActivated");
-            if (!activated.Contains(child)) activated.Add(child);
+            activated.Add(child);
             if (tab == lastActive) return;
             lastActive = tab;
             strip.SelectedTab = tab.Page;
