@@ -153,6 +153,7 @@ Public Class XMLEditor
 
         Document = New Interfaces.Document
         Document.FullFilename = FileName
+        Document.EncodingCodePage = Encoding.UTF8.CodePage
         Document.XML = New System.Xml.XmlDocument
         ' Without this, LoadXml would drop the newline between the declaration and the root
         ' element.
@@ -224,9 +225,13 @@ Public Class XMLEditor
                     ' the current FullFilename.
                     Me.Title = .FullFilename
 
-                    ' The file is always written as UTF-8 without a preamble. This happens
-                    ' whatever EncodingCodePage and HasEncodingPreamble were detected at load.
-                    OutputText = Encoding.UTF8.GetBytes(CtrlXMLeditor1.WorkText)
+                    ' The file is written in the code page detected at load, with its preamble
+                    ' when it had one.
+                    If .HasEncodingPreamble Then
+                        OutputText = New EncodingDetector().AddEncodingPreamble(CtrlXMLeditor1.WorkText, .EncodingCodePage)
+                    Else
+                        OutputText = Encoding.GetEncoding(.EncodingCodePage).GetBytes(CtrlXMLeditor1.WorkText)
+                    End If
                     ' The append flag False makes this overwrite any existing file.
                     My.Computer.FileSystem.WriteAllBytes(.FullFilename, OutputText, False)
 

@@ -68,11 +68,13 @@ Public Class XMLEditorFormTests
     <InlineData(65001, True)>
     <InlineData(65001, False)>
     <InlineData(1250, False)>
+    <InlineData(1200, True)>
     Public Sub OpenEditAndSave(ByVal codePage As Integer, ByVal withBom As Boolean)
         Dim enc As Encoding = If(codePage = 65001, New UTF8Encoding(withBom), Encoding.GetEncoding(codePage))
         Dim file As String = Path.Combine(Path.GetTempPath(), "xmleditor-" & codePage & withBom.ToString() & ".xml")
         Dim content As String = "<?xml version=""1.0"" encoding=""" & enc.WebName & """?>" & vbCrLf & "<a>" & ChrW(&H10D) & "</a>"
-        IO.File.WriteAllBytes(file, enc.GetPreamble().Concat(enc.GetBytes(content)).ToArray())
+        Dim original As Byte() = enc.GetPreamble().Concat(enc.GetBytes(content)).ToArray()
+        IO.File.WriteAllBytes(file, original)
         Dim editor As XMLEditor.XMLEditor = NewXmlEditor()
         Assert.True(editor.LoadDocument(file))
         Assert.Equal(content, Control(editor).WorkText)
@@ -84,7 +86,7 @@ Public Class XMLEditorFormTests
         Assert.True(editor.Document.IsChanged)
         Assert.EndsWith("*", editor.Text)
         Click(editor, "mnuSave")
-        Assert.Equal(Encoding.UTF8.GetBytes(content & "<!--x-->"), IO.File.ReadAllBytes(file))
+        Assert.Equal(original.Concat(enc.GetBytes("<!--x-->")).ToArray(), IO.File.ReadAllBytes(file))
         Assert.False(editor.Document.IsChanged)
         CloseAll(editor)
     End Sub
