@@ -259,6 +259,8 @@ namespace ActiproSoftware.SyntaxEditor
             pd.PrintPage += (s, e) =>
             {
                 Font font = View.Font;
+                if (!pd.PrintController.IsPreview && Type.GetType("Mono.Runtime") != null)
+                    e.Graphics.Transform = new System.Drawing.Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0); // Mono's printer Graphics takes points, not 1/100 inch, and keeps its transform from page to page
                 float y = e.MarginBounds.Top, h = font.GetHeight(e.Graphics);
                 e.Graphics.DrawString(pd.DocumentName, font, Brushes.Black, e.MarginBounds.Left, y);
                 y += 2 * h;

@@ -192,4 +192,36 @@ Public Class XMLEditorFormTests
         CloseAll(editor)
     End Sub
 
+    <Fact>
+    Public Sub PrintWritesEveryLine()
+        Dim editor As XMLEditor.XMLEditor = NewXmlEditor()
+        Dim name As String = "print-" & Guid.NewGuid().ToString("N") & ".xml"
+        editor.NewDocument(name)
+        ' 92 lines: two pages, printed by the default printer (a PDF printer, see README)
+        Dim lines As String() = Enumerable.Range(1, 92).Select(Function(n) "<line n=""" & n & """>text of line " & n & "</line>").ToArray()
+        Control(editor).WorkText = String.Join(vbLf, lines)
+        WithDialogs(Sub() Click(editor, "mnuPrint"), Sub(f) f.AcceptButton.PerformClick())
+        ' cups-pdf writes into PDF/ of the job owner's home in the passwd file (root), not $HOME;
+        ' the file is whole once the queue is empty
+        Dim run As Func(Of String, String, String) = Function(exe, args) Process.Start(New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd()
+        Dim pdf As String = Nothing
+        Dim until As Date = Date.Now.AddSeconds(60)
+        Do While pdf Is Nothing AndAlso Date.Now < until
+            Threading.Thread.Sleep(500)
+            If run("lpstat", "-o PDF") = "" AndAlso Directory.Exists("/root/PDF") Then
+                pdf = Directory.GetFiles("/root/PDF", "*.pdf").FirstOrDefault(Function(f) run("pdftotext", """" & f & """ -").Contains(name))
+            End If
+        Loop
+        Assert.NotNull(pdf)
+        Dim pages As String()() = run("pdftotext", """" & pdf & """ -").Split(ChrW(12)).Where(Function(p) p.Trim() <> "").Select(Function(p) p.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)).ToArray()
+        Assert.Equal(2, pages.Length)
+        Assert.All(pages, Sub(p) Assert.Equal(name, p(0)))
+        Assert.Equal(lines, pages.SelectMany(Function(p) p.Skip(1)))
+        ' every page at the same scale: the title in the same box on each
+        Dim titles As String() = Text.RegularExpressions.Regex.Matches(run("pdftotext", "-bbox """ & pdf & """ -"), "<word ([^>]*)>" & name & "<").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value).ToArray()
+        Assert.Equal(2, titles.Length)
+        Assert.Single(titles.Distinct())
+        CloseAll(editor)
+    End Sub
+
 End Class
