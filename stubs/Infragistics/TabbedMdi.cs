@@ -136,10 +136,21 @@ namespace Infragistics.Win.UltraWinTabbedMdi
             if (client == null || client == this.client) return;
             this.client = client;
             client.ControlAdded += (s, e) => { if (e.Control is Form f) TabFor(f, true); };
+            // Mono's BringToFront of a child (the parts' way to show a file opened again) only puts it first in the
+            // MDI area and lays the area out; once that is done it is activated as a click on its tab does.
+            client.Layout += (s, e) => { if (mdiParent.IsHandleCreated) mdiParent.BeginInvoke(new Action(ShowFront)); };
             mdiParent.Controls.SetChildIndex(strip, 0);
             mdiParent.Controls.SetChildIndex(client, 0);
         }
         private MdiClient client;
+
+        private void ShowFront()
+        {
+            var front = mdiParent.IsDisposed ? null : mdiParent.ActiveMdiChild;
+            if (front == null || lastActive == null || !lastActive.IsFormVisible || front == lastActive.Form) return;
+            lastActive.Form.BringToFront();
+            front.Activate();
+        }
 
         /// <summary>The tab of the active MDI child (the last one activated while none is).</summary>
         public MdiTab ActiveTab => TabFromForm(mdiParent?.ActiveMdiChild) ?? (lastActive != null && lastActive.IsFormVisible ? lastActive : null);

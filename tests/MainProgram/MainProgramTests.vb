@@ -183,6 +183,21 @@ Public Class MainProgramTests
     End Sub
 
     <Fact>
+    Public Sub OpeningAnOpenFileAgainShowsItsTabAsAClickOnIt()
+        Dim dir As String = MainWindow.TempDir(), first As String = NewFile(dir, "a.xml", XML)
+        Using w As New MainWindow()
+            w.Click(MainWindow.ChooseFile(first), "File", "Open")
+            w.Click(MainWindow.ChooseFile(NewFile(dir, "b.xml", XML)), "File", "Open")
+            w.Click(MainWindow.ChooseFile(first), "File", "Open")
+            Dim ed As Form = w.Form.ActiveMdiChild
+            Assert.Equal(first, CType(ed, Interfaces.IEditor).Document.FullFilename)
+            Assert.Same(ed, w.Form.UltraTabbedMdiManager1.TabGroups(0).SelectedTab.Form)
+            Assert.Equal(FormWindowState.Maximized, ed.WindowState)
+            Assert.Equal("xsl:easy - [a.xml]", w.Form.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClosingTheLastTabTurnsSaveAsOff()
         Using w As New MainWindow()
             w.Click(Nothing, "Window", "Close Document")
