@@ -197,7 +197,7 @@ Public Class XMLEditorFormTests
     <Fact>
     Public Sub PrintWritesEveryLine()
         Dim editor As XMLEditor.XMLEditor = NewXmlEditor()
-        Dim name As String = "print-" & Guid.NewGuid().ToString("N") & ".xml"
+        Dim name As String = "print-" & Date.Now.Ticks & ".xml" ' digits only: the PDF's text would join letters such as ff into one sign
         editor.NewDocument(name)
         ' 92 lines: two pages, printed by the default printer (a PDF printer, see README)
         Dim lines As String() = Enumerable.Range(1, 92).Select(Function(n) "<line n=""" & n & """>text of line " & n & "</line>").ToArray()
