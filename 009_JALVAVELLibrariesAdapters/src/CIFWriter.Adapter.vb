@@ -132,7 +132,7 @@ Partial Public Class CIFWriter
             doc.LoadXml("<Index><CIF_I_V" & m_Config.Version & "><Header/><Body>" & BodyFields & "</Body></CIF_I_V" & m_Config.Version & "></Index>")
             Return doc
         End If
-        ' Only the catalogue element goes on: the generator takes the first node as its root.
+        ' Only the catalogue element goes on, into a copy that takes the header lines.
         doc.AppendChild(doc.ImportNode(InputDocument.DocumentElement, True))
         Dim header As XmlNode = doc.SelectSingleNode("/*/*[1]/Header")
         ' An input-driven stylesheet leaves the unmapped Header out: it goes where the generator reads it.

@@ -124,7 +124,7 @@ Friend Class CIFgenerator
 
     ''' <summary>
     ''' The list grows by one slot per call, and the first call creates it with a single slot. Each
-    ''' call here is followed by Exit Function, so one run records at most one error.
+    ''' call here ends the run, so one run records at most one error.
     ''' </summary>
     Private Sub AddError(ByVal NewText As String)
         ' Add the text received in the '_Errors' table
@@ -135,6 +135,15 @@ Friend Class CIFgenerator
         End If
         _Errors(_Errors.GetUpperBound(0)) = NewText
     End Sub
+
+    ''' <summary>
+    ''' A field value holding a comma, a double quote or a line break is enclosed in double quotes,
+    ''' each double quote in it doubled, so that it stays one field of its data line.
+    ''' </summary>
+    Private Function CIFField(ByVal Value As String) As String
+        If Value.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) < 0 Then Return Value
+        Return """" & Value.Replace("""", """""") & """"
+    End Function
 
     ''' <summary>
     ''' Returns True only when the whole document has been converted. The first error found stops
@@ -154,8 +163,9 @@ Friend Class CIFgenerator
             BodyStatus = Nothing
             ' We start the text with the proper title and version line
             If Not IsNothing(_InputDoc) AndAlso _InputDoc.HasChildNodes Then
-                ' Only the first child node of the document is examined as the root.
-                CurrentNode = _InputDoc.ChildNodes.Item(0)
+                ' The document element is examined as the root; a declaration or comment before it
+                ' is passed over.
+                CurrentNode = _InputDoc.DocumentElement
                 ' We check the root item and the document type
                 Select Case CurrentNode.Name
                     Case "Index"
@@ -167,7 +177,7 @@ Friend Class CIFgenerator
                         Exit Function
                 End Select
                 If CurrentNode.HasChildNodes Then
-                    CurrentNode = CurrentNode.ChildNodes.Item(0)
+                    CurrentNode = CurrentNode.SelectSingleNode("*")
                     ' We check the document version
                     Select Case CurrentNode.Name
                         Case "CIF_I_V3.0"
@@ -187,7 +197,7 @@ Friend Class CIFgenerator
                     If Not IsNothing(CurrentHeaders) Then
                         ' We proceed each header line
 
-                        For Each CurrentChild In CurrentHeaders.ChildNodes
+                        For Each CurrentChild In CurrentHeaders.SelectNodes("*")
                             ' Header entries that are empty or only whitespace are skipped before
                             ' their name is looked at, so even an unknown name with no text
                             ' produces no error.
@@ -274,9 +284,10 @@ Friend Class CIFgenerator
                                 ' Each Body line has its own set of elements
                                 BodyStatus = Nothing
                                 ' An index loop is used instead of For Each because the position
-                                ' of each child is part of the check.
-                                For CurrentControl As Integer = 0 To CurrentBody.ChildNodes.Count - 1
-                                    CurrentChild = CurrentBody.ChildNodes.Item(CurrentControl)
+                                ' of each child element is part of the check. Comments count
+                                ' for no position.
+                                For CurrentControl As Integer = 0 To CurrentBody.SelectNodes("*").Count - 1
+                                    CurrentChild = CurrentBody.SelectNodes("*").Item(CurrentControl)
                                     Select Case CurrentChild.Name
                                         Case "SupplierID"
                                             ' The first twelve fields are checked by position:
@@ -294,7 +305,7 @@ Friend Class CIFgenerator
                                                 ' the column count. The text is not trimmed, so a
                                                 ' value of only spaces passes.
                                                 If CurrentChild.InnerText <> "" Then
-                                                    WorkString = WorkString + CurrentChild.InnerText & ","
+                                                    WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                                 Else
                                                     AddError("Element 'SupplierID' has no value !")
                                                     Exit Function
@@ -308,7 +319,7 @@ Friend Class CIFgenerator
                                             If CurrentControl = 1 AndAlso Not BodyStatus.SupplierPartID Then
                                                 BodyStatus.SupplierPartID = True
                                                 If CurrentChild.InnerText <> "" Then
-                                                    WorkString = WorkString + CurrentChild.InnerText & ","
+                                                    WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                                 Else
                                                     AddError("Element 'SupplierPartID' has no value !")
                                                     Exit Function
@@ -321,7 +332,7 @@ Friend Class CIFgenerator
                                         Case "ManufacturerPartID"
                                             If CurrentControl = 2 AndAlso Not BodyStatus.ManufacturerPartID Then
                                                 BodyStatus.ManufacturerPartID = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Bad 'ManufacturerPartID' order in document !")
                                                 Exit Function
@@ -331,7 +342,7 @@ Friend Class CIFgenerator
                                             If CurrentControl = 3 AndAlso Not BodyStatus.ItemDescription Then
                                                 BodyStatus.ItemDescription = True
                                                 If CurrentChild.InnerText <> "" Then
-                                                    WorkString = WorkString + CurrentChild.InnerText & ","
+                                                    WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                                 Else
                                                     AddError("Element 'ItemDescription' has no value !")
                                                     Exit Function
@@ -345,7 +356,7 @@ Friend Class CIFgenerator
                                             If CurrentControl = 4 AndAlso Not BodyStatus.SPSC_Code Then
                                                 BodyStatus.SPSC_Code = True
                                                 If CurrentChild.InnerText <> "" Then
-                                                    WorkString = WorkString + CurrentChild.InnerText & ","
+                                                    WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                                 Else
                                                     AddError("Element 'SPSC_Code' has no value !")
                                                     Exit Function
@@ -359,7 +370,7 @@ Friend Class CIFgenerator
                                             If CurrentControl = 5 AndAlso Not BodyStatus.UnitPrice Then
                                                 BodyStatus.UnitPrice = True
                                                 If CurrentChild.InnerText <> "" Then
-                                                    WorkString = WorkString + CurrentChild.InnerText & ","
+                                                    WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                                 Else
                                                     AddError("Element 'UnitPrice' has no value !")
                                                     Exit Function
@@ -373,7 +384,7 @@ Friend Class CIFgenerator
                                             If CurrentControl = 6 AndAlso Not BodyStatus.UnitOfMeasure Then
                                                 BodyStatus.UnitOfMeasure = True
                                                 If CurrentChild.InnerText <> "" Then
-                                                    WorkString = WorkString + CurrentChild.InnerText & ","
+                                                    WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                                 Else
                                                     AddError("Element 'UnitOfMeasure' has no value !")
                                                     Exit Function
@@ -386,7 +397,7 @@ Friend Class CIFgenerator
                                         Case "LeadTime"
                                             If CurrentControl = 7 AndAlso Not BodyStatus.LeadTime Then
                                                 BodyStatus.LeadTime = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Bad 'LeadTime' order in document !")
                                                 Exit Function
@@ -395,7 +406,7 @@ Friend Class CIFgenerator
                                         Case "ManufacturerName"
                                             If CurrentControl = 8 AndAlso Not BodyStatus.ManufacturerName Then
                                                 BodyStatus.ManufacturerName = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Bad 'ManufacturerName' order in document !")
                                                 Exit Function
@@ -404,7 +415,7 @@ Friend Class CIFgenerator
                                         Case "SupplierURL"
                                             If CurrentControl = 9 AndAlso Not BodyStatus.SupplierURL Then
                                                 BodyStatus.SupplierURL = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Bad 'SupplierURL' order in document !")
                                                 Exit Function
@@ -413,7 +424,7 @@ Friend Class CIFgenerator
                                         Case "ManufacturerURL"
                                             If CurrentControl = 10 AndAlso Not BodyStatus.ManufacturerURL Then
                                                 BodyStatus.ManufacturerURL = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Bad 'ManufacturerURL' order in document !")
                                                 Exit Function
@@ -422,7 +433,7 @@ Friend Class CIFgenerator
                                         Case "MarketPrice"
                                             If CurrentControl = 11 AndAlso Not BodyStatus.MarketPrice Then
                                                 BodyStatus.MarketPrice = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Bad 'MarketPrice' order in document !")
                                                 Exit Function
@@ -435,7 +446,7 @@ Friend Class CIFgenerator
                                         Case "Tier"
                                             If Not BodyStatus.Tier Then
                                                 BodyStatus.Tier = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Duplicated 'Tier' element found in document !")
                                                 Exit Function
@@ -444,7 +455,7 @@ Friend Class CIFgenerator
                                         Case "ShortName"
                                             If Not BodyStatus.ShortName Then
                                                 BodyStatus.ShortName = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Duplicated 'ShortName' element found in document !")
                                                 Exit Function
@@ -453,7 +464,7 @@ Friend Class CIFgenerator
                                         Case "Language"
                                             If Not BodyStatus.Language Then
                                                 BodyStatus.Language = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Duplicated 'Language' element found in document !")
                                                 Exit Function
@@ -462,7 +473,7 @@ Friend Class CIFgenerator
                                         Case "Currency"
                                             If Not BodyStatus.Currency Then
                                                 BodyStatus.Currency = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Duplicated 'Currency' element found in document !")
                                                 Exit Function
@@ -471,7 +482,7 @@ Friend Class CIFgenerator
                                         Case "ExpirationDate"
                                             If Not BodyStatus.ExpirationDate Then
                                                 BodyStatus.ExpirationDate = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Duplicated 'ExpirationDate' element found in document !")
                                                 Exit Function
@@ -480,7 +491,7 @@ Friend Class CIFgenerator
                                         Case "EffectiveDate"
                                             If Not BodyStatus.EffectiveDate Then
                                                 BodyStatus.EffectiveDate = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Duplicated 'EffectiveDate' element found in document !")
                                                 Exit Function
@@ -489,7 +500,7 @@ Friend Class CIFgenerator
                                         Case "ClassificationCodes"
                                             If Not BodyStatus.ClassificationCodes Then
                                                 BodyStatus.ClassificationCodes = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Duplicated 'ClassificationCodes' element found in document !")
                                                 Exit Function
@@ -498,7 +509,7 @@ Friend Class CIFgenerator
                                         Case "ParametricData"
                                             If Not BodyStatus.ParametricData Then
                                                 BodyStatus.ParametricData = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Duplicated 'ParametricData' element found in document !")
                                                 Exit Function
@@ -507,7 +518,7 @@ Friend Class CIFgenerator
                                         Case "ParametricName"
                                             If Not BodyStatus.ParametricName Then
                                                 BodyStatus.ParametricName = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Duplicated 'ParametricName' element found in document !")
                                                 Exit Function
@@ -516,7 +527,7 @@ Friend Class CIFgenerator
                                         Case "PunchOutEnabled"
                                             If Not BodyStatus.PunchOutEnabled Then
                                                 BodyStatus.PunchOutEnabled = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Duplicated 'PunchOutEnabled' element found in document !")
                                                 Exit Function
@@ -525,7 +536,7 @@ Friend Class CIFgenerator
                                         Case "TerritoryAvailable"
                                             If Not BodyStatus.TerritoryAvailable Then
                                                 BodyStatus.TerritoryAvailable = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Duplicated 'TerritoryAvailable' element found in document !")
                                                 Exit Function
@@ -534,7 +545,7 @@ Friend Class CIFgenerator
                                         Case "SupplierPartAuxiliaryID"
                                             If Not BodyStatus.SupplierPartAuxiliaryID Then
                                                 BodyStatus.SupplierPartAuxiliaryID = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Duplicated 'SupplierPartAuxiliaryID' element found in document !")
                                                 Exit Function
@@ -543,7 +554,7 @@ Friend Class CIFgenerator
                                         Case "Delete"
                                             If Not BodyStatus.Delete Then
                                                 BodyStatus.Delete = True
-                                                WorkString = WorkString + CurrentChild.InnerText & ","
+                                                WorkString = WorkString + CIFField(CurrentChild.InnerText) & ","
                                             Else
                                                 AddError("Duplicated 'Delete' element found in document !")
                                                 Exit Function
@@ -556,8 +567,9 @@ Friend Class CIFgenerator
                                             Exit Function
                                     End Select
                                 Next
-                                ' Before the next line, we remove the final , and add a return to line
-                                WorkString = Left(WorkString, WorkString.Length - 1) & vbNewLine
+                                ' Before the next line, we remove the final , (a Body with no field
+                                ' has none) and add a return to line
+                                WorkString = Left(WorkString, WorkString.Length - If(Right(WorkString, 1) = ",", 1, 0)) & vbNewLine
                             Next
                         Else
                             ' A document with a Header but no Body produces no output.
@@ -584,7 +596,9 @@ Friend Class CIFgenerator
             End If
 
         Catch objException As Exception
-            ' An exception is shown to the user in a message box, and Transform returns False.
+            ' An exception is recorded as an error and shown to the user in a message box, and
+            ' Transform returns False.
+            AddError(objException.Message)
             MsgBox(objException.Message, MsgBoxStyle.Critical)
         End Try
 

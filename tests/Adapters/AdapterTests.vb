@@ -112,6 +112,30 @@ Public Class CIFWriterTests
     End Sub
 
     <Fact>
+    Public Sub DeclarationAndCommentsArePassedOverAndFieldsWithCommasAreQuoted()
+        Dim doc As New XmlDocument, generator As New CIFgenerator
+        doc.LoadXml("<?xml version=""1.0""?><!-- pens --><Index><!-- v3 --><CIF_I_V3.0><Header><!-- fixed --><COMMENTS>pens</COMMENTS></Header><Body><!-- blue -->" & _
+            Item.Replace("Blue pen", "Pen, blue" & vbLf & "5"" long") & "</Body></CIF_I_V3.0></Index>")
+        Using New DialogDriver()
+            generator.InputDocument = doc
+        End Using
+        Assert.True(generator.DocumentValid)
+        Assert.Equal({"CIF_I_V3.0", "COMMENTS: pens", "DATA", "9428,34A11,,""Pen, blue" & vbLf & "5"""" long"",44121704,1.50,EA", "ENDOFDATA"}, _
+                     generator.OutputDocument.Split({vbCrLf}, StringSplitOptions.None))
+    End Sub
+
+    <Fact>
+    Public Sub ConversionThatThrowsLeavesTheDocumentInvalid()
+        Dim doc As New XmlDocument, generator As New CIFgenerator
+        doc.LoadXml("<Index><!-- no catalogue yet --></Index>")
+        Using New DialogDriver()
+            generator.InputDocument = Catalogue("<Body>" & Item & "</Body>")
+            generator.InputDocument = doc
+        End Using
+        Assert.False(generator.DocumentValid)
+    End Sub
+
+    <Fact>
     Public Sub EmptyStructureNamesTheBodyFieldsInTheirOrder()
         Dim w As CIFWriter = Writer(Path.GetTempFileName())
         CType(w.GetConfiguration(), CIFWriterConfig).Version = "2.1"
