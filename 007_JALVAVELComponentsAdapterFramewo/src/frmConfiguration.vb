@@ -105,11 +105,12 @@ Public Class frmConfiguration
             Dim ypos As Integer = 8
 
 
-            ' Takes the count first and always removes index 0, because each Remove shifts the
-            ' remaining controls down.
+            ' Takes the count first and always disposes index 0, because each Dispose removes it
+            ' and shifts the remaining controls down. A header's own font goes with it.
             counter = pnlLeft.Controls.Count
             Do Until counter < 1
-                pnlLeft.Controls.Remove(pnlLeft.Controls(0))
+                If pnlLeft.Controls(0).Font IsNot pnlLeft.Font Then pnlLeft.Controls(0).Font.Dispose()
+                pnlLeft.Controls(0).Dispose()
                 counter = counter - 1
             Loop
             pnlLeft.Refresh()
@@ -269,6 +270,7 @@ Public Class frmConfiguration
     End Sub
 
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
+        Dim currentDir As String = Directory.GetCurrentDirectory
         Try
 
             If ActualStepNumber < m_steps Then
@@ -298,7 +300,6 @@ Public Class frmConfiguration
                 If CStr(btnNext.Tag) = "Finish" Then
                     'Configuration is done.
                     'change to saves directory
-                    Dim currentDir As String = Directory.GetCurrentDirectory
                     ' The current directory is the save file's folder while the adapter is
                     ' configured and run.
                     Directory.SetCurrentDirectory(Path.GetDirectoryName(lblPathToSave.Text))
@@ -322,7 +323,8 @@ Public Class frmConfiguration
             End If
         Catch ex As Exception
             ' Errors here are shown to the user and the dialog is closed, instead of raising
-            ' ErrorOccured.
+            ' ErrorOccured. The current directory is set back first.
+            Directory.SetCurrentDirectory(currentDir)
             MsgBox("Error executing target adapter. Message: " + vbNewLine + ex.Message, MsgBoxStyle.Critical, "xsl:easy")
             Close()
         End Try

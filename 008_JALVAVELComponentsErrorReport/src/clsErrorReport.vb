@@ -444,6 +444,7 @@ Public Class clsErrorReport
         Finally
             If Not frmERPR Is Nothing Then
                 frmERPR.Owner = Nothing 'nothing - for taskbar
+                frmERPR.Dispose()
             End If
         End Try
 
@@ -544,7 +545,7 @@ Public Class clsErrorReport
                 ' SmtpServer is Shared, so it is set again on every send.
                 System.Web.Mail.SmtpMail.SmtpServer = m_SMTPServer
 
-                mm.From = "\" & m_ApplicationName & "\ <" & m_FromEmail & ">"
+                mm.From = """" & m_ApplicationName & """ <" & m_FromEmail & ">"
                 mm.To = m_SupportCenterEmail
                 mm.Priority = System.Web.Mail.MailPriority.High
                 mm.Subject = "Error Report from " & m_ApplicationName
@@ -595,10 +596,9 @@ Public Class clsErrorReport
                     ErrorXML.Load(m_PathToErrorLog)
                 Catch
                 End Try
-                ' A missing or unreadable log leaves the document empty, so a new root is created.
-                ' An apostrophe in the application name makes LoadXml throw, and the function
-                ' returns False.
-                If ErrorXML.OuterXml = "" Then ErrorXML.LoadXml("<ErrorLog id='" & m_ApplicationName & "'/>")
+                ' A missing or unreadable log leaves the document empty, so a new root is created,
+                ' with the application name escaped for the attribute.
+                If ErrorXML.OuterXml = "" Then ErrorXML.LoadXml("<ErrorLog id='" & System.Security.SecurityElement.Escape(m_ApplicationName) & "'/>")
                 Dim ErrorElement As XmlElement = ErrorXML.CreateElement("Error")
                 WriteErrorItem("Date and time", ErrorXML, ErrorElement)
                 WriteErrorItem("Application", ErrorXML, ErrorElement)

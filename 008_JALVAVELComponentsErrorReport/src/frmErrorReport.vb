@@ -10,6 +10,7 @@ Public Class frmErrorReport
             _errordetails.Errors = Me.Errors
             _errordetails.Additionals = Me.Additionals
             _errordetails.ShowDialog()
+            _errordetails.Dispose()
 
             _errordetails = Nothing
         Catch ex As Exception
