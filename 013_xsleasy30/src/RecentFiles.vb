@@ -116,9 +116,9 @@ Public Class RecentFiles
 			For i As Integer = recent.Count - 1 To 0 Step -1
 				Dim xmlFile As XmlElement = xmlDoc.CreateElement("file")
 				xmlFile.SetAttribute("src", Replace(CStr(recent.GetByIndex(i)), "/", "\"))
-				' The date is written and parsed with the current culture's format, so write and
-				' read must run under the same culture.
-				xmlFile.SetAttribute("lastModified", CStr(recent.GetKey(i)))
+				' The date is written in the round-trip format, which keeps fractions of a second so
+				' that two entries of the same second stay apart when read back.
+				xmlFile.SetAttribute("lastModified", CDate(recent.GetKey(i)).ToString("o"))
 				xmlFile.InnerText = getFileNameOnly(CStr(recent.GetByIndex(i)))
 				parentNode.AppendChild(xmlFile)
 			Next

@@ -146,14 +146,16 @@ Partial Public Class Wrapper
 
             ' The trailing backslash is part of the match, so the startup folder is appended only
             ' once across starts. Writing the machine-level variable needs rights to the machine
-            ' environment. An exception here ends Load through the outer Catch.
+            ' environment; without them the PATH stays as it is and Load goes on.
             If Not Environment.GetEnvironmentVariable("path", _
                                       EnvironmentVariableTarget.Machine)?.Contains(Application.StartupPath & "\") Then
-
-                Environment.SetEnvironmentVariable("Path", _
-                                                   Environment.GetEnvironmentVariable("path", _
-                                                                                      EnvironmentVariableTarget.Machine) & ";" & Application.StartupPath & "\", _
-                                                   EnvironmentVariableTarget.Machine)
+                Try
+                    Environment.SetEnvironmentVariable("Path", _
+                                                       Environment.GetEnvironmentVariable("path", _
+                                                                                          EnvironmentVariableTarget.Machine) & ";" & Application.StartupPath & "\", _
+                                                       EnvironmentVariableTarget.Machine)
+                Catch ex As Exception
+                End Try
             End If
 
             ErrorReport = New clsErrorReport
@@ -340,7 +342,7 @@ Partial Public Class Wrapper
                 Filename = Path.GetFullPath(Filename)
                 ' GetExtension returns the extension with its dot. Any extension not listed
                 ' returns False, so the caller falls back to the start page.
-                Select Case System.IO.Path.GetExtension(FileName)
+                Select Case System.IO.Path.GetExtension(FileName).ToLower
                     Case ".xml"
                         Dim oXmlBase As New XMLDocument(Me)
 
@@ -392,7 +394,7 @@ Partial Public Class Wrapper
             ' Wenn irgendein Filename gefunden werden konnte: Öffnen..
             If Filename <> "" Then
                 Filename = Path.GetFullPath(Filename)
-                Select Case System.IO.Path.GetExtension(FileName)
+                Select Case System.IO.Path.GetExtension(FileName).ToLower
                     Case ".xml"
                         Dim oXmlBase As New XMLDocument(Me)
 

@@ -41,7 +41,7 @@ Partial Public Class Wrapper
             If e.Tool.Key.StartsWith("RecentFile") Then
                 ' The extension picks the editor. .xsl and .xslt open as stylesheets, and every
                 ' other extension opens as XML.
-                Select Case Path.GetExtension(CStr(e.Tool.SharedProps.Tag))
+                Select Case Path.GetExtension(CStr(e.Tool.SharedProps.Tag)).ToLower
                     Case ".xsl", ".xslt"
                         Dim doc As New Document(Me)
                         doc.OpenDocument(CStr(e.Tool.SharedProps.Tag))
@@ -81,7 +81,7 @@ Partial Public Class Wrapper
                     f.Multiselect = False
                     f.Title = "Open"
                     If f.ShowDialog() = DialogResult.OK Then
-                        Select Case Path.GetExtension(f.FileName)
+                        Select Case Path.GetExtension(f.FileName).ToLower
                             Case ".xsl", ".xslt"
                                 Dim doc As New Document(Me)
                                 doc.OpenDocument(f.FileName)
@@ -431,7 +431,7 @@ Partial Public Class Wrapper
 
     Public Sub OpenFileFromStartPage(ByVal FileName As String)
         Try
-            Select Case Path.GetExtension(FileName)
+            Select Case Path.GetExtension(FileName).ToLower
                 Case ".xsl", ".xslt"
                     Dim doc As New Document(Me)
                     doc.OpenDocument(FileName)

@@ -82,6 +82,10 @@ Partial Public Class Wrapper
                     Me.Update()
                 Next
 
+                ' A tab that refused to close ends here, or the next pass would try it again.
+                If stillOpen Then
+                    Return False
+                End If
                 ' Only the first tab group is handled per pass. Closing its tabs can change
                 ' TabGroups, so the outer loop re-reads MdiChildren and starts again from group 0.
                 Continue Do

@@ -246,6 +246,27 @@ Public Class MainProgramTests
     End Sub
 
     <Fact>
+    Public Sub CloseAllStopsAtADocumentThatRefusesToClose()
+        Dim dir As String = MainWindow.TempDir()
+        Using w As New MainWindow()
+            w.Form.OpenFileFromStartPage(NewFile(dir, "a.xml", XML))
+            w.Form.OpenFileFromStartPage(NewFile(dir, "b.xml", XML))
+            ' "a.xml" cancels its closing; it gives in after 20 tries, so a retrying loop ends too
+            Dim tries As Integer = 0
+            Dim refuse As FormClosingEventHandler = Sub(s As Object, e As FormClosingEventArgs)
+                                                        tries += 1
+                                                        e.Cancel = tries <= 20
+                                                    End Sub
+            Dim a As XMLEditor.XMLEditor = w.Form.MdiChildren.OfType(Of XMLEditor.XMLEditor)().First(Function(f) f.Document.FullFilename.EndsWith("a.xml"))
+            AddHandler a.FormClosing, refuse
+            w.Click(Nothing, "Window", "Close All Documents")
+            RemoveHandler a.FormClosing, refuse
+            Assert.Equal(1, tries)
+            Assert.Equal(New String() {"a.xml"}, w.Tabs())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RecentFilesMenuKeepsFiveNewestFirstWithoutDuplicatesAndOpens()
         Dim dir As String = MainWindow.TempDir()
         Dim files As String() = Enumerable.Range(1, 6).Select(Function(i) NewFile(dir, "r" & i & ".xml", XML)).ToArray()
