@@ -145,6 +145,7 @@ Partial Public Class MappingEditor
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Warning")
+            m_bLoadingProgress = False
             Res = False
         Finally
             ' This runs on every path, including the early return for a malformed file.
@@ -190,7 +191,7 @@ Partial Public Class MappingEditor
             End If
         End If
 
-        Return Nothing
+        Return True
     End Function
 
     ''' <summary>
@@ -243,7 +244,7 @@ Partial Public Class MappingEditor
                     Me.Title = .FullFilename
 
                     ' The changed flag, title and recent-file list are updated only when
-                    ' File_SaveAs reports success.
+                    ' File_SaveAs reports success; a failure returns False.
                     If (Me.CtrlXSLEasy1.File_SaveAs(.FullFilename) = True) Then
                         .IsChanged = False
 
@@ -251,6 +252,8 @@ Partial Public Class MappingEditor
                         Me.Title = Me.Title
 
                         RaiseEvent AddRecentFile(.FullFilename)
+                    Else
+                        Return (False)
                     End If
                 End If
             End With

@@ -130,6 +130,7 @@ Partial Public Class MappingEditor : Inherits System.Windows.Forms.Form
                    myGoToDialog = New GoToLineForm(CtrlXSLEasy1.CtrlXMLeditor1.SyntaxEditor)
                    ' The dialog is modal, so the method waits here until it is closed.
                    myGoToDialog.ShowDialog()
+                   myGoToDialog.Dispose()
                    myGoToDialog = Nothing
                Case "mnuXSL_MoveAssocMode"
                    ' UltraToolbarManager returns UltraToolbarManagerValue, so both names refer to

@@ -586,8 +586,9 @@ Partial Public Class MappingEditor
                 Me.eAppProgress = E_AppProgress.eTransformation
                 ' GetTempFileName creates an empty file and returns its name, so the output
                 ' gets a new path next to it, e.g. "tmp1A.tmp" becomes "tmp1A.tmp.xml" when
-                ' GetExtension returns "xml".
-                OutputFileName = Path.GetTempFileName & "." & ctlStylesheetProperties.GetExtension
+                ' GetExtension returns "xml". The empty file is deleted after the run.
+                Dim TempFileName As String = Path.GetTempFileName
+                OutputFileName = TempFileName & "." & ctlStylesheetProperties.GetExtension
                 If .GetTransformedFile(OutputFileName) Then
                     ' TransformSuccess is set True just before the call, so this check fails
                     ' only if it is cleared while GetTransformedFile runs.
@@ -606,11 +607,15 @@ Partial Public Class MappingEditor
                         Me.TransformedDocument_Extension = Path.GetExtension(OutputFileName)
                     End If
                 End If
+                File.Delete(TempFileName)
                 Me.eAppProgress = E_AppProgress.eNoProgress
                 Me.ctlResult.BrowserURL = TransformedDocument_FullName
                 Me.ShowProgress("Ready")
             End With
         Catch ex As Exception
+            Me.eAppProgress = E_AppProgress.eNoProgress
+            Me.ShowProgress("Ready")
+            RaiseEvent ErrorOcurred(ex, Nothing)
         End Try
     End Sub
 

@@ -115,8 +115,8 @@ Partial Public Class MappingEditor
 				' default file name.
 				TransformedDocument_Name = Path.GetFileNameWithoutExtension(.FileName)
 				Dim ext As String = Path.GetExtension(.FileName)
-				' The remembered extension is kept without its leading dot.
-				TransformedDocument_Extension = Convert.ToString(IIf(ext.StartsWith("."), ext.Substring(1), ext))
+				' The remembered extension keeps its leading dot, as the filter choice above expects.
+				TransformedDocument_Extension = ext
 				' Text shown in the result text box is written from memory. Any other result
 				' display is saved by copying the transformation output file from disk.
 				If ctlResult.VisibleIs = ResultControl.InfoContainer.TextBox Then

@@ -100,11 +100,12 @@ Partial Public Class MappingEditor
 
   Private Sub MappingEditor_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
     If DocumentValue.IsChanged Then
-      ' The prompt appears only when the document has unsaved changes. Cancelling sets e.Cancel,
-      ' which keeps the window open, so FormClosed and its settings save do not run.
+      ' The prompt appears only when the document has unsaved changes. Cancelling, or a save
+      ' that fails, sets e.Cancel, which keeps the window open, so FormClosed and its settings
+      ' save do not run.
       Select Case MsgBox("Save changes in document " & DocumentValue.FullFilename & "?", MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Question, "")
         Case MsgBoxResult.Yes
-          SaveDocument(False)
+          If Not SaveDocument(False) Then e.Cancel = True
         Case MsgBoxResult.Cancel
           e.Cancel = True
           Exit Sub

@@ -336,7 +336,7 @@ Friend Class StylesheetControl
 
     ''' <summary>
     ''' Maps the four method names offered by UltraCmbMethod to the Metod enum, comparing
-    ''' case-insensitively.
+    ''' case-insensitively. Any other name keeps the component's current method.
     ''' </summary>
     Private Function GetEnumForMetod(ByVal sMetod As String) As XSL_Easy_Control.modMain.Metod
 
@@ -362,6 +362,8 @@ Friend Class StylesheetControl
 
                 MsgBox("Unknown metod", MsgBoxStyle.Information)
 
+                Return _UltraXSLeasy.Output_Metod
+
         End Select
 
     End Function
@@ -369,6 +371,7 @@ Friend Class StylesheetControl
     ''' <summary>
     ''' Maps encoding display names to the Encoding enum with a case-sensitive comparison. Hyphens
     ''' in the names become underscores in the enum members, for example "UTF-8" becomes UTF_8.
+    ''' Any other name keeps the component's current encoding.
     ''' </summary>
     Private Function GetEnumForEncoding(ByVal sEncoding As String) As XSL_Easy_Control.modMain.Encoding
 
@@ -617,6 +620,8 @@ Friend Class StylesheetControl
             Case Else
 
                 MsgBox("Unknown encoding", MsgBoxStyle.Information)
+
+                Return _UltraXSLeasy.Output_Encoding
 
         End Select
 

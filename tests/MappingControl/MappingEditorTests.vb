@@ -101,6 +101,62 @@ Public Class MappingEditorTests
     End Sub
 
     <Fact>
+    Public Sub NewStylesheetIsCreatedAndAFailedSaveKeepsItOpenAndChanged()
+        Using host As New EditorHost()
+            Dim ed As MappingEditor.MappingEditor = host.NewEditor()
+            Assert.True(ed.NewDocument("new document.xsl"))
+            ed.Document.IsNew = False
+            ed.Document.FullFilename = Path.Combine(MappingControlTests.TempDir(), "gone", "map.xsl")
+            Assert.False(ed.SaveDocument(False))
+            Assert.True(ed.Document.IsChanged)
+            ' closing asks to save; Yes with a save that fails keeps the window
+            Using d As New DialogDriver(MainWindow.Press("Yes"))
+                ed.Close()
+                Assert.Single(d.Captions)
+            End Using
+            Assert.False(ed.IsDisposed)
+            Assert.True(ed.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClearedMethodOrEncodingKeepsTheOutputSettings()
+        Using host As New EditorHost()
+            Dim ed As MappingEditor.MappingEditor = host.NewEditor()
+            ed.NewDocument("new document.xsl")
+            Dim pane As Object = ed.GetType().GetField("ctlStylesheetProperties", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ed)
+            Dim method As Infragistics.Win.UltraWinEditors.UltraComboEditor = CType(Member(pane, "UltraCmbMethod"), Infragistics.Win.UltraWinEditors.UltraComboEditor)
+            Dim encoding As Infragistics.Win.UltraWinEditors.UltraComboEditor = CType(Member(pane, "UltraCmbEncoding"), Infragistics.Win.UltraWinEditors.UltraComboEditor)
+            method.SelectedIndex = method.FindStringExact("html")
+            encoding.SelectedIndex = encoding.FindStringExact("UTF-16")
+            ' a name not in the list (here none) is refused with a message
+            Using d As New DialogDriver()
+                method.SelectedIndex = -1
+                encoding.SelectedIndex = -1
+                Assert.Equal(2, d.Captions.Count)
+            End Using
+            Assert.Equal(XSL_Easy_Control.modMain.Metod.html, ed.CtrlXSLEasy1.Output_Metod)
+            Assert.Equal(XSL_Easy_Control.modMain.Encoding.UTF_16, ed.CtrlXSLEasy1.Output_Encoding)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TransformThatFailsIsReportedAndEndsReady()
+        Using host As New EditorHost()
+            Dim ed As MappingEditor.MappingEditor = host.NewEditor()
+            ed.NewDocument("new document.xsl")
+            Dim pane As Object = ed.GetType().GetField("ctlStylesheetProperties", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ed)
+            ' with no media type chosen the output has no extension to take, and the run fails
+            CType(Member(pane, "UltraCmbMediaType"), Infragistics.Win.UltraWinEditors.UltraComboEditor).SelectedIndex = -1
+            Dim errors As New List(Of Exception)
+            AddHandler ed.ErrorOcurred, Sub(ex As Exception, info As Collection) errors.Add(ex)
+            ed.ToolClick(host.Toolbars.Tools("mnuXSL_Transform"))
+            Assert.Single(errors)
+            Assert.Equal("Ready", host.StatusBar.Panels("Progress").Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TransformShowsTheResultInTheResultPane()
         Dim dir As String = MappingControlTests.TempDir()
         File.WriteAllText(Path.Combine(dir, "orders.xml"), MappingControlTests.SOURCE_XML)
