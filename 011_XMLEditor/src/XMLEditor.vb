@@ -169,6 +169,7 @@ Public Class XMLEditor
         CtrlXMLeditor1.WorkText = Document.XML.OuterXml
 
         m_bLoadingProgress = False
+        Return True
 
     End Function
 
@@ -321,6 +322,7 @@ Public Class XMLEditor
                 ' The dialog is modal, so the editor cannot change while the target line is
                 ' chosen.
                 GotoLineForm.ShowDialog()
+                GotoLineForm.Dispose()
                 GotoLineForm = Nothing
 
         End Select
@@ -516,12 +518,12 @@ Public Class XMLEditor
     End Sub
 
     Private Sub XMLEditor_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        ' Only changed documents prompt. Cancel keeps the window open. Saving passes False so the
-        ' user is not asked a second time.
+        ' Only changed documents prompt. Cancel, or a save that is cancelled or fails, keeps the
+        ' window open. Saving passes False so the user is not asked a second time.
         If DocumentValue.IsChanged Then
             Select Case MsgBox("Save changes in document " & DocumentValue.FullFilename & "?", MsgBoxStyle.Question + MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore, "")
                 Case MsgBoxResult.Yes
-                    Me.SaveDocument(False)
+                    If Not Me.SaveDocument(False) Then e.Cancel = True
 
 
                 Case MsgBoxResult.No

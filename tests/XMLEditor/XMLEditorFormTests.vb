@@ -92,6 +92,20 @@ Public Class XMLEditorFormTests
     End Sub
 
     <Fact>
+    Public Sub ClosingAndCancellingTheSaveKeepsTheWindow()
+        Dim editor As XMLEditor.XMLEditor = NewXmlEditor()
+        editor.NewDocument("new document.xml")
+        Dim seen As List(Of String) = WithDialogs(Sub() editor.Close(),
+                    Sub(f)
+                        If f.Text = "Save As" Then f.Close() Else MainWindow.Press("Yes").Invoke(f)
+                    End Sub)
+        Assert.Equal(2, seen.Count)
+        Assert.False(editor.IsDisposed)
+        Assert.True(editor.Document.IsChanged)
+        CloseAll(editor)
+    End Sub
+
+    <Fact>
     Public Sub FormatAndCheckWellFormedness()
         Dim editor As XMLEditor.XMLEditor = NewXmlEditor()
         editor.NewDocument("new document.xml")
