@@ -47,6 +47,10 @@ Public Class XMLValidator
         Catch ex As Exception
             ' Only the message survives; the original exception type and stack are dropped.
             Throw (New Exception(ex.Message))
+        Finally
+            ' The readers are closed on every path, so a file given by path is not left open.
+            If vreader IsNot Nothing Then vreader.Close()
+            If reader IsNot Nothing Then reader.Close()
         End Try
 
     End Function

@@ -49,9 +49,9 @@ Partial Public Class ctrlXMLeditor
                     WorkText = newText
                     XSLTextChanged = True
                     RaiseEvent TextWasChanged()
-                    ' If indenting leaves fewer lines than the caret's old line, the view moves to
-                    ' the last line instead.
-                    If SyntaxEditor.Document.Lines.Count < CurCharIndex.Y Then
+                    ' If indenting leaves no line at the caret's old (zero-based) line, the view
+                    ' moves to the last line instead.
+                    If SyntaxEditor.Document.Lines.Count <= CurCharIndex.Y Then
                         If SyntaxEditor.Document.Lines.Count - 1 >= 0 Then SyntaxEditor.SelectedView.GoToLine(SyntaxEditor.Document.Lines.Count - 1)
                     Else
                         SyntaxEditor.SelectedView.GoToLine(CurCharIndex.Y)
@@ -280,7 +280,7 @@ Partial Public Class ctrlXMLeditor
                                     SendKeys.SendWait("t")
                                     SendKeys.SendWait("" & vbCr)
                                 Else
-                                    DialogResult = MsgBox("During validating with extern XALAN processor an exception occured.You can read the exception description in console window.", MsgBoxStyle.SystemModal Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "Error")
+                                    DialogResult = MsgBox("During validating with extern XALAN processor an exception occured.You can read the exception description in console window.", MsgBoxStyle.SystemModal Or MsgBoxStyle.Critical, "Error")
                                     AppActivate(PIModule)
                                     SendKeys.SendWait("e")
                                     SendKeys.SendWait("x")
@@ -328,7 +328,7 @@ Partial Public Class ctrlXMLeditor
                 MsgBox("This document is empty !", MsgBoxStyle.Information, "Warning")
             End If
         Catch ex As System.Xml.Xsl.XsltCompileException
-            If ShowMessage Then MsgBox(ex.InnerException.Message, MsgBoxStyle.Critical, "Error")
+            If ShowMessage Then MsgBox(If(ex.InnerException Is Nothing, ex.Message, ex.InnerException.Message), MsgBoxStyle.Critical, "Error")
             XSLError = True
         Catch ex As System.Xml.Xsl.XsltException
             Dim Msg As String
@@ -451,7 +451,9 @@ Partial Public Class ctrlXMLeditor
         ''' </summary>
         ''' <remarks>If Undo stack is empty do nothing</remarks>
     Public Sub Undo(ByVal StepsCount As Integer)
-        If SyntaxEditor.Document.UndoRedo.CanUndo Then SyntaxEditor.Document.UndoRedo.Undo()
+        For i As Integer = 1 To StepsCount
+            If SyntaxEditor.Document.UndoRedo.CanUndo Then SyntaxEditor.Document.UndoRedo.Undo()
+        Next
     End Sub
         ''' <summary>
         '''     Restore the cell to the content stored in Redo/Undo Stack.

@@ -32,15 +32,15 @@ Partial Public Class ctrlXMLeditor
 
         Set(ByVal value As String)
 
+            ' The read-only flag is saved here and cleared below so the new text can be written
+            ' even into a locked document, then put back once the text is in (or the write failed).
+            Dim Back As Boolean = Me.Text_ReadOnly
+
             Try
 
                 ' Assigning the same text again does nothing: no reindent, no events and no undo
                 ' state report.
                 If value <> SyntaxEditor.Document.Text Then
-
-                    ' The read-only flag is saved here and cleared below so the new text can be
-                    ' written even into a locked document, then put back once the text is in.
-                    Dim Back As Boolean = Me.Text_ReadOnly
 
                     Me.Panel1.Focus()
                     Me.Cursor = Cursors.WaitCursor
@@ -83,6 +83,8 @@ Partial Public Class ctrlXMLeditor
                 End If
 
             Catch exc As Exception
+                Me.DoNotRaise = False
+                Me.Text_ReadOnly = Back
                 exc.Source = "ctrlXMLEditor: Property WorkText_set"
                 Me.RaiseError(exc)
             Finally
@@ -715,7 +717,7 @@ Partial Public Class ctrlXMLeditor
         Set(ByVal value As ContextMenu)
             If value Is Nothing Then 'If value is nothing
                 Me.SyntaxEditor.ContextMenu = Nothing
-            ElseIf value.GetType Is Me.SyntaxEditor.ContextMenu.GetType Then 'if value is object(Contextmenu) 
+            ElseIf Me.SyntaxEditor.ContextMenu Is Nothing OrElse value.GetType Is Me.SyntaxEditor.ContextMenu.GetType Then 'if value is object(Contextmenu) 
                 'result of statement will be type of EditorContectMenu
                 Me.SyntaxEditor.ContextMenu = value
             Else
@@ -756,10 +758,11 @@ Partial Public Class ctrlXMLeditor
             ' opening it until the writer is closed.
             Dim _FileStream As New System.IO.FileStream(FullFileName, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.None)
             ' Encoding.UTF8 writes a byte order mark at the start of the file.
-            Dim _sw As New System.IO.StreamWriter(_FileStream, System.Text.Encoding.UTF8)
-            _sw.Write(Me.SyntaxEditor.Document.Text)
-            _sw.Flush()
-            _sw.Close()
+            ' Using closes the writer and the stream under it even when the write fails.
+            Using _sw As New System.IO.StreamWriter(_FileStream, System.Text.Encoding.UTF8)
+                _sw.Write(Me.SyntaxEditor.Document.Text)
+                _sw.Flush()
+            End Using
         Catch exc As Exception
             exc.Source = "ctrlXMLEditor: Sub SaveAs"
             Me.RaiseError(exc)
@@ -778,13 +781,14 @@ Partial Public Class ctrlXMLeditor
             'Set status
             Me.ControlStatus = modEditor.Status.Validating
             RaiseEvent Status(Me.ControlStatus)
-            ' ShowMessage is switched on only for the duration of the check and switched off again
-            ' afterwards.
+            ' ShowMessage is switched on only for the duration of the check and set back to the
+            ' caller's setting afterwards.
+            Dim _showBack As Boolean = Me.ShowMessage
             Me.ShowMessage = True
 
             Dim _ok As CheckSyntaxResult = TextIsValid(Me.SyntaxEditor.Document.Text, showMgsWhenValid)
 
-            Me.ShowMessage = False
+            Me.ShowMessage = _showBack
 
             'Reset Status
             Me.ControlStatus = _oldStatus
@@ -815,13 +819,14 @@ Partial Public Class ctrlXMLeditor
             Dim _styleBack As EditorStyle = Me.Style
             Me.Style = EditorStyle.XML_editor
 
+            Dim _showBack As Boolean = Me.ShowMessage
             Me.ShowMessage = True
 
             ' This check always passes True, so the success message is shown whenever the text is
             ' valid.
             Dim _ok As CheckSyntaxResult = TextIsValid(Me.SyntaxEditor.Document.Text, True)
 
-            Me.ShowMessage = False
+            Me.ShowMessage = _showBack
 
             Me.Style = _styleBack
 

@@ -88,10 +88,10 @@ Partial Public Class ctrlXMLeditor
             ' The xmlns attribute name is built from XSLprefix, while the tag name is built from
             ' _XSLprefix. This attribute list and the one for transform on the next line are
             ' identical, entry for entry.
-            sXMLmarkup = sXMLmarkup & "<tag name='" & _XSLprefix & ":stylesheet'><attribute-set><attribute name='extension-element-prefixes'/><attribute name='exclude-result-prefixes'/><attribute name='version' required='yes'/><attribute name='xml:space'/><attribute name='id'/><attribute name='xmlns:" & XSLprefix & "' default='http://www.w3.org/XSL/Transform'/></attribute-set></tag>"
+            sXMLmarkup = sXMLmarkup & "<tag name='" & _XSLprefix & ":stylesheet'><attribute-set><attribute name='extension-element-prefixes'/><attribute name='exclude-result-prefixes'/><attribute name='version' required='yes'/><attribute name='xml:space'/><attribute name='id'/><attribute name='xmlns:" & XSLprefix & "' default='http://www.w3.org/1999/XSL/Transform'/></attribute-set></tag>"
             ' Same list as stylesheet, including version marked required and the xmlns entry with
             ' its default.
-            sXMLmarkup = sXMLmarkup & "<tag name='" & _XSLprefix & ":transform'><attribute-set><attribute name='extension-element-prefixes'/><attribute name='exclude-result-prefixes'/><attribute name='version' required='yes'/><attribute name='xml:space'/><attribute name='id'/><attribute name='xmlns:" & XSLprefix & "' default='http://www.w3.org/XSL/Transform'/></attribute-set></tag>"
+            sXMLmarkup = sXMLmarkup & "<tag name='" & _XSLprefix & ":transform'><attribute-set><attribute name='extension-element-prefixes'/><attribute name='exclude-result-prefixes'/><attribute name='version' required='yes'/><attribute name='xml:space'/><attribute name='id'/><attribute name='xmlns:" & XSLprefix & "' default='http://www.w3.org/1999/XSL/Transform'/></attribute-set></tag>"
             ' import and include carry the same single required href.
             sXMLmarkup = sXMLmarkup & "<tag name='" & _XSLprefix & ":import'><attribute-set><attribute name='href' required='yes'/></attribute-set></tag>"
             sXMLmarkup = sXMLmarkup & "<tag name='" & _XSLprefix & ":include'><attribute-set><attribute name='href' required='yes'/></attribute-set></tag>"

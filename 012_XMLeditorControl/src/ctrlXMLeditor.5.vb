@@ -132,9 +132,10 @@ Partial Public Class ctrlXMLeditor
                                     ElementState = DOCTYPE
                                     CurrentIndex = CurrentIndex + 8
                                     Verification = False
-                                    ' A ">" ends the declaration only when the last non-blank
-                                    ' character before it is "]" or a quote. Otherwise the search
-                                    ' resumes after that ">" and tries the next one.
+                                    ' A ">" ends the declaration when no "[" opened an internal
+                                    ' subset before it, or when the last non-blank character
+                                    ' before it is "]" or a quote. Otherwise the search resumes
+                                    ' after that ">" and tries the next one.
                                     Do
                                         PosOfTag = InStr(CurrentIndex, TextToScanning, ">")
                                         If PosOfTag = 0 Then
@@ -157,7 +158,12 @@ Partial Public Class ctrlXMLeditor
                                                         Verification = True
                                                         Exit Do
                                                     Case Else
-                                                        CurrentIndex = PosOfTag + 1
+                                                        If InStr(Mid$(TextToScanning, CommentElementIndex, PosOfTag - CommentElementIndex), "[") = 0 Then
+                                                            CurrentIndex = PosOfTag - 1
+                                                            Verification = True
+                                                        Else
+                                                            CurrentIndex = PosOfTag + 1
+                                                        End If
                                                         Exit Do
                                                 End Select
                                             Loop
@@ -232,8 +238,8 @@ Partial Public Class ctrlXMLeditor
 
     ''' <summary>
     ''' Extracts the tag name from tag text. It starts after "&lt;" or "&lt;/" and ends before the
-    ''' first space, before "/&gt;" or before the final "&gt;". Examples: "&lt;/a&gt;" gives "a",
-    ''' "&lt;br/&gt;" gives "br", "&lt;xsl:if test='x'&gt;" gives "xsl:if".
+    ''' first space, tab or line break, before "/&gt;" or before the final "&gt;". Examples:
+    ''' "&lt;/a&gt;" gives "a", "&lt;br/&gt;" gives "br", "&lt;xsl:if test='x'&gt;" gives "xsl:if".
     ''' </summary>
     Private Function GetParameterFromSelectedText(ByVal Selected As String) As String
         Dim i As Integer
@@ -251,7 +257,7 @@ Partial Public Class ctrlXMLeditor
                 End If
 
                 ' The search starts at NulLength so the leading "<" or "</" is ignored.
-                i = InStr(NulLength, Selected, " ")
+                i = Selected.IndexOfAny(New Char() {" "c, ControlChars.Tab, ControlChars.Cr, ControlChars.Lf}, NulLength - 1) + 1
 
                 If i > 0 Then
                     LastPos = i - 1
@@ -689,6 +695,8 @@ Partial Public Class ctrlXMLeditor
                 End If
             Catch
             End Try
+            ' The temporary file is removed on every path; File.Delete ignores a missing file.
+            If sTempFileName IsNot Nothing Then File.Delete(sTempFileName)
 
         End Try
 

@@ -59,8 +59,8 @@ Partial Public Class ctrlXMLeditor
                         End If
                         ' Unless the name is already followed by "=", an empty value is appended.
                         ' text is the line as read at the start of this branch, before these
-                        ' edits.
-                        If Not text.Substring(text.LastIndexOf(e.Modification.InsertedText) + e.Modification.InsertedText.Length).StartsWith("=") Then
+                        ' edits, where the name ends at the caret (StartPos + len).
+                        If Not text.Substring(StartPos + len).StartsWith("=") Then
                             e.Document.InsertText(CType(9, ActiproSoftware.SyntaxEditor.DocumentModificationType), SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)), "=""""")
                             ' Moves the caret back over the closing quote so typing lands between
                             ' the quotes, as in id="|".
@@ -84,8 +84,9 @@ Partial Public Class ctrlXMLeditor
                         ' Closing-tag mode always replaces the prefix and puts "/" before the
                         ' name.
                         e.Document.InsertText(CType(9, ActiproSoftware.SyntaxEditor.DocumentModificationType), SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)), "/" & e.Modification.InsertedText)
-                        ' Adds ">" only when the name is not already followed by one.
-                        If Not text.Substring(text.LastIndexOf(e.Modification.InsertedText) + e.Modification.InsertedText.Length).StartsWith(">") Then
+                        ' Adds ">" only when the name, ending at the caret, is not already
+                        ' followed by one.
+                        If Not text.Substring(StartPos + len).StartsWith(">") Then
                             e.Document.InsertText(CType(9, ActiproSoftware.SyntaxEditor.DocumentModificationType), SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)), ">")
                         End If
                     End If

@@ -152,7 +152,7 @@ Partial Public Class ctrlXMLeditor
 
     Private Declare Function SendMessageLong Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     Friend Declare Function SetCursorPos Lib "user32" (ByVal x As Integer, ByVal y As Integer) As Integer
-    Friend Declare Sub mouse_event Lib "user32.dll" (ByVal dwFlags As Long, ByVal dx As Long, ByVal dy As Long, ByVal cButtons As Long, ByVal dwExtraInfo As Long)
+    Friend Declare Sub mouse_event Lib "user32.dll" (ByVal dwFlags As Integer, ByVal dx As Integer, ByVal dy As Integer, ByVal cButtons As Integer, ByVal dwExtraInfo As IntPtr)
 
 
     ''' <summary>
@@ -175,8 +175,8 @@ Partial Public Class ctrlXMLeditor
     ''' <summary>
     ''' mouse_event flags. LEFTDOWN followed by LEFTUP makes one left click.
     ''' </summary>
-    Const MOUSEEVENTF_LEFTDOWN As Long = &H2
-    Const MOUSEEVENTF_LEFTUP As Long = &H4
+    Const MOUSEEVENTF_LEFTDOWN As Integer = &H2
+    Const MOUSEEVENTF_LEFTUP As Integer = &H4
 
     Private Const REFRESHINGRATE As Integer = 3
     Private Const MAXXALANWAITING As Integer = 60000 ' 1 Minute

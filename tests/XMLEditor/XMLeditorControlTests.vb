@@ -91,4 +91,38 @@ Public Class XMLeditorControlTests
         editor.FindForm().Close()
     End Sub
 
+    <Fact>
+    Public Sub ClosingTagListNamesATagWhoseAttributesFollowALineBreak()
+        Dim editor As ctrlXMLeditor = NewEditor()
+        editor.WorkText = "<a>" & vbCrLf & "<b" & vbCrLf & vbTab & "x=""1"">"
+        editor.SyntaxEditor.Caret.Offset = editor.SyntaxEditor.Document.Length
+        TypeText(editor.SyntaxEditor, "</")
+        Pump(200)
+        Assert.Equal("b", editor.SyntaxEditor.IntelliPrompt.MemberList(0).Text)
+        editor.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub MenuCanBeSetAfterTheMenuWasRemoved()
+        Dim editor As ctrlXMLeditor = NewEditor()
+        Dim menu As New ContextMenu()
+        editor.CustomContextMenu = Nothing
+        editor.CustomContextMenu = menu
+        Assert.Same(menu, editor.CustomContextMenu)
+        editor.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub ValidatingAFileLeavesItClosed()
+        Dim xml As String = IO.Path.GetTempFileName()
+        Dim xsd As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(xml, "<a/>")
+        IO.File.WriteAllText(xsd, "<xs:schema xmlns:xs=""http://www.w3.org/2001/XMLSchema""><xs:element name=""a""/></xs:schema>")
+        Dim editor As ctrlXMLeditor = NewEditor()
+        editor.XMLValidate(xml, xsd, False)
+        Using New IO.FileStream(xml, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
+        End Using
+        editor.FindForm().Close()
+    End Sub
+
 End Class
