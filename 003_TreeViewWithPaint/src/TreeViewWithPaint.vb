@@ -114,6 +114,7 @@ Public Class TreeViewWithPaint : Inherits System.Windows.Forms.TreeView
                 internalGraphics = Graphics.FromImage(internalBitmap)
             End If
         End If
+        MyBase.OnResize(e)
     End Sub
 #End Region
 

@@ -44,10 +44,9 @@ Public Class Win32
     Public Declare Auto Function GetUpdateRect Lib "user32.dll" Alias "GetUpdateRect" (ByVal hWnd As IntPtr, ByRef lpRect As RECT, ByVal bErase As Boolean) As Boolean
     Public Declare Auto Function BeginPaint Lib "user32.dll" Alias "BeginPaint" (ByVal hwnd As IntPtr, ByRef lpPaint As PAINTSTRUCT) As IntPtr
     ''' <summary>
-    ''' The structure is passed by value here, so EndPaint gets a marshalled copy of what BeginPaint
-    ''' filled.
+    ''' The structure is passed by reference, as EndPaint takes a pointer to what BeginPaint filled.
     ''' </summary>
-    Public Declare Auto Function EndPaint Lib "user32.dll" Alias "EndPaint" (ByVal hwnd As IntPtr, ByVal lpPaint As PAINTSTRUCT) As Boolean
+    Public Declare Auto Function EndPaint Lib "user32.dll" Alias "EndPaint" (ByVal hwnd As IntPtr, ByRef lpPaint As PAINTSTRUCT) As Boolean
 	Public Declare Function GetScrollPos Lib "user32.dll"  (ByVal hWnd As IntPtr, ByVal nBar As Integer) As Integer
     Public Declare Function PostMessageA Lib "user32.dll"  (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Boolean
     Public Declare Function GetScrollInfo Lib "user32.dll"  (ByVal hWnd As IntPtr, ByVal n As Integer, ByRef lpScrollInfo As ScrollInfoStruct) As Integer

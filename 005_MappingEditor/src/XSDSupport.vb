@@ -20,6 +20,9 @@ Public Class XSDSupport
     Private m_sCurXsdDocument As String
     Private m_sOutputFilename As String
 
+    ' complex types whose content is being searched or written, so a recursive type is not expanded again within itself
+    Private m_colTypesInProgress As New Collections.ArrayList
+
     Friend Enum E_Tree As Integer
         eSourceTree = 0
         eTargetTree = 1
@@ -328,11 +331,13 @@ Public Class XSDSupport
 
         If Not oForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' user cliked to Cancel button in form with root elements
+            oForm.Dispose()
             Exit Function
         End If
 
         m_sOutputFilename = oForm.txtFileName.Text
         objSchemaElementFirst = CType(arrItemsToocb(oForm.cmbItems.SelectedIndex).objTag, Xml.Schema.XmlSchemaElement)
+        oForm.Dispose()
 
         m_objFileStream = New IO.FileStream(m_sOutputFilename, System.IO.FileMode.Create, System.IO.FileAccess.ReadWrite)
         m_objXmlTextWriter = New XmlTextWriter(m_objFileStream, New System.Text.UTF8Encoding())
@@ -342,6 +347,7 @@ Public Class XSDSupport
         m_objXmlTextWriter.Indentation = 4
         m_objXmlTextWriter.WriteStartDocument(True)
 
+        m_colTypesInProgress.Clear()
         WriteExampleElement(objSchemaElementFirst)
 
         m_objXmlTextWriter.Close()
@@ -368,6 +374,7 @@ Public Class XSDSupport
 
             If objTargetElement Is Nothing Then
                 ' searched element is checked against all element declarations of the schema
+                m_colTypesInProgress.Clear()
                 For Each objSchemaElement In m_objXmlSchema.Elements.Values
                     If IsItRootElement(objSchemaElement, sSearchedElement, bException) = False Then
                         IsItRootElement = False
@@ -392,7 +399,9 @@ Public Class XSDSupport
                     ' Searched element is a child of target element?
                     objSchemaComplexType = CType(objTargetElement.ElementType, Xml.Schema.XmlSchemaComplexType)
 
-                    If Not (objSchemaComplexType.Particle Is Nothing) Then
+                    ' a type already searched (or being searched) for this element is not searched again
+                    If Not (objSchemaComplexType.Particle Is Nothing) AndAlso Not m_colTypesInProgress.Contains(objSchemaComplexType) Then
+                        m_colTypesInProgress.Add(objSchemaComplexType)
                         ' if was found searched element in ComplexType, function call will return False
 
                         If Not IsItRootEelement_SearchInParticle(objSchemaComplexType.Particle, sSearchedElement, bException) Then
@@ -461,7 +470,12 @@ Public Class XSDSupport
         If TypeOf element.ElementType Is Xml.Schema.XmlSchemaComplexType Then
             Dim complex As Xml.Schema.XmlSchemaComplexType = CType(element.ElementType, Xml.Schema.XmlSchemaComplexType)
             WriteExampleAttributes(complex.Attributes)
-            WriteExampleParticle(complex.Particle)
+            ' an element of a type already being written is written without its content
+            If Not m_colTypesInProgress.Contains(complex) Then
+                m_colTypesInProgress.Add(complex)
+                WriteExampleParticle(complex.Particle)
+                m_colTypesInProgress.Remove(complex)
+            End If
         Else
             WriteExampleValue(element.ElementType)
         End If
@@ -534,7 +548,7 @@ Public Class XSDSupport
         ElseIf type Is GetType(XmlQualifiedName) Then
             m_objXmlTextWriter.WriteString("qualified_name")
         ElseIf type Is GetType(DateTime) Then
-            m_objXmlTextWriter.WriteString("12-12-2001")
+            m_objXmlTextWriter.WriteString(CStr(datatype.ChangeType(New DateTime(2001, 12, 12), GetType(String))))
         ElseIf type Is GetType(String) Then
             m_objXmlTextWriter.WriteString("ExampleString")
         ElseIf type Is GetType(ULong) Then

@@ -70,14 +70,16 @@ Public Class PreviewEditor
             OwnerForm.MyOptions.LastTipShown = lastTip
             OwnerForm.SaveOptions()
             args.AddParam("showTip", "", lastTip)
-            Dim writer As XmlTextWriter = New XmlTextWriter(strResult, Nothing)
-            xslt.Transform(doc, args, writer, New XmlUrlResolver)
-            m_ResultHTML = strResult
+            Using writer As XmlTextWriter = New XmlTextWriter(strResult, Nothing)
+                xslt.Transform(doc, args, writer, New XmlUrlResolver)
+                ' The page before and the empty temp file its name was made from are not needed any more.
+                If m_ResultHTML <> "" Then File.Delete(m_ResultHTML) : File.Delete(m_ResultHTML.Remove(m_ResultHTML.Length - 5))
+                m_ResultHTML = strResult
 
 
-            WBStartPage.Navigate(m_ResultHTML)
+                WBStartPage.Navigate(m_ResultHTML)
 
-            writer.Close()
+            End Using
         Catch ex As Exception
             RaiseEvent ErrorOcurred(ex, Nothing)
         End Try
@@ -181,6 +183,7 @@ Public Class PreviewEditor
                 LoadRecentFiles(False)
             End If
         Catch ex As Exception
+            RaiseEvent ErrorOcurred(ex, Nothing)
         End Try
     End Sub
     ''' <summary>
@@ -195,9 +198,10 @@ Public Class PreviewEditor
     End Sub
 
     Private Sub PreviewEditor_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
-        ' Saves the show/hide choice when the form closes.
+        ' Saves the show/hide choice and removes the start page files when the form closes.
         OwnerForm.MYOptions.ShowStartPage = ShowStartPage
         OwnerForm.SaveOptions()
+        If m_ResultHTML <> "" Then File.Delete(m_ResultHTML) : File.Delete(m_ResultHTML.Remove(m_ResultHTML.Length - 5))
     End Sub
 
     Public Event ErrorOcurred As Interfaces.IEditor.ErrorOcurredEventHandler Implements Interfaces.IEditor.ErrorOcurred

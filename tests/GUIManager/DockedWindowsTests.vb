@@ -60,4 +60,19 @@ Public Class DockedWindowsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PaneInAGroupPaneIsFoundAndNotAddedAgain()
+        Using host As New Form(), manager As New UltraDockManager()
+            manager.HostControl = host
+            Dim docked As New DockedWindows With {.UltraDockManager = manager}
+            Dim group As New DockableGroupPane()
+            group.Panes.Add(New DockableControlPane With {.Key = "A", .Control = New TextBox()})
+            manager.DockAreas.Add(DockedLocation.DockedBottom).Panes.Add(group)
+            Dim again = Panes("A")
+            docked.AddRange(again)
+            Assert.Equal(1, manager.DockAreas(0).Panes.Count)
+            Assert.Same(again(0).Control, CType(group.Panes(0), DockableControlPane).Control)
+        End Using
+    End Sub
+
 End Class

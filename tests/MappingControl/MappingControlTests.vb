@@ -63,6 +63,16 @@ Public Class MappingControlTests
     End Sub
 
     <Fact>
+    Public Sub TreeRaisesResizeWhenItsSizeChanges()
+        Using c As ctrlXSLEasy = NewControl()
+            Dim resized As Boolean = False
+            AddHandler c.trvSource.Resize, Sub() resized = True
+            c.trvSource.Width += 10
+            Assert.True(resized)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TransformRunsTheStylesheetOnTheSource()
         Dim dir As String = TempDir()
         File.WriteAllText(Path.Combine(dir, "s.xml"), SOURCE_XML)

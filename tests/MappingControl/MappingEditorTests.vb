@@ -81,6 +81,24 @@ Public Class MappingEditorTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub XsdWithARecursiveTypeGivesASampleXml()
+        Dim dir As String = MappingControlTests.TempDir()
+        Dim xsd As String = Path.Combine(dir, "forest.xsd")
+        File.WriteAllText(xsd, "<xs:schema xmlns:xs=""http://www.w3.org/2001/XMLSchema"">" &
+                               "<xs:element name=""forest""><xs:complexType><xs:sequence><xs:element ref=""tree""/></xs:sequence></xs:complexType></xs:element>" &
+                               "<xs:element name=""tree"" type=""node""/><xs:complexType name=""node""><xs:sequence>" &
+                               "<xs:element name=""branch"" type=""node"" minOccurs=""0"" maxOccurs=""unbounded""/></xs:sequence></xs:complexType></xs:schema>")
+        Dim xs As New MappingEditor.XSDSupport()
+        Using d As New DialogDriver(Sub(f As Form) CType(f, MappingEditor.frmRootElements).btnOk.PerformClick())
+            Assert.True(xs.GenerateXml(xsd, Path.Combine(dir, "forest.xml")))
+        End Using
+        ' the branch inside the tree is of the type being written, so it comes without content
+        Dim doc As New XmlDocument
+        doc.Load(Path.Combine(dir, "forest.xml"))
+        Assert.Equal("<forest><tree><branch /></tree></forest>", doc.DocumentElement.OuterXml)
+    End Sub
+
     Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
         Return o.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(o)
     End Function

@@ -149,7 +149,7 @@ namespace GUIManager
                                ((OnePaneStatus)(PanesStatus[Keys[i]])).Pinned = DCP.Pinned;
                             }
 
-                           DCP.Control.Visible = false;
+                           if (DCP.Control != null) DCP.Control.Visible = false;
                            DCP.Close();
                         }
 
@@ -179,7 +179,7 @@ namespace GUIManager
 
                     if (!DCP.Closed)
                     {
-                        DCP.Control.Visible = false;
+                        if (DCP.Control != null) DCP.Control.Visible = false;
                         DCP.Close();
                         if (PanesStatus.Contains(Key))
                         {
@@ -246,9 +246,10 @@ namespace GUIManager
             {
                 RetVal = false;
 
-                if (PanesColl == null || object.ReferenceEquals(PanesColl, GetBottomDockAreaPane().Panes))
+                // Without a collection the bottom dock area is searched; the recursive call passes a group pane's panes
+                PanesColl = PanesColl ?? GetBottomDockAreaPane().Panes;
                 {
-                    foreach (Infragistics.Win.UltraWinDock.DockablePaneBase ActDP in GetBottomDockAreaPane().Panes)
+                    foreach (Infragistics.Win.UltraWinDock.DockablePaneBase ActDP in PanesColl)
                     {
                         if (ActDP.GetType().Equals(typeof(Infragistics.Win.UltraWinDock.DockableControlPane)))
                         {
@@ -312,9 +313,9 @@ namespace GUIManager
                 if (!ActPaneStatus.Closed)
                 {
                      ((Infragistics.Win.UltraWinDock.DockablePaneBase)DCP).Closed = false;
-                     DCP.Control.Visible = false;
+                     if (DCP.Control != null) DCP.Control.Visible = false;
                      DCP.Control = Control;
-                     DCP.Control.Visible = true;
+                     if (DCP.Control != null) DCP.Control.Visible = true;
                 }
 
                 DCP = null;
@@ -440,7 +441,7 @@ namespace GUIManager
                     if(!DCP.IsVisible) 
                         DCP.Show();
                     
-                    DCP.Control.Visible = true;
+                    if (DCP.Control != null) DCP.Control.Visible = true;
                     DCP.IsSelectedTab = true;
 
                     if (!DCP.Pinned)
