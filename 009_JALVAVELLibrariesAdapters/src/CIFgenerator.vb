@@ -286,8 +286,9 @@ Friend Class CIFgenerator
                                 ' An index loop is used instead of For Each because the position
                                 ' of each child element is part of the check. Comments count
                                 ' for no position.
-                                For CurrentControl As Integer = 0 To CurrentBody.SelectNodes("*").Count - 1
-                                    CurrentChild = CurrentBody.SelectNodes("*").Item(CurrentControl)
+                                Dim BodyFields As XmlNodeList = CurrentBody.SelectNodes("*")
+                                For CurrentControl As Integer = 0 To BodyFields.Count - 1
+                                    CurrentChild = BodyFields.Item(CurrentControl)
                                     Select Case CurrentChild.Name
                                         Case "SupplierID"
                                             ' The first twelve fields are checked by position:
