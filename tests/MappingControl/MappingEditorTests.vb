@@ -99,6 +99,12 @@ Public Class MappingEditorTests
         Assert.Equal("<forest><tree><branch /></tree></forest>", doc.DocumentElement.OuterXml)
     End Sub
 
+    ' A combo of the editor's stylesheet parameters pane
+    Private Shared Function PaneCombo(ByVal ed As MappingEditor.MappingEditor, ByVal name As String) As Infragistics.Win.UltraWinEditors.UltraComboEditor
+        Dim pane As Object = ed.GetType().GetField("ctlStylesheetProperties", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ed)
+        Return CType(Member(pane, name), Infragistics.Win.UltraWinEditors.UltraComboEditor)
+    End Function
+
     Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
         Return o.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(o)
     End Function
@@ -109,8 +115,7 @@ Public Class MappingEditorTests
             Dim ed As MappingEditor.MappingEditor = host.NewEditor()
             ed.NewDocument("new document.xsl")
             ed.Document.IsChanged = False
-            Dim pane As Object = ed.GetType().GetField("ctlStylesheetProperties", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ed)
-            Dim combo As Infragistics.Win.UltraWinEditors.UltraComboEditor = CType(Member(pane, "UltraCmbMethod"), Infragistics.Win.UltraWinEditors.UltraComboEditor)
+            Dim combo As Infragistics.Win.UltraWinEditors.UltraComboEditor = PaneCombo(ed, "UltraCmbMethod")
             combo.SelectedIndex = combo.FindStringExact("html")
             Assert.Equal(XSL_Easy_Control.modMain.Metod.html, ed.CtrlXSLEasy1.Output_Metod)
             Assert.Contains("method=""html""", ed.CtrlXSLEasy1.CtrlXMLeditor1.WorkText)
@@ -142,9 +147,8 @@ Public Class MappingEditorTests
         Using host As New EditorHost()
             Dim ed As MappingEditor.MappingEditor = host.NewEditor()
             ed.NewDocument("new document.xsl")
-            Dim pane As Object = ed.GetType().GetField("ctlStylesheetProperties", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ed)
-            Dim method As Infragistics.Win.UltraWinEditors.UltraComboEditor = CType(Member(pane, "UltraCmbMethod"), Infragistics.Win.UltraWinEditors.UltraComboEditor)
-            Dim encoding As Infragistics.Win.UltraWinEditors.UltraComboEditor = CType(Member(pane, "UltraCmbEncoding"), Infragistics.Win.UltraWinEditors.UltraComboEditor)
+            Dim method As Infragistics.Win.UltraWinEditors.UltraComboEditor = PaneCombo(ed, "UltraCmbMethod")
+            Dim encoding As Infragistics.Win.UltraWinEditors.UltraComboEditor = PaneCombo(ed, "UltraCmbEncoding")
             method.SelectedIndex = method.FindStringExact("html")
             encoding.SelectedIndex = encoding.FindStringExact("UTF-16")
             ' a name not in the list (here none) is refused with a message
@@ -163,9 +167,8 @@ Public Class MappingEditorTests
         Using host As New EditorHost()
             Dim ed As MappingEditor.MappingEditor = host.NewEditor()
             ed.NewDocument("new document.xsl")
-            Dim pane As Object = ed.GetType().GetField("ctlStylesheetProperties", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ed)
             ' with no media type chosen the output has no extension to take, and the run fails
-            CType(Member(pane, "UltraCmbMediaType"), Infragistics.Win.UltraWinEditors.UltraComboEditor).SelectedIndex = -1
+            PaneCombo(ed, "UltraCmbMediaType").SelectedIndex = -1
             Dim errors As New List(Of Exception)
             AddHandler ed.ErrorOcurred, Sub(ex As Exception, info As Collection) errors.Add(ex)
             ed.ToolClick(host.Toolbars.Tools("mnuXSL_Transform"))
