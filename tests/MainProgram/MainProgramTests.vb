@@ -121,7 +121,7 @@ Public Class MainProgramTests
         Dim dir As String = MainWindow.TempDir()
         Dim cif As String = Path.Combine(dir, "out.cif")
         ' the wizard searches the program's own folder (here the runner's): the main program's build folder holds the CIF writer
-        Dim exeDir As String = Path.Combine(Path.GetDirectoryName(GetType(Wrapper).Assembly.Location), "..", "..", "..", "..", "013_xsleasy30", "src", "bin", "Debug", "net48")
+        Dim exeDir As String = Path.Combine(Path.GetDirectoryName(GetType(Wrapper).Assembly.Location), "..", "..", "..", "..", "src", "xsleasy30", "bin", "Debug", "net48")
         Assert.Contains(GetType(CIFWriter).FullName, New PlugginFinder().SearchPath(exeDir).Cast(Of ValidImpl)().Select(Function(v) v.ClassName))
         Using w As New MainWindow()
             w.Click(Nothing, "File", "New Stylesheet")
