@@ -156,7 +156,7 @@ Partial Public Class ctrlXSLEasy
         RefreshLinks()
     End Sub
 
-    ''' <summary>A source node dropped on a target node (or, in the boxes' part, on a box input) makes a link.</summary>
+    ''' <summary>A source node dropped on a target node (or on a box input) makes a link.</summary>
     Friend Sub Link_DragDrop(ByVal sender As Object, ByVal e As DragEventArgs) Handles trvDestination.DragDrop, pnlWorkArea.DragDrop
         If Not e.Data.GetDataPresent(GetType(TreeNode)) Then Exit Sub
         Dim node As TreeNode = CType(e.Data.GetData(GetType(TreeNode)), TreeNode)

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The mapping itself: layers with their links and boxes, selection, the mapping's undo, and the
-''' adapters. The layers and the hooks into loading and saving are here; links, boxes and adapters
-''' are filled in by their own parts, and until then these members do nothing.
+''' adapters. The layers and the hooks into loading and saving are here; links, boxes, editing and
+''' adapters lie in their own partial files.
 ''' </summary>
 Partial Public Class ctrlXSLEasy
 

@@ -73,7 +73,7 @@ Partial Public Class ctrlXSLEasy
     Private m_ActiveTreeView As ActTreeView = ActTreeView.eSourceTree
     Private m_FocusedForHelp As E_Focus_HELPCASES = E_Focus_HELPCASES.eXSLStudio
     Private m_CollapseSidePanelsBeforeSwitch As Boolean
-    ' other settings kept for the parts that use them
+    ' other settings
     Private m_DataSource As DType = DType.xDoc
     Private m_ExternalProcessors As Boolean
     Private m_UsedProcessor As ProcessorType = ProcessorType.ALLIANCE_2_0
