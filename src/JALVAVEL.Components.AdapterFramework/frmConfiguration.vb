@@ -305,7 +305,6 @@ Public Class frmConfiguration
                     Directory.SetCurrentDirectory(Path.GetDirectoryName(lblPathToSave.Text))
 
                     Dim Config As Object
-                    Dim resultDocument As XmlDocument
                     Config = m_CurrentAdapter.instance.GetConfiguration
                     ' OpenFile opens the path held in FileName, so FileName is set first.
                     SaveFileDialog1.FileName = lblPathToSave.Text
@@ -314,8 +313,7 @@ Public Class frmConfiguration
                     ' the file, and only then run.
                     m_CurrentAdapter.instance.Init(Config)
 
-                    resultDocument = m_CurrentAdapter.instance.PerformAction(Nothing)
-                    XMLResult = resultDocument
+                    XMLResult = m_CurrentAdapter.instance.PerformAction(Nothing)
                     DialogResult = DialogResult.OK
                     Close()
                     Directory.SetCurrentDirectory(currentDir)
