@@ -74,7 +74,7 @@ namespace JALVAVEL.Libraries.Common.Encoding
             foreach (int Codepage in TestedEncodings)
             {
                 if (this.HasEncodingPreamble(data, Codepage))
-                    return (int)Codepage;
+                    return Codepage;
             }
 
             // No encoding preamble - detecting encoding from XML declaration
@@ -133,7 +133,7 @@ namespace JALVAVEL.Libraries.Common.Encoding
         {
             foreach (int Codepage in TestedEncodings)
             {
-                if (this.HasEncodingPreamble(data, (int)Codepage))
+                if (this.HasEncodingPreamble(data, Codepage))
                 {
                     System.Text.Encoding Encoding = System.Text.Encoding.GetEncoding(Codepage);
                     byte[] Preamble = Encoding.GetPreamble();
@@ -223,7 +223,7 @@ namespace JALVAVEL.Libraries.Common.Encoding
                     // codepages. Any other declared encoding falls back to the default.
                     foreach (int Codepage in TestedEncodings)
                     {
-                        if ((int)Codepage == DecodingEncoding.CodePage)
+                        if (Codepage == DecodingEncoding.CodePage)
                         {
                             defaultEncodingCodePage = DecodingEncoding.CodePage;
                             break;
