@@ -12,10 +12,7 @@ namespace JALVAVEL.Libraries.Common
         {
             FromFile = 1,
             FromString = 2,
-            FromBytes = 3,
-            // The same sources under the names the editors use.
-            UseSchemaValidation = FromBytes, LoadEditor = FromBytes, eLoadXMLFromStream = FromBytes,
-            eLoadXMLFromString = FromString
+            FromBytes = 3
         }
         /// <summary>
         /// Process-wide switch shared by all callers. When true, loading goes straight through

@@ -62,7 +62,7 @@ Partial Public Class MappingEditor
 
             ' A file that fails to load is handed to the XML editor through EditXMLDocument, and
             ' False is returned; the Finally block still resets the status text.
-            If (XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.LoadEditor, DocumentValue.XML, "", "", False, Bytes) = False) Then
+            If (XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.FromBytes, DocumentValue.XML, "", "", False, Bytes) = False) Then
                 MsgBox("The file is not well formed. It will be opened in XML Editor instead." & Chr(13) & Chr(10) & " Please correct the file manually and then reopen the transformation.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "")
                 RaiseEvent EditXMLDocument(FileName)
 

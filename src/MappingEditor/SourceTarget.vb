@@ -68,7 +68,7 @@ Public Class SourceTarget
 						' A load failure is swallowed here so the user is prompted instead.
 						Try
 							Dim myData As Byte() = My.Computer.FileSystem.ReadAllBytes(sourceRootNode)
-							XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.eLoadXMLFromStream, xmlFileContent, "", "", True, myData)
+							XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.FromBytes, xmlFileContent, "", "", True, myData)
 							destinationFilename = sourceRootNode
 							GetDestination = True
 						Catch
@@ -93,7 +93,7 @@ Public Class SourceTarget
 						' the load throws.
 						destinationFilename = fileName
 						blnDestChanged = True
-						XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.eLoadXMLFromStream, xmlFileContent, "", "", True, myData)
+						XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.FromBytes, xmlFileContent, "", "", True, myData)
 						GetDestination = True
 					Catch ex As Exception
 						MsgBox(String.Format("The file '{0}' is not valid XML Document.)", fileName, ex.Message), MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Invalid file...")
@@ -138,7 +138,7 @@ Public Class SourceTarget
 					If IO.File.Exists(sourceRootNode) Then
 						Try
 							Dim myData As Byte() = My.Computer.FileSystem.ReadAllBytes(sourceRootNode)
-							XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.eLoadXMLFromStream, xmlFileContent, "", "", True, myData)
+							XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.FromBytes, xmlFileContent, "", "", True, myData)
 							sourceFilename = sourceRootNode
 							GetSource = True
 						Catch
@@ -157,7 +157,7 @@ Public Class SourceTarget
 						Dim myData As Byte() = My.Computer.FileSystem.ReadAllBytes(fileName)
 						blnSourceChanged = True
 						sourceFilename = fileName
-						XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.eLoadXMLFromStream, xmlFileContent, "", "", True, myData)
+						XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.FromBytes, xmlFileContent, "", "", True, myData)
 						GetSource = True
 					Catch ex As Exception
 						MsgBox(String.Format("The file '{0}' is not valid XML Document.)", fileName, ex.Message), MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Invalid file...")
@@ -216,9 +216,9 @@ Public Class SourceTarget
 				' Parsed into a scratch document first, so the caller's XMLDocument is loaded only
 				' from content that parsed.
 				Dim xmlDoc As New XmlDocument
-				If XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.eLoadXMLFromStream, xmlDoc, "", "", True, FileContent) Then
+				If XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.FromBytes, xmlDoc, "", "", True, FileContent) Then
 					Dim sData As String = xmlDoc.OuterXml
-					XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.eLoadXMLFromString, XMLDocument, sData, "", True, Nothing)
+					XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.FromString, XMLDocument, sData, "", True, Nothing)
 					FullFileName = sFilename
 					LoadDocument_Source = True
 				End If
@@ -271,9 +271,9 @@ Public Class SourceTarget
 				If XMLDocument Is Nothing Then XMLDocument = New XmlDocument
 				XMLDocument.PreserveWhitespace = True
 				Dim xmlDoc As New XmlDocument
-				If XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.eLoadXMLFromStream, xmlDoc, "", "", True, FileContent) Then
+				If XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.FromBytes, xmlDoc, "", "", True, FileContent) Then
 					Dim sData As String = xmlDoc.OuterXml
-					XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.eLoadXMLFromString, XMLDocument, sData, "", True, Nothing)
+					XMLSupport.LoadValidXMLDocument(XMLSupport.LoadXMLWithoutValidationEnum.FromString, XMLDocument, sData, "", True, Nothing)
 					FullFileName = sFilename
 					LoadDocument_Destination = True
 				End If

@@ -99,7 +99,7 @@ Public Class XMLEditor
             readbuffer = My.Computer.FileSystem.ReadAllBytes(FileName)
             ' Validation is attempted first. A False result does not fail the load. The bytes are
             ' then decoded as plain text in the other branch.
-            bLoad = LoadValidXMLDocument(LoadXMLWithoutValidationEnum.UseSchemaValidation, Document.XML, "", "", False, readbuffer)
+            bLoad = LoadValidXMLDocument(LoadXMLWithoutValidationEnum.FromBytes, Document.XML, "", "", False, readbuffer)
             If bLoad = False Then
                 With Document
                     .FullFilename = FileName
