@@ -150,7 +150,7 @@ Public Class TreeViewWithPaint : Inherits System.Windows.Forms.TreeView
                 Dim updateRect As Win32.RECT
                 Win32.GetUpdateRect(message.HWnd, updateRect, False)
 
-                ' Drawing method 3: BeginPaint resets the Update-Rect, that's why we take
+                ' BeginPaint resets the Update-Rect, that's why we take
                 ' the Update-Rect with GetUpdateRect before we call BeginPaint.
                 Dim ps As New Win32.PAINTSTRUCT
                 Dim hdc As IntPtr = Win32.BeginPaint(message.HWnd, ps)
@@ -165,13 +165,13 @@ Public Class TreeViewWithPaint : Inherits System.Windows.Forms.TreeView
                 'The WM_PRINTCLIENT-Message imitates the WM_PAINT-Message
                 Dim m As System.Windows.Forms.Message = System.Windows.Forms.Message.Create(Me.Handle, WM_PRINTCLIENT, internalDC, IntPtr.Zero)
 
-                ' Drawing method 2: We call the default WndProc Method
+                ' We call the default WndProc Method
                 Me.DefWndProc(m)
 
                 'We release the hDC
                 internalGraphics.ReleaseHdc(internalDC)
 
-                ' Drawing method 4: We raise the Paint event with the internal Graphics
+                ' We raise the Paint event with the internal Graphics
                 RaiseEvent Paint(Me, New PaintEventArgs(internalGraphics, Rectangle.FromLTRB(updateRect.left, updateRect.top, updateRect.right, updateRect.bottom)))
 
                 'After the "normal" Drawing, we copy the Bitmap from 'internalGraphics' to 'g1'
