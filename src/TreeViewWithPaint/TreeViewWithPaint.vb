@@ -157,7 +157,7 @@ Public Class TreeViewWithPaint : Inherits System.Windows.Forms.TreeView
 
                 ' The internal HDC must be released before the Paint event, because the Graphics
                 ' cannot draw while its HDC is out.
-                Dim g1 As Graphics = Graphics.FromHdc(hdc)
+                Dim screenGraphics As Graphics = Graphics.FromHdc(hdc)
 
                 'We store the INternalGraphics hDC
                 Dim internalDC As IntPtr = internalGraphics.GetHdc()
@@ -174,9 +174,9 @@ Public Class TreeViewWithPaint : Inherits System.Windows.Forms.TreeView
                 ' We raise the Paint event with the internal Graphics
                 RaiseEvent Paint(Me, New PaintEventArgs(internalGraphics, Rectangle.FromLTRB(updateRect.left, updateRect.top, updateRect.right, updateRect.bottom)))
 
-                'After the "normal" Drawing, we copy the Bitmap from 'internalGraphics' to 'g1'
-                g1.DrawImage(internalBitmap, 0, 0)
-                g1.Dispose()
+                'After the "normal" Drawing, we copy the Bitmap from 'internalGraphics' to 'screenGraphics'
+                screenGraphics.DrawImage(internalBitmap, 0, 0)
+                screenGraphics.Dispose()
                 Win32.EndPaint(message.HWnd, ps)
                 ' The base WndProc is skipped so it does not paint over the copied bitmap.
                 ' BeginPaint and EndPaint already validated the region.
