@@ -11,7 +11,7 @@ using global::System.Runtime.CompilerServices;
 
 #endregion
 
-namespace GUIManager. My
+namespace GUIManager.My
 {
     [global::Microsoft.VisualBasic.HideModuleNameAttribute()]
     [global::Microsoft.VisualBasic.CompilerServices.StandardModuleAttribute()]
