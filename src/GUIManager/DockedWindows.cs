@@ -78,8 +78,8 @@ namespace GUIManager
                             }
                         }
 
-                        Infragistics.Win.UltraWinDock.DockablePanesCollection Null = null;
-                        if (ControlPaneExists(PaneParams[i].Key, ref ActDockAreaPane, ref Null))
+                        Infragistics.Win.UltraWinDock.DockablePanesCollection PanesColl = null;
+                        if (ControlPaneExists(PaneParams[i].Key, ref ActDockAreaPane, ref PanesColl))
                         {
                             RefreshExistingPane(ActDockAreaPane, PaneParams[i].Key, PaneParams[i].Control);
                         }
@@ -127,8 +127,8 @@ namespace GUIManager
             {
                 for (i = 0; i <= Keys.GetUpperBound(0); i++)
                 {
-                    Infragistics.Win.UltraWinDock.DockablePanesCollection Null = null;
-                    if (ControlPaneExists(Keys[i], ref ActDockAreaPane, ref Null))
+                    Infragistics.Win.UltraWinDock.DockablePanesCollection PanesColl = null;
+                    if (ControlPaneExists(Keys[i], ref ActDockAreaPane, ref PanesColl))
                     {
                         this.PaneHeight = ActDockAreaPane.Size.Height;
 
@@ -171,8 +171,8 @@ namespace GUIManager
             try
             {
 
-                Infragistics.Win.UltraWinDock.DockablePanesCollection Null = null;
-                if (ControlPaneExists(Key, ref ActDockAreaPane, ref Null))
+                Infragistics.Win.UltraWinDock.DockablePanesCollection PanesColl = null;
+                if (ControlPaneExists(Key, ref ActDockAreaPane, ref PanesColl))
                 {
                     Infragistics.Win.UltraWinDock.DockablePanesCollection Panes = ActDockAreaPane.Panes;
                     DCP = this.GetControlPane(ref Panes, Key);
@@ -209,9 +209,9 @@ namespace GUIManager
                 ActDockAreaPane = null;
                 Added = false;
 
-                foreach (Infragistics.Win.UltraWinDock.DockAreaPane ActDockAreaPane_loopVariable in UltraDockManagerValue.DockAreas)
+                foreach (Infragistics.Win.UltraWinDock.DockAreaPane DockArea in UltraDockManagerValue.DockAreas)
                 {
-                    ActDockAreaPane = ActDockAreaPane_loopVariable;
+                    ActDockAreaPane = DockArea;
                     if (ActDockAreaPane.DockedLocation == Infragistics.Win.UltraWinDock.DockedLocation.DockedBottom)
                     {
                         Added = true;
@@ -433,8 +433,8 @@ namespace GUIManager
             {
                 Infragistics.Win.UltraWinDock.DockAreaPane ActDockAreaPane = null;
                
-                Infragistics.Win.UltraWinDock.DockablePanesCollection Null = null;
-                if (ControlPaneExists(Key, ref ActDockAreaPane, ref Null))
+                Infragistics.Win.UltraWinDock.DockablePanesCollection PanesColl = null;
+                if (ControlPaneExists(Key, ref ActDockAreaPane, ref PanesColl))
                 {
                     Infragistics.Win.UltraWinDock.DockablePanesCollection Panes = ActDockAreaPane.Panes;
                     DCP = this.GetControlPane(ref Panes, Key);
