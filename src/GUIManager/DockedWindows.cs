@@ -312,7 +312,7 @@ namespace GUIManager
 
                 if (!ActPaneStatus.Closed)
                 {
-                     ((Infragistics.Win.UltraWinDock.DockablePaneBase)DCP).Closed = false;
+                     DCP.Closed = false;
                      if (DCP.Control != null) DCP.Control.Visible = false;
                      DCP.Control = Control;
                      if (DCP.Control != null) DCP.Control.Visible = true;
@@ -390,7 +390,7 @@ namespace GUIManager
                 DCP.Text = Text;
                 DCP.TextTab = TabText;
 
-                Infragistics.Win.UltraWinDock.PaneSettings Settings = ((Infragistics.Win.UltraWinDock.DockablePaneBase)DCP).Settings;
+                Infragistics.Win.UltraWinDock.PaneSettings Settings = DCP.Settings;
                 Settings.AllowFloating = Infragistics.Win.DefaultableBoolean.False;
                 Settings.AllowDragging = Infragistics.Win.DefaultableBoolean.False;
                 Settings.AllowDockLeft = Infragistics.Win.DefaultableBoolean.False;
@@ -413,7 +413,7 @@ namespace GUIManager
                 }
 
                 // default size
-                ((Infragistics.Win.UltraWinDock.DockablePaneBase)DAP).Size = new Size(((Infragistics.Win.UltraWinDock.DockablePaneBase)ActDockAreaPane).Size.Width, PaneHeight);
+                DAP.Size = new Size(ActDockAreaPane.Size.Width, PaneHeight);
                 ActDockAreaPane = null;
 
             }
