@@ -293,8 +293,6 @@ namespace GUIManager
 
             try
             {
-                Infragistics.Win.UltraWinDock.DockAreaPane RefreshedPane = ActDockAreaPane;
-
                 // Retrieve and save status
                 Infragistics.Win.UltraWinDock.DockablePanesCollection Panes = ActDockAreaPane.Panes;
                 NewDockableControlPane = this.GetControlPane(ref Panes, Key);
@@ -319,7 +317,6 @@ namespace GUIManager
                 }
 
                 DCP = null;
-                RefreshedPane = null;
             }
             catch (Exception ex)
             {
@@ -373,8 +370,6 @@ namespace GUIManager
 
             try
             {
-                Infragistics.Win.UltraWinDock.DockAreaPane DAP = ActDockAreaPane;
-
                 // create new pane
                 NewDockableControlPane = new Infragistics.Win.UltraWinDock.DockableControlPane();
 
@@ -413,7 +408,7 @@ namespace GUIManager
                 }
 
                 // default size
-                DAP.Size = new Size(ActDockAreaPane.Size.Width, PaneHeight);
+                ActDockAreaPane.Size = new Size(ActDockAreaPane.Size.Width, PaneHeight);
                 ActDockAreaPane = null;
 
             }
