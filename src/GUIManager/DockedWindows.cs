@@ -202,25 +202,25 @@ namespace GUIManager
 
             Infragistics.Win.UltraWinDock.DockAreaPane result;
             Infragistics.Win.UltraWinDock.DockAreaPane ActDockAreaPane;
-            bool Added;
+            bool Found;
 
             try
             {
                 ActDockAreaPane = null;
-                Added = false;
+                Found = false;
 
                 foreach (Infragistics.Win.UltraWinDock.DockAreaPane DockArea in UltraDockManagerValue.DockAreas)
                 {
                     ActDockAreaPane = DockArea;
                     if (ActDockAreaPane.DockedLocation == Infragistics.Win.UltraWinDock.DockedLocation.DockedBottom)
                     {
-                        Added = true;
+                        Found = true;
                         break;
                     }
                 }
 
                 // If no DockAreaPane for this corner, create it
-                if (!Added)
+                if (!Found)
                 {
                     ActDockAreaPane = UltraDockManagerValue.DockAreas.Add(Infragistics.Win.UltraWinDock.DockedLocation.DockedBottom);
                     ActDockAreaPane.ChildPaneStyle = Infragistics.Win.UltraWinDock.ChildPaneStyle.TabGroup;
