@@ -45,7 +45,7 @@ Public Class PreviewEditor
             m_RecentFiles.autoSave = True
             m_RecentFiles.limit = 5
             ' XPathDocument needs an existing file, so an empty list is written first.
-            If Not File.Exists((m_RecentFiles.getRecentFilePath)) Then m_RecentFiles.write()
+            If Not File.Exists(m_RecentFiles.getRecentFilePath) Then m_RecentFiles.write()
             Dim doc As XPathDocument = New XPathDocument(m_RecentFiles.getRecentFilePath)
             ' The ".html" suffix is required. The Navigating handler lets only URLs ending in
             ' ".html" load, so without it the generated page itself would be cancelled and raised
