@@ -78,8 +78,8 @@ namespace GUIManager
                             }
                         }
 
-                        Infragistics.Win.UltraWinDock.DockablePanesCollection Null = null;
-                        if (ControlPaneExists(PaneParams[i].Key, ref ActDockAreaPane, ref Null))
+                        Infragistics.Win.UltraWinDock.DockablePanesCollection PanesColl = null;
+                        if (ControlPaneExists(PaneParams[i].Key, ref ActDockAreaPane, ref PanesColl))
                         {
                             RefreshExistingPane(ActDockAreaPane, PaneParams[i].Key, PaneParams[i].Control);
                         }
@@ -127,8 +127,8 @@ namespace GUIManager
             {
                 for (i = 0; i <= Keys.GetUpperBound(0); i++)
                 {
-                    Infragistics.Win.UltraWinDock.DockablePanesCollection Null = null;
-                    if (ControlPaneExists(Keys[i], ref ActDockAreaPane, ref Null))
+                    Infragistics.Win.UltraWinDock.DockablePanesCollection PanesColl = null;
+                    if (ControlPaneExists(Keys[i], ref ActDockAreaPane, ref PanesColl))
                     {
                         this.PaneHeight = ActDockAreaPane.Size.Height;
 
@@ -171,8 +171,8 @@ namespace GUIManager
             try
             {
 
-                Infragistics.Win.UltraWinDock.DockablePanesCollection Null = null;
-                if (ControlPaneExists(Key, ref ActDockAreaPane, ref Null))
+                Infragistics.Win.UltraWinDock.DockablePanesCollection PanesColl = null;
+                if (ControlPaneExists(Key, ref ActDockAreaPane, ref PanesColl))
                 {
                     Infragistics.Win.UltraWinDock.DockablePanesCollection Panes = ActDockAreaPane.Panes;
                     DCP = this.GetControlPane(ref Panes, Key);
@@ -202,25 +202,25 @@ namespace GUIManager
 
             Infragistics.Win.UltraWinDock.DockAreaPane result;
             Infragistics.Win.UltraWinDock.DockAreaPane ActDockAreaPane;
-            bool Added;
+            bool Found;
 
             try
             {
                 ActDockAreaPane = null;
-                Added = false;
+                Found = false;
 
-                foreach (Infragistics.Win.UltraWinDock.DockAreaPane ActDockAreaPane_loopVariable in UltraDockManagerValue.DockAreas)
+                foreach (Infragistics.Win.UltraWinDock.DockAreaPane DockArea in UltraDockManagerValue.DockAreas)
                 {
-                    ActDockAreaPane = ActDockAreaPane_loopVariable;
+                    ActDockAreaPane = DockArea;
                     if (ActDockAreaPane.DockedLocation == Infragistics.Win.UltraWinDock.DockedLocation.DockedBottom)
                     {
-                        Added = true;
+                        Found = true;
                         break;
                     }
                 }
 
                 // If no DockAreaPane for this corner, create it
-                if (!Added)
+                if (!Found)
                 {
                     ActDockAreaPane = UltraDockManagerValue.DockAreas.Add(Infragistics.Win.UltraWinDock.DockedLocation.DockedBottom);
                     ActDockAreaPane.ChildPaneStyle = Infragistics.Win.UltraWinDock.ChildPaneStyle.TabGroup;
@@ -293,8 +293,6 @@ namespace GUIManager
 
             try
             {
-                Infragistics.Win.UltraWinDock.DockAreaPane RefreshedPane = ActDockAreaPane;
-
                 // Retrieve and save status
                 Infragistics.Win.UltraWinDock.DockablePanesCollection Panes = ActDockAreaPane.Panes;
                 NewDockableControlPane = this.GetControlPane(ref Panes, Key);
@@ -312,14 +310,13 @@ namespace GUIManager
 
                 if (!ActPaneStatus.Closed)
                 {
-                     ((Infragistics.Win.UltraWinDock.DockablePaneBase)DCP).Closed = false;
+                     DCP.Closed = false;
                      if (DCP.Control != null) DCP.Control.Visible = false;
                      DCP.Control = Control;
                      if (DCP.Control != null) DCP.Control.Visible = true;
                 }
 
                 DCP = null;
-                RefreshedPane = null;
             }
             catch (Exception ex)
             {
@@ -373,8 +370,6 @@ namespace GUIManager
 
             try
             {
-                Infragistics.Win.UltraWinDock.DockAreaPane DAP = ActDockAreaPane;
-
                 // create new pane
                 NewDockableControlPane = new Infragistics.Win.UltraWinDock.DockableControlPane();
 
@@ -390,7 +385,7 @@ namespace GUIManager
                 DCP.Text = Text;
                 DCP.TextTab = TabText;
 
-                Infragistics.Win.UltraWinDock.PaneSettings Settings = ((Infragistics.Win.UltraWinDock.DockablePaneBase)DCP).Settings;
+                Infragistics.Win.UltraWinDock.PaneSettings Settings = DCP.Settings;
                 Settings.AllowFloating = Infragistics.Win.DefaultableBoolean.False;
                 Settings.AllowDragging = Infragistics.Win.DefaultableBoolean.False;
                 Settings.AllowDockLeft = Infragistics.Win.DefaultableBoolean.False;
@@ -413,7 +408,7 @@ namespace GUIManager
                 }
 
                 // default size
-                ((Infragistics.Win.UltraWinDock.DockablePaneBase)DAP).Size = new Size(((Infragistics.Win.UltraWinDock.DockablePaneBase)ActDockAreaPane).Size.Width, PaneHeight);
+                ActDockAreaPane.Size = new Size(ActDockAreaPane.Size.Width, PaneHeight);
                 ActDockAreaPane = null;
 
             }
@@ -433,8 +428,8 @@ namespace GUIManager
             {
                 Infragistics.Win.UltraWinDock.DockAreaPane ActDockAreaPane = null;
                
-                Infragistics.Win.UltraWinDock.DockablePanesCollection Null = null;
-                if (ControlPaneExists(Key, ref ActDockAreaPane, ref Null))
+                Infragistics.Win.UltraWinDock.DockablePanesCollection PanesColl = null;
+                if (ControlPaneExists(Key, ref ActDockAreaPane, ref PanesColl))
                 {
                     Infragistics.Win.UltraWinDock.DockablePanesCollection Panes = ActDockAreaPane.Panes;
                     DCP = this.GetControlPane(ref Panes, Key);

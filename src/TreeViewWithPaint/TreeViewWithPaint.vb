@@ -150,14 +150,14 @@ Public Class TreeViewWithPaint : Inherits System.Windows.Forms.TreeView
                 Dim updateRect As Win32.RECT
                 Win32.GetUpdateRect(message.HWnd, updateRect, False)
 
-                ' Drawing method 3: BeginPaint resets the Update-Rect, that's why we take
+                ' BeginPaint resets the Update-Rect, that's why we take
                 ' the Update-Rect with GetUpdateRect before we call BeginPaint.
                 Dim ps As New Win32.PAINTSTRUCT
                 Dim hdc As IntPtr = Win32.BeginPaint(message.HWnd, ps)
 
                 ' The internal HDC must be released before the Paint event, because the Graphics
                 ' cannot draw while its HDC is out.
-                Dim g1 As Graphics = Graphics.FromHdc(hdc)
+                Dim screenGraphics As Graphics = Graphics.FromHdc(hdc)
 
                 'We store the INternalGraphics hDC
                 Dim internalDC As IntPtr = internalGraphics.GetHdc()
@@ -165,18 +165,18 @@ Public Class TreeViewWithPaint : Inherits System.Windows.Forms.TreeView
                 'The WM_PRINTCLIENT-Message imitates the WM_PAINT-Message
                 Dim m As System.Windows.Forms.Message = System.Windows.Forms.Message.Create(Me.Handle, WM_PRINTCLIENT, internalDC, IntPtr.Zero)
 
-                ' Drawing method 2: We call the default WndProc Method
+                ' We call the default WndProc Method
                 Me.DefWndProc(m)
 
                 'We release the hDC
                 internalGraphics.ReleaseHdc(internalDC)
 
-                ' Drawing method 4: We raise the Paint event with the internal Graphics
+                ' We raise the Paint event with the internal Graphics
                 RaiseEvent Paint(Me, New PaintEventArgs(internalGraphics, Rectangle.FromLTRB(updateRect.left, updateRect.top, updateRect.right, updateRect.bottom)))
 
-                'After the "normal" Drawing, we copy the Bitmap from 'internalGraphics' to 'g1'
-                g1.DrawImage(internalBitmap, 0, 0)
-                g1.Dispose()
+                'After the "normal" Drawing, we copy the Bitmap from 'internalGraphics' to 'screenGraphics'
+                screenGraphics.DrawImage(internalBitmap, 0, 0)
+                screenGraphics.Dispose()
                 Win32.EndPaint(message.HWnd, ps)
                 ' The base WndProc is skipped so it does not paint over the copied bitmap.
                 ' BeginPaint and EndPaint already validated the region.
