@@ -56,7 +56,7 @@ Partial Public Class MappingEditor
 		' nearly every tool is enabled and the Undo, Redo, Find, GoTo and Delete items keep
 		' whatever state they had before.
 		Select Case CtrlXSLEasy1.XSLView
-			Case XSL_Easy_Control.modMain.E_XSLView.Association
+			Case XSL_Easy_Control.modMain.E_XSLView.eBoth
 				ctlStylesheetProperties.Enabled = True
 				ctlProperties.Enabled = True
 
@@ -158,7 +158,7 @@ Partial Public Class MappingEditor
 				UltraToolbarManagerValue.Tools("mnuXSL_CheckWellformedness").SharedProps.Enabled = False
 				UltraToolbarManagerValue.Tools("mnuXSL_Validate").SharedProps.Enabled = False
 
-			Case XSL_Easy_Control.modMain.E_XSLView.XSL
+			Case XSL_Easy_Control.modMain.E_XSLView.eCodeView
 				With Me
 					ctlStylesheetProperties.Enabled = False
 					ctlProperties.Enabled = False
@@ -268,9 +268,9 @@ Partial Public Class MappingEditor
 					UltraToolbarManagerValue.Tools("mnuXSL_Validate").SharedProps.Enabled = True
 				End With
 
-			' The result view is read-only. Every edit, undo, find and go-to command is
+			' The display view is read-only. Every edit, undo, find and go-to command is
 			' disabled, as are the layer tools and the property panes.
-			Case XSL_Easy_Control.modMain.E_XSLView.Result
+			Case XSL_Easy_Control.modMain.E_XSLView.eCodeWorkView
 				With Me
 					ctlProperties.Enabled = False
 					ctlStylesheetProperties.Enabled = False

@@ -22,9 +22,9 @@ Partial Public Class MappingEditor
             ' so the control and the tools must exist before assignment.
             UltraToolbarManagerValue = Value
 
-            ' Both hide menu items are enabled only while the control shows View_HideSource; any
+            ' Both hide menu items are enabled only while the control shows the code view; any
             ' other view disables both, so they always switch together.
-            If CtrlXSLEasy1.XSLView = COMMON_CONSTANTS.ViewNodeCase.View_HideSource Then
+            If CtrlXSLEasy1.XSLView = E_XSLView.eCodeView Then
                 UltraToolbarManagerValue.Tools("mnuView_SourceNone").SharedProps.Enabled = True
                 UltraToolbarManagerValue.Tools("mnuView_TargetNone").SharedProps.Enabled = True
             Else

@@ -45,7 +45,7 @@ Partial Public Class MappingEditor
                     End If
                     btnView_SourcePreview = Nothing
 
-                Case XSL_Easy_Control.modMain.ActivIs.eBrowse
+                Case XSL_Easy_Control.modMain.ActivIs.ePreview
                     btnView_SourceTree = mnuTools.Item("mnuView_SourceTree")
                     If btnView_SourceTree.Checked = True Then
                         btnView_SourceTree.Checked = False
@@ -72,7 +72,7 @@ Partial Public Class MappingEditor
                     End If
                     btnView_TargetPreview = Nothing
 
-                Case XSL_Easy_Control.modMain.ActivIs.eBrowse
+                Case XSL_Easy_Control.modMain.ActivIs.ePreview
                     btnView_TargetTree = mnuTools.Item("mnuView_TargetTree")
                     If btnView_TargetTree.Checked = True Then
                         btnView_TargetTree.Checked = False
@@ -144,7 +144,7 @@ Partial Public Class MappingEditor
         Dim btnView_TargetPreview As Infragistics.Win.UltraWinToolbars.StateButtonTool
 
         ' The collapsed state is saved to the settings only in the XSL text view.
-        If Me.CtrlXSLEasy1.XSLView = XSL_Easy_Control.modMain.XSLView.eXSLText Then
+        If Me.CtrlXSLEasy1.XSLView = XSL_Easy_Control.modMain.E_XSLView.eCodeView Then
             Me.MapperSettings.Configuration.TargetPanel_Collapsed = Collapsed
         End If
         If Not IsNothing(Me.UltraToolbarManager) Then
@@ -189,7 +189,7 @@ Partial Public Class MappingEditor
                             End If
                             btnView_TargetPreview = Nothing
 
-                        Case XSL_Easy_Control.modMain.ActivIs.eBrowse
+                        Case XSL_Easy_Control.modMain.ActivIs.ePreview
                             btnView_TargetTree = Me.UltraToolbarManager.Tools("mnuView_TargetTree")
                             If btnView_TargetTree.Checked = True Then
                                 btnView_TargetTree.Checked = False
@@ -341,7 +341,7 @@ Partial Public Class MappingEditor
     Private Sub CtrlXSLEasy1_PasteStatusChanged(ByVal canPaste As Boolean) Handles CtrlXSLEasy1.PasteStatusChanged
         ' Paste state is taken from the control only in the XSL text view. In other views the
         ' menu keeps its current state.
-        If Me.CtrlXSLEasy1.XSLView = XSL_Easy_Control.modMain.XSLView.eXSLText Then
+        If Me.CtrlXSLEasy1.XSLView = XSL_Easy_Control.modMain.E_XSLView.eCodeView Then
             Me.UltraToolbarManagerValue.Tools("mnuEdit_Paste").SharedProps.Enabled = canPaste
         End If
     End Sub
@@ -355,7 +355,7 @@ Partial Public Class MappingEditor
             Me.UltraToolbarManagerValue.Tools("mnuEdit_Predicate").SharedProps.Enabled = Me.CtrlXSLEasy1.PredicatesEnabled
             ' Delete is enabled unless no item is selected. SelectionChanged also sets Delete
             ' from the text selection length, so whichever event fires last decides.
-            Me.UltraToolbarManagerValue.Tools("mnuEdit_Delete").SharedProps.Enabled = Not (SelectedItem = XSL_Easy_Control.modMain.SelItem.eXSL_NotDefined)
+            Me.UltraToolbarManagerValue.Tools("mnuEdit_Delete").SharedProps.Enabled = Not (SelectedItem = XSL_Easy_Control.modMain.SelItem.NONE)
         End If
         FillDataIntoPropertyGrid(SelectedItem)
     End Sub
@@ -401,7 +401,7 @@ Partial Public Class MappingEditor
         Dim btnView_SourceTree As Infragistics.Win.UltraWinToolbars.StateButtonTool
         Dim btnView_SourcePreview As Infragistics.Win.UltraWinToolbars.StateButtonTool
 
-        If Me.CtrlXSLEasy1.XSLView = XSL_Easy_Control.modMain.XSLView.eXSLText Then
+        If Me.CtrlXSLEasy1.XSLView = XSL_Easy_Control.modMain.E_XSLView.eCodeView Then
             Me.MapperSettings.Configuration.SourcePanel_Collapsed = Collapsed
         End If
         If Not IsNothing(Me.UltraToolbarManager) Then
@@ -443,7 +443,7 @@ Partial Public Class MappingEditor
                             End If
                             btnView_SourcePreview = Nothing
 
-                        Case XSL_Easy_Control.modMain.ActivIs.eBrowse
+                        Case XSL_Easy_Control.modMain.ActivIs.ePreview
                             btnView_SourceTree = Me.UltraToolbarManager.Tools("mnuView_SourceTree")
                             If btnView_SourceTree.Checked = True Then
                                 btnView_SourceTree.Checked = False
@@ -528,7 +528,7 @@ Partial Public Class MappingEditor
 
     Private Sub CtrlXSLEasy1_TextSelectionChanged(ByVal isSelected As Boolean) Handles CtrlXSLEasy1.TextSelectionChanged
         ' As with Paste, the text selection drives Cut and Copy only in the XSL text view.
-        If Me.CtrlXSLEasy1.XSLView = XSL_Easy_Control.modMain.XSLView.eXSLText Then
+        If Me.CtrlXSLEasy1.XSLView = XSL_Easy_Control.modMain.E_XSLView.eCodeView Then
             Me.UltraToolbarManagerValue.Tools("mnuEdit_Cut").SharedProps.Enabled = isSelected
             Me.UltraToolbarManagerValue.Tools("mnuEdit_Copy").SharedProps.Enabled = isSelected
         End If

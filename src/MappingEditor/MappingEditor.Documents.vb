@@ -130,8 +130,8 @@ Partial Public Class MappingEditor
 
                 ' OwnerForm is typed Object, so MyOptions is resolved at run time by late binding.
                 If (Me.OwnerForm.MyOptions.StartsInSourceView = True) Then
-                    If (Me.CtrlXSLEasy1.XSLView <> E_XSLView.eSourceXSL) Then
-                        Me.CtrlXSLEasy1.XSLView = E_XSLView.eSourceXSL
+                    If (Me.CtrlXSLEasy1.XSLView <> E_XSLView.eCodeView) Then
+                        Me.CtrlXSLEasy1.XSLView = E_XSLView.eCodeView
                     End If
                 End If
 
@@ -186,8 +186,8 @@ Partial Public Class MappingEditor
         Me.FillDataIntoPropertyGrid(CtrlXSLEasy1.SelectedItem)
 
         If (Me.OwnerForm.MyOptions.StartsInSourceView = True) Then
-            If (Me.CtrlXSLEasy1.XSLView <> E_XSLView.eSourceXSL) Then
-                Me.CtrlXSLEasy1.XSLView = E_XSLView.eSourceXSL
+            If (Me.CtrlXSLEasy1.XSLView <> E_XSLView.eCodeView) Then
+                Me.CtrlXSLEasy1.XSLView = E_XSLView.eCodeView
             End If
         End If
 

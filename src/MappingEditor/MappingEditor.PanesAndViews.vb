@@ -153,7 +153,7 @@ Partial Public Class MappingEditor
 	''' </summary>
 	Private Sub CtrlXSLEasy1_XSLDisplayModeChanged(ByVal XSLViewMode As XSL_Easy_Control.modMain.E_XSLView) Handles CtrlXSLEasy1.XSLDisplayModeChanged
 		Select Case XSLViewMode
-			Case XSL_Easy_Control.modMain.E_XSLView.XSLView_Reliability
+			Case XSL_Easy_Control.modMain.E_XSLView.eBoth
 				' Graphics parameters are refreshed before the graphical tools are enabled again.
 				CtrlXSLEasy1.ActiveLayer.RefreshGraphicsParameters(True, True)
 				ctlStylesheetProperties.Enabled = True
@@ -162,7 +162,7 @@ Partial Public Class MappingEditor
 				CType(UltraToolbarManager.Tools("mnuView_XslEdit"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = False
 				CType(UltraToolbarManager.Tools("mnuView_XslDisplay"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = False
 				' The graphical view always checks both the source and target options. The text
-				' view mirrors the saved collapse flags, and the design view leaves them
+				' view mirrors the saved collapse flags, and the display view leaves them
 				' unchanged.
 				CType(UltraToolbarManager.Tools("mnuView_SourceNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True
 				CType(UltraToolbarManager.Tools("mnuView_TargetNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True
@@ -206,7 +206,7 @@ Partial Public Class MappingEditor
 				With UltraToolbarManager.Tools("mnuEdit_Delete").SharedProps
 					.Visible = True
 					' Delete is available only while something is selected in the graphical view.
-					.Enabled = Not CtrlXSLEasy1.SelectedItem = XSL_Easy_Control.modMain.SelItem.[Nothing]
+					.Enabled = Not CtrlXSLEasy1.SelectedItem = XSL_Easy_Control.modMain.SelItem.NONE
 				End With
 
 				With UltraToolbarManager.Tools("mnuXSL_AddConstant").SharedProps
@@ -238,7 +238,7 @@ Partial Public Class MappingEditor
 				End With
 			' The text view enables Format, Check Wellformedness and Validate. It disables the
 			' graphical insert commands, Predicate and the property panels.
-			Case XSL_Easy_Control.modMain.E_XSLView.XSL_TextEdit
+			Case XSL_Easy_Control.modMain.E_XSLView.eCodeView
 				ctlStylesheetProperties.Enabled = False
 				ctlProperties.Enabled = False
 				CType(UltraToolbarManager.Tools("mnuView_XslEdit"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True
@@ -312,9 +312,9 @@ Partial Public Class MappingEditor
 				With UltraToolbarManager.Tools("mnuXSL_Validate").SharedProps
 					.Enabled = True
 				End With
-			' The design view disables every edit command, but Undo, Redo, Find and GoTo stay
+			' The display view disables every edit command, but Undo, Redo, Find and GoTo stay
 			' visible.
-			Case XSL_Easy_Control.modMain.E_XSLView.XSLView_Design
+			Case XSL_Easy_Control.modMain.E_XSLView.eCodeWorkView
 				ctlStylesheetProperties.Enabled = False
 				ctlProperties.Enabled = False
 				CType(UltraToolbarManager.Tools("mnuView_XslDisplay"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True

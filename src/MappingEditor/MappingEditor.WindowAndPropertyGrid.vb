@@ -182,11 +182,11 @@ Partial Public Class MappingEditor
                 HelpToDisplay = E_HelpSection.eTargetDocument
             Case XSL_Easy_Control.modMain.E_Focus_HELPCASES.eXSLStudio
                 Select Case CtrlXSLEasy1.XSLView()
-                    Case XSL_Easy_Control.modMain.E_XSLView.eAssociation
+                    Case XSL_Easy_Control.modMain.E_XSLView.eBoth
                         HelpToDisplay = E_HelpSection.eAssociateView
-                    Case XSL_Easy_Control.modMain.E_XSLView.eEdit
+                    Case XSL_Easy_Control.modMain.E_XSLView.eCodeView
                         HelpToDisplay = E_HelpSection.eEditView
-                    Case XSL_Easy_Control.modMain.E_XSLView.eDisplay
+                    Case XSL_Easy_Control.modMain.E_XSLView.eCodeWorkView
                         HelpToDisplay = E_HelpSection.eDisplayView
                 End Select
         End Select

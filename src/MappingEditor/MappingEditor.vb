@@ -159,7 +159,7 @@ Partial Public Class MappingEditor
         '
         'CtrlXSLEasy1
         '
-        Me.CtrlXSLEasy1.ActiveTreeView = XSL_Easy_Control.modMain.ActTreeView.DestinationTreeView
+        Me.CtrlXSLEasy1.ActiveTreeView = XSL_Easy_Control.modMain.ActTreeView.eDestTree
         Me.CtrlXSLEasy1.CollapseSidePanelsBeforeSwitch = False
         Me.CtrlXSLEasy1.ConfigureAdapterVisible = True
         Me.CtrlXSLEasy1.Cursor = System.Windows.Forms.Cursors.Default
@@ -194,7 +194,7 @@ Partial Public Class MappingEditor
         Me.CtrlXSLEasy1.XSL_CreateFullDocument = False
         Me.CtrlXSLEasy1.XSLFOSupport = False
         Me.CtrlXSLEasy1.XSLT_Encoding = XSL_Easy_Control.modMain.Encoding.UTF8
-        Me.CtrlXSLEasy1.XSLView = XSL_Easy_Control.modMain.E_XSLView.XSL_Template_Name
+        Me.CtrlXSLEasy1.XSLView = XSL_Easy_Control.modMain.E_XSLView.eBoth
         '
         'imlDownTab
         '
