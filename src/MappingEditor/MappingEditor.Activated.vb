@@ -46,11 +46,11 @@ Partial Public Class MappingEditor
 		UltraToolbarManagerValue.Tools("mnuEdit_Cut").SharedProps.Enabled = True
 		UltraToolbarManagerValue.Tools("mnuEdit_Copy").SharedProps.Enabled = True
 		UltraToolbarManagerValue.Tools("mnuEdit_Paste").SharedProps.Enabled = True
-		DirectCast(UltraToolbarManagerValue.Tools("mnuView_XslDisplay"), Infragistics.Win.UltraWinToolbars.StateButtonTool).SharedProps.Enabled = True
-		DirectCast(UltraToolbarManagerValue.Tools("mnuView_XslAssociation"), Infragistics.Win.UltraWinToolbars.StateButtonTool).SharedProps.Enabled = True
-		DirectCast(UltraToolbarManagerValue.Tools("mnuView_XslEdit"), Infragistics.Win.UltraWinToolbars.StateButtonTool).SharedProps.Enabled = True
-		DirectCast(UltraToolbarManagerValue.Tools("mnuView_SourceNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).SharedProps.Enabled = True
-		DirectCast(UltraToolbarManagerValue.Tools("mnuView_TargetNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).SharedProps.Enabled = True
+		UltraToolbarManagerValue.Tools("mnuView_XslDisplay").SharedProps.Enabled = True
+		UltraToolbarManagerValue.Tools("mnuView_XslAssociation").SharedProps.Enabled = True
+		UltraToolbarManagerValue.Tools("mnuView_XslEdit").SharedProps.Enabled = True
+		UltraToolbarManagerValue.Tools("mnuView_SourceNone").SharedProps.Enabled = True
+		UltraToolbarManagerValue.Tools("mnuView_TargetNone").SharedProps.Enabled = True
 		UltraToolbarManagerValue.Tools("mnuXSL_Transform").SharedProps.Enabled = True
 		' There is no Case Else. Any other view value keeps the baseline above, in which
 		' nearly every tool is enabled and the Undo, Redo, Find, GoTo and Delete items keep
@@ -81,8 +81,8 @@ Partial Public Class MappingEditor
 				DirectCast(UltraToolbarManagerValue.Tools("mnuView_XslDisplay"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = False
 				' In the association view the source and target "None" buttons are forced to
 				' checked and disabled. This overrides the baseline, which enabled them.
-				DirectCast(UltraToolbarManagerValue.Tools("mnuView_SourceNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).SharedProps.Enabled = False
-				DirectCast(UltraToolbarManagerValue.Tools("mnuView_TargetNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).SharedProps.Enabled = False
+				UltraToolbarManagerValue.Tools("mnuView_SourceNone").SharedProps.Enabled = False
+				UltraToolbarManagerValue.Tools("mnuView_TargetNone").SharedProps.Enabled = False
 				DirectCast(UltraToolbarManagerValue.Tools("mnuView_SourceNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True
 				DirectCast(UltraToolbarManagerValue.Tools("mnuView_TargetNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True
 

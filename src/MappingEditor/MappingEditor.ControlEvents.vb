@@ -637,7 +637,7 @@ Partial Public Class MappingEditor
         If (e.Data.GetDataPresent(DataFormats.Text)) Then
             ' A drop from the members window arrives as text such as "WindowMembers|3". The
             ' part after the bar is passed to CreateXSLTBox as an Integer, here 3.
-            Dim shellData As Object = CStr(e.Data.GetData(DataFormats.Text))
+            Dim shellData As String = CStr(e.Data.GetData(DataFormats.Text))
             If shellData IsNot Nothing AndAlso _
                 shellData.StartsWith("WindowMembers") Then
                 ' Text with no bar throws IndexOutOfRangeException, and a non-numeric second

@@ -82,11 +82,11 @@ Partial Public Class MappingEditor
     Me.UltraToolbarManagerValue.Tools.Item("mnuEdit_Redo").SharedProps.Enabled = False
     Me.UltraToolbarManager.Tools.Item("mnuEdit_Find").SharedProps.Enabled = False
     Me.UltraToolbarManager.Tools.Item("GoTo").SharedProps.Enabled = False
-    CType(Me.UltraToolbarManagerValue.Tools.Item("mnuView_XslDisplay"), StateButtonTool).SharedProps.Enabled = False
-    CType(Me.UltraToolbarManagerValue.Tools.Item("mnuView_XslAssociation"), StateButtonTool).SharedProps.Enabled = False
-    CType(Me.UltraToolbarManagerValue.Tools.Item("mnuView_XslEdit"), StateButtonTool).SharedProps.Enabled = False
-    CType(Me.UltraToolbarManagerValue.Tools.Item("mnuView_SourceNone"), StateButtonTool).SharedProps.Enabled = False
-    CType(Me.UltraToolbarManagerValue.Tools.Item("mnuView_TargetNone"), StateButtonTool).SharedProps.Enabled = False
+    Me.UltraToolbarManagerValue.Tools.Item("mnuView_XslDisplay").SharedProps.Enabled = False
+    Me.UltraToolbarManagerValue.Tools.Item("mnuView_XslAssociation").SharedProps.Enabled = False
+    Me.UltraToolbarManagerValue.Tools.Item("mnuView_XslEdit").SharedProps.Enabled = False
+    Me.UltraToolbarManagerValue.Tools.Item("mnuView_SourceNone").SharedProps.Enabled = False
+    Me.UltraToolbarManagerValue.Tools.Item("mnuView_TargetNone").SharedProps.Enabled = False
     Me.UltraToolbarManagerValue.Tools.Item("mnuXSL_Transform").SharedProps.Enabled = False
 
     Me.CloseBottomArePane()
