@@ -114,9 +114,8 @@ Partial Public Class MappingEditor
 				' The chosen name is remembered so the next save dialog offers it again as the
 				' default file name.
 				TransformedDocument_Name = Path.GetFileNameWithoutExtension(.FileName)
-				Dim ext As String = Path.GetExtension(.FileName)
 				' The remembered extension keeps its leading dot, as the filter choice above expects.
-				TransformedDocument_Extension = ext
+				TransformedDocument_Extension = Path.GetExtension(.FileName)
 				' Text shown in the result text box is written from memory. Any other result
 				' display is saved by copying the transformation output file from disk.
 				If ctlResult.VisibleIs = ResultControl.InfoContainer.TextBox Then

@@ -25,7 +25,6 @@ Partial Public Class MappingEditor : Inherits System.Windows.Forms.Form
 		'Handles the clicking on a Bar-Button
 
            Dim Target As Point
-           Dim bValue As Boolean = True
            Dim aOptions As FindReplaceOptions
            Dim myGoToDialog As GoToLineForm		'The GoTo Dialog
 
@@ -138,9 +137,8 @@ Partial Public Class MappingEditor : Inherits System.Windows.Forms.Form
                    Select Case CType(UltraToolbarManager.Tools("mnuXSL_MoveAssocMode"), StateButtonTool).Checked
                        Case False
                            CtrlXSLEasy1.XPathBox_Mode = BoxMode.ePlacing
-                       ' bValue is always True here, so this branch matches a checked button.
                        ' Checked means XPath editing, unchecked means placing boxes.
-                       Case bValue
+                       Case True
                            CtrlXSLEasy1.XPathBox_Mode = BoxMode.eXPathEditing
                    End Select
                Case "mnuEdit_Predicate"

@@ -351,8 +351,7 @@ Public Class SourceTarget
 			' Each call replaces g_XsdSupport, so events come only from the latest instance.
 			g_XsdSupport = New XSDSupport()
 			g_XsdSupport.TargetTreeview = CType(eTree, XSDSupport.E_Tree)
-			Dim bIn As Boolean = g_XsdSupport.GenerateXml(sInputFileName, sFileName)
-			If bIn = True Then
+			If g_XsdSupport.GenerateXml(sInputFileName, sFileName) = True Then
 				AskForName = g_XsdSupport.OutputFileName
 			End If
 

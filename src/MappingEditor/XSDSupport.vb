@@ -170,9 +170,6 @@ Public Class XSDSupport
             If Not (objXmlValidateReader Is Nothing) Then objXmlValidateReader.Close()
             If Not (objXmlReader Is Nothing) Then objXmlReader.Close()
 
-            ' for not occuring readers and others objects // close only reader... the others were not created
-            Dim xmlTempReader As XmlDocument = Nothing
-
 
         End Try
 
