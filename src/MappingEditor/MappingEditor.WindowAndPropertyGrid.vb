@@ -103,7 +103,7 @@ Partial Public Class MappingEditor
       ' The prompt appears only when the document has unsaved changes. Cancelling, or a save
       ' that fails, sets e.Cancel, which keeps the window open, so FormClosed and its settings
       ' save do not run.
-      Select Case MsgBox("Save changes in document " & DocumentValue.FullFilename & "?", MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Question, "")
+      Select Case MsgBox("Save changes in document " & DocumentValue.FullFilename & "?", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Question, "")
         Case MsgBoxResult.Yes
           If Not SaveDocument(False) Then e.Cancel = True
         Case MsgBoxResult.Cancel

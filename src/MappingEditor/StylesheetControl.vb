@@ -265,8 +265,8 @@ Friend Class StylesheetControl
         ' The default encoding is UTF-8.
         UltraCmbEncoding.SelectedItem = lEncodingItem
 
-        ' Index 0 is INPUTDRIVEN_INDEX, so new panels start input-driven.
-        UltraOptionSet1.CheckedItem = UltraOptionSet1.Items(0)
+        ' New panels start input-driven.
+        UltraOptionSet1.CheckedItem = UltraOptionSet1.Items(INPUTDRIVEN_INDEX)
 
     End Sub
 
