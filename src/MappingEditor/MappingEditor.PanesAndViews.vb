@@ -32,7 +32,7 @@ Partial Public Class MappingEditor
 	''' <summary>
 	'''Close all panel
 	''' </summary>
-	Private Sub CloseBottomArePane()
+	Private Sub CloseBottomAreaPane()
 		With Me.DockedWindowsValue
 			' These keys must match the pane keys used in UpdateBottomDockAreaPane, or a pane will
 			' stay open.

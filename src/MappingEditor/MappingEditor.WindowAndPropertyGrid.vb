@@ -89,7 +89,7 @@ Partial Public Class MappingEditor
     Me.UltraToolbarManagerValue.Tools.Item("mnuView_TargetNone").SharedProps.Enabled = False
     Me.UltraToolbarManagerValue.Tools.Item("mnuXSL_Transform").SharedProps.Enabled = False
 
-    Me.CloseBottomArePane()
+    Me.CloseBottomAreaPane()
   End Sub
 
   Private Sub MappingEditor_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed

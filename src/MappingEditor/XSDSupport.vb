@@ -401,7 +401,7 @@ Public Class XSDSupport
                         m_colTypesInProgress.Add(objSchemaComplexType)
                         ' if was found searched element in ComplexType, function call will return False
 
-                        If Not IsItRootEelement_SearchInParticle(objSchemaComplexType.Particle, sSearchedElement, bException) Then
+                        If Not IsItRootElement_SearchInParticle(objSchemaComplexType.Particle, sSearchedElement, bException) Then
 
                             IsItRootElement = False
                             Exit Function
@@ -419,14 +419,14 @@ Public Class XSDSupport
     End Function
 
     ' searches the particle (element, sequence) for the searched element
-    Private Function IsItRootEelement_SearchInParticle(ByRef objParticle As Xml.Schema.XmlSchemaParticle, ByVal sSearchedElement As String, ByRef bException As Boolean) As Boolean
+    Private Function IsItRootElement_SearchInParticle(ByRef objParticle As Xml.Schema.XmlSchemaParticle, ByVal sSearchedElement As String, ByRef bException As Boolean) As Boolean
         Dim iCounter As Int32
 
         Dim iMaxOccurs As Int32
         Dim objXmlOE_schemaParticle As Xml.Schema.XmlSchemaObjectEnumerator
         Dim objItem As Xml.Schema.XmlSchemaParticle
 
-        IsItRootEelement_SearchInParticle = True
+        IsItRootElement_SearchInParticle = True
 
         If objParticle.MaxOccurs = -1 Or objParticle.MaxOccurs > 10000 Then
             iMaxOccurs = 5
@@ -445,7 +445,7 @@ Public Class XSDSupport
 
                 Do While objXmlOE_schemaParticle.MoveNext()
                     objItem = CType(objXmlOE_schemaParticle.Current, Xml.Schema.XmlSchemaParticle)
-                    If Not IsItRootEelement_SearchInParticle(objItem, sSearchedElement, bException) Then
+                    If Not IsItRootElement_SearchInParticle(objItem, sSearchedElement, bException) Then
                         Return False
                     End If
                 Loop
