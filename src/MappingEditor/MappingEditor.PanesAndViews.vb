@@ -32,7 +32,7 @@ Partial Public Class MappingEditor
 	''' <summary>
 	'''Close all panel
 	''' </summary>
-	Private Sub CloseBottomArePane()
+	Private Sub CloseBottomAreaPane()
 		With Me.DockedWindowsValue
 			' These keys must match the pane keys used in UpdateBottomDockAreaPane, or a pane will
 			' stay open.
@@ -114,9 +114,8 @@ Partial Public Class MappingEditor
 				' The chosen name is remembered so the next save dialog offers it again as the
 				' default file name.
 				TransformedDocument_Name = Path.GetFileNameWithoutExtension(.FileName)
-				Dim ext As String = Path.GetExtension(.FileName)
 				' The remembered extension keeps its leading dot, as the filter choice above expects.
-				TransformedDocument_Extension = ext
+				TransformedDocument_Extension = Path.GetExtension(.FileName)
 				' Text shown in the result text box is written from memory. Any other result
 				' display is saved by copying the transformation output file from disk.
 				If ctlResult.VisibleIs = ResultControl.InfoContainer.TextBox Then
@@ -153,7 +152,7 @@ Partial Public Class MappingEditor
 	''' </summary>
 	Private Sub CtrlXSLEasy1_XSLDisplayModeChanged(ByVal XSLViewMode As XSL_Easy_Control.modMain.E_XSLView) Handles CtrlXSLEasy1.XSLDisplayModeChanged
 		Select Case XSLViewMode
-			Case XSL_Easy_Control.modMain.E_XSLView.XSLView_Reliability
+			Case XSL_Easy_Control.modMain.E_XSLView.eBoth
 				' Graphics parameters are refreshed before the graphical tools are enabled again.
 				CtrlXSLEasy1.ActiveLayer.RefreshGraphicsParameters(True, True)
 				ctlStylesheetProperties.Enabled = True
@@ -162,7 +161,7 @@ Partial Public Class MappingEditor
 				CType(UltraToolbarManager.Tools("mnuView_XslEdit"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = False
 				CType(UltraToolbarManager.Tools("mnuView_XslDisplay"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = False
 				' The graphical view always checks both the source and target options. The text
-				' view mirrors the saved collapse flags, and the design view leaves them
+				' view mirrors the saved collapse flags, and the display view leaves them
 				' unchanged.
 				CType(UltraToolbarManager.Tools("mnuView_SourceNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True
 				CType(UltraToolbarManager.Tools("mnuView_TargetNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True
@@ -206,7 +205,7 @@ Partial Public Class MappingEditor
 				With UltraToolbarManager.Tools("mnuEdit_Delete").SharedProps
 					.Visible = True
 					' Delete is available only while something is selected in the graphical view.
-					.Enabled = Not CtrlXSLEasy1.SelectedItem = XSL_Easy_Control.modMain.SelItem.[Nothing]
+					.Enabled = Not CtrlXSLEasy1.SelectedItem = XSL_Easy_Control.modMain.SelItem.NONE
 				End With
 
 				With UltraToolbarManager.Tools("mnuXSL_AddConstant").SharedProps
@@ -238,7 +237,7 @@ Partial Public Class MappingEditor
 				End With
 			' The text view enables Format, Check Wellformedness and Validate. It disables the
 			' graphical insert commands, Predicate and the property panels.
-			Case XSL_Easy_Control.modMain.E_XSLView.XSL_TextEdit
+			Case XSL_Easy_Control.modMain.E_XSLView.eCodeView
 				ctlStylesheetProperties.Enabled = False
 				ctlProperties.Enabled = False
 				CType(UltraToolbarManager.Tools("mnuView_XslEdit"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True
@@ -312,9 +311,9 @@ Partial Public Class MappingEditor
 				With UltraToolbarManager.Tools("mnuXSL_Validate").SharedProps
 					.Enabled = True
 				End With
-			' The design view disables every edit command, but Undo, Redo, Find and GoTo stay
+			' The display view disables every edit command, but Undo, Redo, Find and GoTo stay
 			' visible.
-			Case XSL_Easy_Control.modMain.E_XSLView.XSLView_Design
+			Case XSL_Easy_Control.modMain.E_XSLView.eCodeWorkView
 				ctlStylesheetProperties.Enabled = False
 				ctlProperties.Enabled = False
 				CType(UltraToolbarManager.Tools("mnuView_XslDisplay"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True

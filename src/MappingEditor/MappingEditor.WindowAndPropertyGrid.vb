@@ -82,14 +82,14 @@ Partial Public Class MappingEditor
     Me.UltraToolbarManagerValue.Tools.Item("mnuEdit_Redo").SharedProps.Enabled = False
     Me.UltraToolbarManager.Tools.Item("mnuEdit_Find").SharedProps.Enabled = False
     Me.UltraToolbarManager.Tools.Item("GoTo").SharedProps.Enabled = False
-    CType(Me.UltraToolbarManagerValue.Tools.Item("mnuView_XslDisplay"), StateButtonTool).SharedProps.Enabled = False
-    CType(Me.UltraToolbarManagerValue.Tools.Item("mnuView_XslAssociation"), StateButtonTool).SharedProps.Enabled = False
-    CType(Me.UltraToolbarManagerValue.Tools.Item("mnuView_XslEdit"), StateButtonTool).SharedProps.Enabled = False
-    CType(Me.UltraToolbarManagerValue.Tools.Item("mnuView_SourceNone"), StateButtonTool).SharedProps.Enabled = False
-    CType(Me.UltraToolbarManagerValue.Tools.Item("mnuView_TargetNone"), StateButtonTool).SharedProps.Enabled = False
+    Me.UltraToolbarManagerValue.Tools.Item("mnuView_XslDisplay").SharedProps.Enabled = False
+    Me.UltraToolbarManagerValue.Tools.Item("mnuView_XslAssociation").SharedProps.Enabled = False
+    Me.UltraToolbarManagerValue.Tools.Item("mnuView_XslEdit").SharedProps.Enabled = False
+    Me.UltraToolbarManagerValue.Tools.Item("mnuView_SourceNone").SharedProps.Enabled = False
+    Me.UltraToolbarManagerValue.Tools.Item("mnuView_TargetNone").SharedProps.Enabled = False
     Me.UltraToolbarManagerValue.Tools.Item("mnuXSL_Transform").SharedProps.Enabled = False
 
-    Me.CloseBottomArePane()
+    Me.CloseBottomAreaPane()
   End Sub
 
   Private Sub MappingEditor_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
@@ -103,7 +103,7 @@ Partial Public Class MappingEditor
       ' The prompt appears only when the document has unsaved changes. Cancelling, or a save
       ' that fails, sets e.Cancel, which keeps the window open, so FormClosed and its settings
       ' save do not run.
-      Select Case MsgBox("Save changes in document " & DocumentValue.FullFilename & "?", MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Question, "")
+      Select Case MsgBox("Save changes in document " & DocumentValue.FullFilename & "?", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Question, "")
         Case MsgBoxResult.Yes
           If Not SaveDocument(False) Then e.Cancel = True
         Case MsgBoxResult.Cancel
@@ -182,11 +182,11 @@ Partial Public Class MappingEditor
                 HelpToDisplay = E_HelpSection.eTargetDocument
             Case XSL_Easy_Control.modMain.E_Focus_HELPCASES.eXSLStudio
                 Select Case CtrlXSLEasy1.XSLView()
-                    Case XSL_Easy_Control.modMain.E_XSLView.eAssociation
+                    Case XSL_Easy_Control.modMain.E_XSLView.eBoth
                         HelpToDisplay = E_HelpSection.eAssociateView
-                    Case XSL_Easy_Control.modMain.E_XSLView.eEdit
+                    Case XSL_Easy_Control.modMain.E_XSLView.eCodeView
                         HelpToDisplay = E_HelpSection.eEditView
-                    Case XSL_Easy_Control.modMain.E_XSLView.eDisplay
+                    Case XSL_Easy_Control.modMain.E_XSLView.eCodeWorkView
                         HelpToDisplay = E_HelpSection.eDisplayView
                 End Select
         End Select

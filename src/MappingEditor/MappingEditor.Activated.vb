@@ -46,17 +46,17 @@ Partial Public Class MappingEditor
 		UltraToolbarManagerValue.Tools("mnuEdit_Cut").SharedProps.Enabled = True
 		UltraToolbarManagerValue.Tools("mnuEdit_Copy").SharedProps.Enabled = True
 		UltraToolbarManagerValue.Tools("mnuEdit_Paste").SharedProps.Enabled = True
-		DirectCast(UltraToolbarManagerValue.Tools("mnuView_XslDisplay"), Infragistics.Win.UltraWinToolbars.StateButtonTool).SharedProps.Enabled = True
-		DirectCast(UltraToolbarManagerValue.Tools("mnuView_XslAssociation"), Infragistics.Win.UltraWinToolbars.StateButtonTool).SharedProps.Enabled = True
-		DirectCast(UltraToolbarManagerValue.Tools("mnuView_XslEdit"), Infragistics.Win.UltraWinToolbars.StateButtonTool).SharedProps.Enabled = True
-		DirectCast(UltraToolbarManagerValue.Tools("mnuView_SourceNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).SharedProps.Enabled = True
-		DirectCast(UltraToolbarManagerValue.Tools("mnuView_TargetNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).SharedProps.Enabled = True
+		UltraToolbarManagerValue.Tools("mnuView_XslDisplay").SharedProps.Enabled = True
+		UltraToolbarManagerValue.Tools("mnuView_XslAssociation").SharedProps.Enabled = True
+		UltraToolbarManagerValue.Tools("mnuView_XslEdit").SharedProps.Enabled = True
+		UltraToolbarManagerValue.Tools("mnuView_SourceNone").SharedProps.Enabled = True
+		UltraToolbarManagerValue.Tools("mnuView_TargetNone").SharedProps.Enabled = True
 		UltraToolbarManagerValue.Tools("mnuXSL_Transform").SharedProps.Enabled = True
 		' There is no Case Else. Any other view value keeps the baseline above, in which
 		' nearly every tool is enabled and the Undo, Redo, Find, GoTo and Delete items keep
 		' whatever state they had before.
 		Select Case CtrlXSLEasy1.XSLView
-			Case XSL_Easy_Control.modMain.E_XSLView.Association
+			Case XSL_Easy_Control.modMain.E_XSLView.eBoth
 				ctlStylesheetProperties.Enabled = True
 				ctlProperties.Enabled = True
 
@@ -81,8 +81,8 @@ Partial Public Class MappingEditor
 				DirectCast(UltraToolbarManagerValue.Tools("mnuView_XslDisplay"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = False
 				' In the association view the source and target "None" buttons are forced to
 				' checked and disabled. This overrides the baseline, which enabled them.
-				DirectCast(UltraToolbarManagerValue.Tools("mnuView_SourceNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).SharedProps.Enabled = False
-				DirectCast(UltraToolbarManagerValue.Tools("mnuView_TargetNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).SharedProps.Enabled = False
+				UltraToolbarManagerValue.Tools("mnuView_SourceNone").SharedProps.Enabled = False
+				UltraToolbarManagerValue.Tools("mnuView_TargetNone").SharedProps.Enabled = False
 				DirectCast(UltraToolbarManagerValue.Tools("mnuView_SourceNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True
 				DirectCast(UltraToolbarManagerValue.Tools("mnuView_TargetNone"), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True
 
@@ -158,7 +158,7 @@ Partial Public Class MappingEditor
 				UltraToolbarManagerValue.Tools("mnuXSL_CheckWellformedness").SharedProps.Enabled = False
 				UltraToolbarManagerValue.Tools("mnuXSL_Validate").SharedProps.Enabled = False
 
-			Case XSL_Easy_Control.modMain.E_XSLView.XSL
+			Case XSL_Easy_Control.modMain.E_XSLView.eCodeView
 				With Me
 					ctlStylesheetProperties.Enabled = False
 					ctlProperties.Enabled = False
@@ -268,9 +268,9 @@ Partial Public Class MappingEditor
 					UltraToolbarManagerValue.Tools("mnuXSL_Validate").SharedProps.Enabled = True
 				End With
 
-			' The result view is read-only. Every edit, undo, find and go-to command is
+			' The display view is read-only. Every edit, undo, find and go-to command is
 			' disabled, as are the layer tools and the property panes.
-			Case XSL_Easy_Control.modMain.E_XSLView.Result
+			Case XSL_Easy_Control.modMain.E_XSLView.eCodeWorkView
 				With Me
 					ctlProperties.Enabled = False
 					ctlStylesheetProperties.Enabled = False
