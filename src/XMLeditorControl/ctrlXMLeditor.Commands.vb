@@ -2,7 +2,7 @@ Option Strict On
 Imports System.Xml.Xsl
 Imports System.IO
 Imports System.Text
-Imports myLanguage = XMLeditorControl._modMLS
+Imports myLanguage = XMLeditorControl.modMLS
 Imports System.Xml
 Imports ActiproSoftware.SyntaxEditor
 Imports System.Drawing

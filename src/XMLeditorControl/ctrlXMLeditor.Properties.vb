@@ -118,7 +118,7 @@ Partial Public Class ctrlXMLeditor
     Public Property Language_File() As String
 
         Get
-            Return _modMLS._Language_File
+            Return modMLS._Language_File
         End Get
 
         Set(ByVal value As String)
@@ -132,20 +132,20 @@ Partial Public Class ctrlXMLeditor
                     'If File exists
                     If System.IO.File.Exists(value) = True Then
 
-                        _modMLS._Language_File = value
+                        modMLS._Language_File = value
 
-                        Call _modMLS.LoadWords()
+                        Call modMLS.LoadWords()
                         Me.ApplyLanguage()
 
                     Else
 
-                        MsgBox(_modMLS.GetWord(8, "Invalid language file !"), MsgBoxStyle.Exclamation)
+                        MsgBox(modMLS.GetWord(8, "Invalid language file !"), MsgBoxStyle.Exclamation)
 
                     End If
 
                 Else
                     'NOP
-                    _modMLS._Language_File = value
+                    modMLS._Language_File = value
 
                 End If
 
@@ -162,7 +162,7 @@ Partial Public Class ctrlXMLeditor
     Public Property Language() As String
 
         Get
-            Return _modMLS._Language
+            Return modMLS._Language
         End Get
 
         Set(ByVal value As String)
@@ -173,12 +173,12 @@ Partial Public Class ctrlXMLeditor
                 If value <> "" Then
 
                     'If we change the value and file exists
-                    If _modMLS._Language <> value Then
+                    If modMLS._Language <> value Then
 
-                        If System.IO.File.Exists(_modMLS._Language_File) = True Then
+                        If System.IO.File.Exists(modMLS._Language_File) = True Then
 
-                            _modMLS._Language = value
-                            Call _modMLS.LoadWords()
+                            modMLS._Language = value
+                            Call modMLS.LoadWords()
                             Call Me.ApplyLanguage()
 
                         Else
@@ -194,7 +194,7 @@ Partial Public Class ctrlXMLeditor
 
                 Else
                     'NOP
-                    _modMLS._Language = value
+                    modMLS._Language = value
 
                 End If
 
@@ -480,7 +480,7 @@ Partial Public Class ctrlXMLeditor
                 If Value <= MAXXALANWAITING Then
                     Me.WaitingForTransformation = Value
                 Else
-                    MsgBox(_modMLS.GetWord(7, "Max enabled value for this property is ") & CStr(MAXXALANWAITING), MsgBoxStyle.Exclamation, "Warning")
+                    MsgBox(modMLS.GetWord(7, "Max enabled value for this property is ") & CStr(MAXXALANWAITING), MsgBoxStyle.Exclamation, "Warning")
                 End If
             End If
         End Set
@@ -499,7 +499,7 @@ Partial Public Class ctrlXMLeditor
                 If System.IO.File.Exists(Value) AndAlso LCase(Strings.Right(Value, Len(".jar"))) = ".jar" Then
                     Me.XALAN_FullPathAndFile = Value
                 Else
-                    MsgBox(_modMLS.GetWord(1, "Invalid file was selected for XSLT transformation."), MsgBoxStyle.Exclamation, "W A R N I N G")
+                    MsgBox(modMLS.GetWord(1, "Invalid file was selected for XSLT transformation."), MsgBoxStyle.Exclamation, "W A R N I N G")
                 End If
 
             End If
@@ -678,7 +678,7 @@ Partial Public Class ctrlXMLeditor
             If (0 < value) AndAlso (value <= VK_CAPITAL) Then
                 Me.m_iIndentation = value
             Else
-                MsgBox(_modMLS.GetWord(6, "Unalowed value for count of indentation characters."), MsgBoxStyle.Exclamation, "")
+                MsgBox(modMLS.GetWord(6, "Unalowed value for count of indentation characters."), MsgBoxStyle.Exclamation, "")
             End If
         End Set
     End Property

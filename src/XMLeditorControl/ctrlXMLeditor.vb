@@ -201,12 +201,12 @@ Partial Public Class ctrlXMLeditor
             ' after the last of them.
             NewIsRunning = True
             SetEnvironment()
-            _modMLS.LoadDefaultWords()
+            modMLS.LoadDefaultWords()
             ' Each new control overwrites this, so it always refers to the most recently
             ' constructed editor.
             modEditor.ClassEditorInstance = Me
-            _modMLS._Language = "EN"
-            _modMLS._Language_File = ""
+            modMLS._Language = "EN"
+            modMLS._Language_File = ""
             InitTemp()
             FillListBoxWithXSLInstructions("")
             _Style = EditorStyle.XSLT_editor

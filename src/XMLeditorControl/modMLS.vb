@@ -4,7 +4,7 @@ Imports VB = Microsoft.VisualBasic
 Imports System.Xml
 
 
-Module _modMLS
+Module modMLS
 	
 	''' <summary>
 	''' clsWord runs from 0 to 100, which is 101 slots.
