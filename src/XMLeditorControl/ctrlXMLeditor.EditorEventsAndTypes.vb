@@ -11,9 +11,9 @@ Partial Public Class ctrlXMLeditor
         Try
 
             ' Completion only reacts to changes of this modification type.
-            If e.Modification.Type = 0 Then
+            If e.Modification.Type = ActiproSoftware.SyntaxEditor.DocumentModificationType.AutoComplete Then
 
-                If ShowListBox = 1 Then
+                If ShowListBox = SHOW_STATEMENTS Then
                     Dim text As String = e.Document.Lines.item(SyntaxEditor.Caret.DocumentPosition.Line).Text
                     Dim StartPos As Integer = -1
                     ' Scans left from the character before the caret. If no "<" exists on this
@@ -35,13 +35,13 @@ Partial Public Class ctrlXMLeditor
                         If text.Substring(StartPos, len) <> e.Modification.InsertedText Then
                             ' The offset is recomputed from the caret for each call rather than
                             ' reused across the delete and the insert.
-                            e.Document.DeleteText(CType(9, ActiproSoftware.SyntaxEditor.DocumentModificationType), SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)) - len, len)
-                            e.Document.InsertText(CType(9, ActiproSoftware.SyntaxEditor.DocumentModificationType), SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)), e.Modification.InsertedText)
+                            e.Document.DeleteText(ActiproSoftware.SyntaxEditor.DocumentModificationType.Custom, SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)) - len, len)
+                            e.Document.InsertText(ActiproSoftware.SyntaxEditor.DocumentModificationType.Custom, SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)), e.Modification.InsertedText)
                         End If
                     End If
                 End If
 
-                If ShowListBox = 2 Then
+                If ShowListBox = SHOW_ATTRIBUTES Then
                     Dim text As String = e.Document.Lines.item(SyntaxEditor.Caret.DocumentPosition.Line).Text
                     Dim StartPos As Integer = -1
                     For i As Integer = SyntaxEditor.Caret.DocumentPosition.Character - 1 To 0 Step -1
@@ -54,14 +54,14 @@ Partial Public Class ctrlXMLeditor
                     If StartPos <> -1 Then
                         Dim len As Integer = SyntaxEditor.Caret.DocumentPosition.Character - StartPos
                         If text.Substring(StartPos, len) <> e.Modification.InsertedText Then
-                            e.Document.DeleteText(CType(9, ActiproSoftware.SyntaxEditor.DocumentModificationType), SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)) - len, len)
-                            e.Document.InsertText(CType(9, ActiproSoftware.SyntaxEditor.DocumentModificationType), SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)), e.Modification.InsertedText)
+                            e.Document.DeleteText(ActiproSoftware.SyntaxEditor.DocumentModificationType.Custom, SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)) - len, len)
+                            e.Document.InsertText(ActiproSoftware.SyntaxEditor.DocumentModificationType.Custom, SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)), e.Modification.InsertedText)
                         End If
                         ' Unless the name is already followed by "=", an empty value is appended.
                         ' text is the line as read at the start of this branch, before these
                         ' edits, where the name ends at the caret (StartPos + len).
                         If Not text.Substring(StartPos + len).StartsWith("=") Then
-                            e.Document.InsertText(CType(9, ActiproSoftware.SyntaxEditor.DocumentModificationType), SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)), "=""""")
+                            e.Document.InsertText(ActiproSoftware.SyntaxEditor.DocumentModificationType.Custom, SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)), "=""""")
                             ' Moves the caret back over the closing quote so typing lands between
                             ' the quotes, as in id="|".
                             SyntaxEditor.Caret.Offset -= 1
@@ -69,7 +69,7 @@ Partial Public Class ctrlXMLeditor
                     End If
                 End If
 
-                If ShowListBox = 3 Then
+                If ShowListBox = SHOW_CLOSEELEMENT Then
                     Dim text As String = e.Document.Lines.item(SyntaxEditor.Caret.DocumentPosition.Line).Text
                     Dim StartPos As Integer = -1
                     For i As Integer = SyntaxEditor.Caret.DocumentPosition.Character - 1 To 0 Step -1
@@ -80,14 +80,14 @@ Partial Public Class ctrlXMLeditor
                     Next
                     If StartPos <> -1 Then
                         Dim len As Integer = SyntaxEditor.Caret.DocumentPosition.Character - StartPos
-                        e.Document.DeleteText(CType(9, ActiproSoftware.SyntaxEditor.DocumentModificationType), SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)) - len, len)
+                        e.Document.DeleteText(ActiproSoftware.SyntaxEditor.DocumentModificationType.Custom, SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)) - len, len)
                         ' Closing-tag mode always replaces the prefix and puts "/" before the
                         ' name.
-                        e.Document.InsertText(CType(9, ActiproSoftware.SyntaxEditor.DocumentModificationType), SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)), "/" & e.Modification.InsertedText)
+                        e.Document.InsertText(ActiproSoftware.SyntaxEditor.DocumentModificationType.Custom, SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)), "/" & e.Modification.InsertedText)
                         ' Adds ">" only when the name, ending at the caret, is not already
                         ' followed by one.
                         If Not text.Substring(StartPos + len).StartsWith(">") Then
-                            e.Document.InsertText(CType(9, ActiproSoftware.SyntaxEditor.DocumentModificationType), SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)), ">")
+                            e.Document.InsertText(ActiproSoftware.SyntaxEditor.DocumentModificationType.Custom, SyntaxEditor.Document.PositionToOffset(New ActiproSoftware.SyntaxEditor.DocumentPosition(SyntaxEditor.Caret.DocumentPosition.Line, SyntaxEditor.Caret.DocumentPosition.Character)), ">")
                         End If
                     End If
                 End If

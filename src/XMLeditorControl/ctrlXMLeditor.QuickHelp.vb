@@ -18,13 +18,13 @@ Partial Public Class ctrlXMLeditor
 
         IntellisenseText = ""
 
-        ShowListBox = 0
+        ShowListBox = SHOW_NOTHING
 
         ' Scans leftward from the character just before the caret to the start of the line. The
         ' first delimiter it meets decides the mode, and ordinary characters are prepended to
         ' IntellisenseText. For "<xsl:for" with the caret at the end, IntellisenseText becomes
-        ' "xsl:for" and the mode becomes 1. With no delimiter the mode stays 0 and an open list is
-        ' left as it is.
+        ' "xsl:for" and the mode becomes SHOW_STATEMENTS. With no delimiter the mode stays
+        ' SHOW_NOTHING and an open list is left as it is.
         For i = SyntaxEditor.Caret.DocumentPosition.Character To 1 Step -1
 
             ' Mid returns an empty string past the end of the line, so such positions are skipped.
@@ -33,7 +33,7 @@ Partial Public Class ctrlXMLeditor
                 Select Case Asc(Mid(SyntaxEditor.Document.Lines(SyntaxEditor.Caret.DocumentPosition.Line).Text, i, 1))
                     Case Asc("<")
                         If PrevLetterSpace = False Then
-                            ShowListBox = 1
+                            ShowListBox = SHOW_STATEMENTS
                             Exit For
                         Else
                             strShow = SyntaxEditor.IntelliPrompt.MemberList.SelectedItem.Text
@@ -51,7 +51,7 @@ Partial Public Class ctrlXMLeditor
                     Case Asc("/")
                         If i > 1 Then
                             If Asc(Mid(SyntaxEditor.Document.Lines(SyntaxEditor.Caret.DocumentPosition.Line).Text, i - 1, 1)) = Asc("<") Then
-                                ShowListBox = 3
+                                ShowListBox = SHOW_CLOSEELEMENT
                                 Exit For
                             End If
                         End If
@@ -60,14 +60,14 @@ Partial Public Class ctrlXMLeditor
 
 
                     ' The first space found decides: the line up to and including it goes to
-                    ' CanBeAttribute, whose answer gives mode 2 or 0.
+                    ' CanBeAttribute, whose answer gives SHOW_ATTRIBUTES or SHOW_NOTHING.
                     Case Asc(" ")
                         If PrevLetterSpace = False Then
                             If CanBeAttribute(Mid(SyntaxEditor.Document.Lines(SyntaxEditor.Caret.DocumentPosition.Line).Text, 1, i)) = True Then
-                                ShowListBox = 2
+                                ShowListBox = SHOW_ATTRIBUTES
                                 Exit For
                             Else
-                                ShowListBox = 0
+                                ShowListBox = SHOW_NOTHING
                                 Exit For
                             End If
                         End If
@@ -85,7 +85,7 @@ Partial Public Class ctrlXMLeditor
         If Not Text_ReadOnly Then
             If Style = EditorStyle.XSLT_editor Then
 
-                If ShowListBox = 1 Then
+                If ShowListBox = SHOW_STATEMENTS Then
 
                     FillListBoxWithXSLInstructions(IntellisenseText)
                     ' Several matches show the list with the first preselected. A single match is
@@ -105,7 +105,7 @@ Partial Public Class ctrlXMLeditor
                         SyntaxEditor.IntelliPrompt.MemberList.Abort()
                     End If
 
-                ElseIf ShowListBox = 2 Then
+                ElseIf ShowListBox = SHOW_ATTRIBUTES Then
 
                     Dim startWithIntelliText As String = ""
                     Dim linetext As String
@@ -178,7 +178,7 @@ Partial Public Class ctrlXMLeditor
         If Not Text_ReadOnly Then
             If Style = EditorStyle.XSLT_editor OrElse Style = EditorStyle.XML_editor Then
 
-                If ShowListBox = 3 Then
+                If ShowListBox = SHOW_CLOSEELEMENT Then
                     Dim ElementName As String = ""
 
                     ElementName = GetUndoneElementName(Mid(SyntaxEditor.Document.Text, 1, SyntaxEditor.Caret.Offset + SyntaxEditor.Caret.DocumentPosition.Line))

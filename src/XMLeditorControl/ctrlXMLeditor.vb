@@ -132,10 +132,7 @@ Partial Public Class ctrlXMLeditor
     Private _Status As modEditor.Status
 
     Private _XSLTvalidation As XSLT_Validation
-    ''' <summary>
-    ''' Starts at 0, the same value as SHOW_NOTHING.
-    ''' </summary>
-    Friend ShowListBox As Integer = 0
+    Friend ShowListBox As Integer = SHOW_NOTHING
     Friend pressedBackSpace As Boolean = False
     Friend keyUpOrDownPressed As Boolean = False
 
