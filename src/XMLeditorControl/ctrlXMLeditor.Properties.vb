@@ -673,9 +673,9 @@ Partial Public Class ctrlXMLeditor
             Return Me.m_iIndentation
         End Get
         Set(ByVal value As Integer)
-            ' Accepted range is 1 to VK_CAPITAL inclusive; zero, negative or larger values show a
+            ' Accepted range is 1 to 20 inclusive; zero, negative or larger values show a
             ' message and leave the indentation unchanged.
-            If (0 < value) AndAlso (value <= VK_CAPITAL) Then
+            If (0 < value) AndAlso (value <= 20) Then
                 Me.m_iIndentation = value
             Else
                 MsgBox(modMLS.GetWord(6, "Unalowed value for count of indentation characters."), MsgBoxStyle.Exclamation, "")
