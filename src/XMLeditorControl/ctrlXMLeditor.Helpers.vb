@@ -75,7 +75,7 @@ Partial Public Class ctrlXMLeditor
         Dim ReturnedName As String
         Dim Verification As Boolean
         Dim PosOfTag As Integer
-        Dim CommentElementIndex As Integer
+        Dim TagStartIndex As Integer
         Dim CurrentIndex As Integer
         Dim Element As String
 
@@ -158,7 +158,7 @@ Partial Public Class ctrlXMLeditor
                                                         Verification = True
                                                         Exit Do
                                                     Case Else
-                                                        If InStr(Mid$(TextToScanning, CommentElementIndex, PosOfTag - CommentElementIndex), "[") = 0 Then
+                                                        If InStr(Mid$(TextToScanning, TagStartIndex, PosOfTag - TagStartIndex), "[") = 0 Then
                                                             CurrentIndex = PosOfTag - 1
                                                             Verification = True
                                                         Else
@@ -190,14 +190,14 @@ Partial Public Class ctrlXMLeditor
 
                             ' Remembers where the tag starts so the ">" case can cut out the whole
                             ' tag text.
-                            CommentElementIndex = CurrentIndex
+                            TagStartIndex = CurrentIndex
                             ElementState = ELEMENTTYPE
 
                         Case ">"
 
                             If ElementState = ELEMENTTYPE Then
 
-                                Element = Mid$(TextToScanning, CommentElementIndex, CurrentIndex - CommentElementIndex + 1)
+                                Element = Mid$(TextToScanning, TagStartIndex, CurrentIndex - TagStartIndex + 1)
                                 ReturnedName = GetParameterFromSelectedText(Element)
                                 PosOfTag = GetIndexOfParameter(Collection, ReturnedName)
 
@@ -244,20 +244,20 @@ Partial Public Class ctrlXMLeditor
     Private Function GetParameterFromSelectedText(ByVal Selected As String) As String
         Dim i As Integer
         Dim LastPos As Integer
-        Dim NulLength As Integer
+        Dim NameStart As Integer
 
         Try
             GetParameterFromSelectedText = ""
             If Selected <> "" Then
 
                 If Mid$(Selected, 1, 2) = "</" Then
-                    NulLength = 3
+                    NameStart = 3
                 Else
-                    NulLength = 2
+                    NameStart = 2
                 End If
 
-                ' The search starts at NulLength so the leading "<" or "</" is ignored.
-                i = Selected.IndexOfAny(New Char() {" "c, ControlChars.Tab, ControlChars.Cr, ControlChars.Lf}, NulLength - 1) + 1
+                ' The search starts at NameStart so the leading "<" or "</" is ignored.
+                i = Selected.IndexOfAny(New Char() {" "c, ControlChars.Tab, ControlChars.Cr, ControlChars.Lf}, NameStart - 1) + 1
 
                 If i > 0 Then
                     LastPos = i - 1
@@ -270,8 +270,8 @@ Partial Public Class ctrlXMLeditor
                 End If
 
                 ' A length of zero or less, as for "<>" or "</>", gives "".
-                If LastPos - NulLength + 1 > 0 And NulLength > -1 Then
-                    GetParameterFromSelectedText = Mid$(Selected, NulLength, LastPos - NulLength + 1)
+                If LastPos - NameStart + 1 > 0 And NameStart > -1 Then
+                    GetParameterFromSelectedText = Mid$(Selected, NameStart, LastPos - NameStart + 1)
                 Else
                     GetParameterFromSelectedText = ""
                 End If
@@ -835,7 +835,7 @@ Partial Public Class ctrlXMLeditor
     ''' <summary>
     ''' Escape (27) or Enter closes the member list; any other key starts the quick-help timer.
     ''' </summary>
-    Private Sub ScintillaControl_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles SyntaxEditor.KeyPress
+    Private Sub SyntaxEditor_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles SyntaxEditor.KeyPress
         Select Case e.KeyChar
             Case Chr(27), ControlChars.Cr
                 SyntaxEditor.IntelliPrompt.MemberList.Abort()

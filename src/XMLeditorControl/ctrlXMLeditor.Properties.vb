@@ -411,17 +411,17 @@ Partial Public Class ctrlXMLeditor
         Get
 
             ' Until a font is assigned, the editor's own font is reported.
-            If Me.scintillaFont Is Nothing Then
+            If Me.syntaxEditorFont Is Nothing Then
                 Return Me.SyntaxEditor.Font
             Else
-                Return Me.scintillaFont
+                Return Me.syntaxEditorFont
             End If
 
         End Get
         Set(ByVal value As Drawing.Font)
 
             If Not Me.SyntaxEditor Is Nothing Then
-                Me.scintillaFont = value
+                Me.syntaxEditorFont = value
                 Me.SyntaxEditor.Font = value
             End If
 

@@ -100,7 +100,7 @@ Partial Public Class ctrlXMLeditor
     Private _InputXML As New XmlDocument
     Private Processor As ProcessorType
 
-    Private scintillaFont As System.Drawing.Font
+    Private syntaxEditorFont As System.Drawing.Font
     Private IntellisenseText As String = ""
 
     Private components As System.ComponentModel.IContainer

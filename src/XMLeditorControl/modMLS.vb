@@ -119,21 +119,21 @@ Module modMLS
     End Sub
 	
 	Friend Function ReadBinData(ByVal strFileName As String) As String
-        Dim Alfa As Integer
+        Dim FileNumber As Integer
         Dim sBuffer As String
         Dim totLength As Long
 
         Try
-            Alfa = FreeFile()
+            FileNumber = FreeFile()
 
-            FileOpen(Alfa, strFileName, OpenMode.Binary, OpenAccess.Read)
+            FileOpen(FileNumber, strFileName, OpenMode.Binary, OpenAccess.Read)
 
             totLength = FileLen(strFileName)
 
             ' An empty file gives "". LoadXml then throws, and LoadWords reports it through
             ' RaiseError.
             If totLength = 0 Then
-                FileClose(New Integer() {Alfa})
+                FileClose(New Integer() {FileNumber})
                 Return ("")
             End If
 
@@ -141,9 +141,9 @@ Module modMLS
             ' file length.
             sBuffer = New String(" "c, CInt(totLength))
 
-            FileGet(Alfa, sBuffer)
+            FileGet(FileNumber, sBuffer)
 
-            FileClose(New Integer() {Alfa})
+            FileClose(New Integer() {FileNumber})
 
             ReadBinData = sBuffer
         Catch ex As Exception
