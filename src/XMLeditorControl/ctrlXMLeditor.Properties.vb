@@ -578,7 +578,8 @@ Partial Public Class ctrlXMLeditor
     Public ReadOnly Property UndoneItemCount() As Integer
         Get
 
-            ' Like UndoneItemCount, this reports only whether a step exists, not how many.
+            ' Like the UndoneItemCountChanged event, this reports only whether a step exists, not
+            ' how many.
             If Me.SyntaxEditor.Document.UndoRedo.CanUndo Then
                 Return 1 '' = count of possible steps back
             Else

@@ -50,9 +50,7 @@ Partial Public Class ctrlXMLeditor
     Private NewIsRunning As Boolean
 
     Private _AutoIndent As Boolean
-#Disable Warning BC42025
     Private TimerTicked As Boolean
-#Enable Warning BC42025
     Private ToolbarVisible As Boolean
 
 #End Region

@@ -133,7 +133,7 @@ Module modMLS
             ' An empty file gives "". LoadXml then throws, and LoadWords reports it through
             ' RaiseError.
             If totLength = 0 Then
-                FileClose(New Integer() {FileNumber})
+                FileClose(FileNumber)
                 Return ("")
             End If
 
@@ -143,7 +143,7 @@ Module modMLS
 
             FileGet(FileNumber, sBuffer)
 
-            FileClose(New Integer() {FileNumber})
+            FileClose(FileNumber)
 
             ReadBinData = sBuffer
         Catch ex As Exception
