@@ -50,9 +50,7 @@ Partial Public Class ctrlXMLeditor
     Private NewIsRunning As Boolean
 
     Private _AutoIndent As Boolean
-#Disable Warning BC42025
     Private TimerTicked As Boolean
-#Enable Warning BC42025
     Private ToolbarVisible As Boolean
 
 #End Region
@@ -100,7 +98,7 @@ Partial Public Class ctrlXMLeditor
     Private _InputXML As New XmlDocument
     Private Processor As ProcessorType
 
-    Private scintillaFont As System.Drawing.Font
+    Private syntaxEditorFont As System.Drawing.Font
     Private IntellisenseText As String = ""
 
     Private components As System.ComponentModel.IContainer
@@ -132,10 +130,7 @@ Partial Public Class ctrlXMLeditor
     Private _Status As modEditor.Status
 
     Private _XSLTvalidation As XSLT_Validation
-    ''' <summary>
-    ''' Starts at 0, the same value as SHOW_NOTHING.
-    ''' </summary>
-    Friend ShowListBox As Integer = 0
+    Friend ShowListBox As Integer = SHOW_NOTHING
     Friend pressedBackSpace As Boolean = False
     Friend keyUpOrDownPressed As Boolean = False
 
@@ -201,12 +196,12 @@ Partial Public Class ctrlXMLeditor
             ' after the last of them.
             NewIsRunning = True
             SetEnvironment()
-            _modMLS.LoadDefaultWords()
+            modMLS.LoadDefaultWords()
             ' Each new control overwrites this, so it always refers to the most recently
             ' constructed editor.
             modEditor.ClassEditorInstance = Me
-            _modMLS._Language = "EN"
-            _modMLS._Language_File = ""
+            modMLS._Language = "EN"
+            modMLS._Language_File = ""
             InitTemp()
             FillListBoxWithXSLInstructions("")
             _Style = EditorStyle.XSLT_editor

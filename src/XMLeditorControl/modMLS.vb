@@ -4,7 +4,7 @@ Imports VB = Microsoft.VisualBasic
 Imports System.Xml
 
 
-Module _modMLS
+Module modMLS
 	
 	''' <summary>
 	''' clsWord runs from 0 to 100, which is 101 slots.
@@ -119,21 +119,21 @@ Module _modMLS
     End Sub
 	
 	Friend Function ReadBinData(ByVal strFileName As String) As String
-        Dim Alfa As Integer
+        Dim FileNumber As Integer
         Dim sBuffer As String
         Dim totLength As Long
 
         Try
-            Alfa = FreeFile()
+            FileNumber = FreeFile()
 
-            FileOpen(Alfa, strFileName, OpenMode.Binary, OpenAccess.Read)
+            FileOpen(FileNumber, strFileName, OpenMode.Binary, OpenAccess.Read)
 
             totLength = FileLen(strFileName)
 
             ' An empty file gives "". LoadXml then throws, and LoadWords reports it through
             ' RaiseError.
             If totLength = 0 Then
-                FileClose(New Integer() {Alfa})
+                FileClose(FileNumber)
                 Return ("")
             End If
 
@@ -141,9 +141,9 @@ Module _modMLS
             ' file length.
             sBuffer = New String(" "c, CInt(totLength))
 
-            FileGet(Alfa, sBuffer)
+            FileGet(FileNumber, sBuffer)
 
-            FileClose(New Integer() {Alfa})
+            FileClose(FileNumber)
 
             ReadBinData = sBuffer
         Catch ex As Exception
