@@ -504,13 +504,13 @@ Partial Public Class Wrapper
                     Dim Editor As IEditor = CType(Me.ActiveMdiChild, IEditor)
                     If TypeOf (Editor) Is MappingEditor.MappingEditor Then
 
-                        ' section2 is a variable rather than the constant, so a ByRef parameter in
+                        ' helpSection is a variable rather than the constant, so a ByRef parameter in
                         ' the mapping editor's ShowHelp can change it. The display uses its value
                         ' after the call.
-                        Dim section2 As HelpSupport.E_HelpSection = HelpSupport.E_HelpSection.eTableOfContents
-                        CType(Editor, MappingEditor.MappingEditor).ShowHelp(section2)
+                        Dim helpSection As HelpSupport.E_HelpSection = HelpSupport.E_HelpSection.eTableOfContents
+                        CType(Editor, MappingEditor.MappingEditor).ShowHelp(helpSection)
 
-                        m_HelpSupport.DisplayHelp(Me, section2)
+                        m_HelpSupport.DisplayHelp(Me, helpSection)
                     Else
                         m_HelpSupport.DisplayHelp(Me, HelpSupport.E_HelpSection.eTableOfContents)
                     End If

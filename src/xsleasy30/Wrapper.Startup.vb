@@ -216,14 +216,14 @@ Partial Public Class Wrapper
                 Me.UltraToolbarsManager1.Toolbars("tlbMain").Visible = True
 
 
-                Dim boxes1 As New Boxes
-                boxes1.CreateOperatorsInMenu(UltraToolbarsManager1)
-                boxes1.CreateOperatorsInListView(lvwOperators)
-                boxes1.CreateFunctionsInMenu(UltraToolbarsManager1)
-                boxes1.CreateFunctionsInListView(lvwFunctions)
-                boxes1.CreateScriptsInMenu(UltraToolbarsManager1)
-                boxes1.CreateScriptsInListView(lvwScripts)
-                boxes1 = Nothing
+                Dim oBoxes As New Boxes
+                oBoxes.CreateOperatorsInMenu(UltraToolbarsManager1)
+                oBoxes.CreateOperatorsInListView(lvwOperators)
+                oBoxes.CreateFunctionsInMenu(UltraToolbarsManager1)
+                oBoxes.CreateFunctionsInListView(lvwFunctions)
+                oBoxes.CreateScriptsInMenu(UltraToolbarsManager1)
+                oBoxes.CreateScriptsInListView(lvwScripts)
+                oBoxes = Nothing
             End If
 
             ' Die Hilfe laden.

@@ -57,14 +57,14 @@ Public Class XMLDocument
 
     Private Function GetExistingEditorInstance(ByVal EditorToTest As System.Type, ByVal sFullFileName As String) As Interfaces.IEditor
         If OwnerFormValue.MdiChildren.Length > 0 Then
-            Dim AuxVar As Interfaces.IEditor
+            Dim objEditor As Interfaces.IEditor
             ' Every MDI child must be an IEditor for this loop to run.
-            For Each AuxVar In OwnerFormValue.MdiChildren
-                If AuxVar.GetType Is EditorToTest Then
+            For Each objEditor In OwnerFormValue.MdiChildren
+                If objEditor.GetType Is EditorToTest Then
                     ' Slashes are unified before comparing, so "C:\x\a.xml" matches "C:/x/a.xml".
                     ' Case still matters.
-                    If Replace(AuxVar.Document.FullFilename, "\", "/") = Replace(sFullFileName, "\", "/") Then
-                        Return AuxVar
+                    If Replace(objEditor.Document.FullFilename, "\", "/") = Replace(sFullFileName, "\", "/") Then
+                        Return objEditor
                     End If
                 End If
             Next
