@@ -187,7 +187,7 @@ Partial Public Class Wrapper
                     ' Indexing (0) throws when the assembly has no informational version
                     ' attribute, and the outer Catch reports that.
                     Dim iVA As AssemblyInformationalVersionAttribute = DirectCast(executingAssembly.GetCustomAttributes(GetType(AssemblyInformationalVersionAttribute), False)(0), AssemblyInformationalVersionAttribute)
-                    m_UpdateManager = New UpdateManager("http://vendor.example/updates.xml", iVA.InformationalVersion.ToString(), executingAssembly.GetName().Version.Revision, Me.MyOptions.ChecksForUpdates)
+                    m_UpdateManager = New UpdateManager("http://vendor.example/updates.xml", iVA.InformationalVersion, executingAssembly.GetName().Version.Revision, Me.MyOptions.ChecksForUpdates)
                     Cursor = Cursors.WaitCursor
                     m_UpdateManager.checkNow()
                     Cursor = Cursors.Default

@@ -240,7 +240,7 @@ Partial Public Class Wrapper
             ' request.
             If MyOptions.ChecksForUpdates Then
                 m_UpdateManager = New UpdateManager("http://updates.example/updates.xml", _
-                                                    attr.InformationalVersion.ToString(), _
+                                                    attr.InformationalVersion, _
                                                     thisAsm.GetName().Version.Revision, True)
                 m_UpdateManager.checkOnBackground()
             End If
