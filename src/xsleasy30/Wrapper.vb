@@ -8,7 +8,6 @@ Imports Infragistics.Win.Misc
 Imports Infragistics.Win.UltraWinGrid
 Imports Infragistics.Win.UltraWinGridEx
 Imports Infragistics.Win.UltraWinDock
-Imports XSL_DragNDrop.xsl.NumEx
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class Wrapper
