@@ -187,7 +187,7 @@ Partial Public Class Wrapper
                     ' Indexing (0) throws when the assembly has no informational version
                     ' attribute, and the outer Catch reports that.
                     Dim iVA As AssemblyInformationalVersionAttribute = DirectCast(executingAssembly.GetCustomAttributes(GetType(AssemblyInformationalVersionAttribute), False)(0), AssemblyInformationalVersionAttribute)
-                    m_UpdateManager = New UpdateManager("http://vendor.example/updates.xml", iVA.InformationalVersion.ToString(), executingAssembly.GetName().Version.Revision, Me.MyOptions.ChecksForUpdates)
+                    m_UpdateManager = New UpdateManager("http://vendor.example/updates.xml", iVA.InformationalVersion, executingAssembly.GetName().Version.Revision, Me.MyOptions.ChecksForUpdates)
                     Cursor = Cursors.WaitCursor
                     m_UpdateManager.checkNow()
                     Cursor = Cursors.Default
@@ -504,13 +504,13 @@ Partial Public Class Wrapper
                     Dim Editor As IEditor = CType(Me.ActiveMdiChild, IEditor)
                     If TypeOf (Editor) Is MappingEditor.MappingEditor Then
 
-                        ' section2 is a variable rather than the constant, so a ByRef parameter in
+                        ' helpSection is a variable rather than the constant, so a ByRef parameter in
                         ' the mapping editor's ShowHelp can change it. The display uses its value
                         ' after the call.
-                        Dim section2 As HelpSupport.E_HelpSection = HelpSupport.E_HelpSection.eTableOfContents
-                        CType(Editor, MappingEditor.MappingEditor).ShowHelp(section2)
+                        Dim helpSection As HelpSupport.E_HelpSection = HelpSupport.E_HelpSection.eTableOfContents
+                        CType(Editor, MappingEditor.MappingEditor).ShowHelp(helpSection)
 
-                        m_HelpSupport.DisplayHelp(Me, section2)
+                        m_HelpSupport.DisplayHelp(Me, helpSection)
                     Else
                         m_HelpSupport.DisplayHelp(Me, HelpSupport.E_HelpSection.eTableOfContents)
                     End If
