@@ -6,7 +6,7 @@ Imports JALVAVEL.Libraries.Adapters
 Imports Xunit
 Imports xsl_easy3._0
 
-''' <summary>The main program (013): its window, menus and the editors it opens, as a user drives them.</summary>
+''' <summary>The main program: its window, menus and the editors it opens, as a user drives them.</summary>
 Public Class MainProgramTests
 
     Private Const XML As String = "<?xml version=""1.0""?><orders><order id=""1""><item>Pen</item></order></orders>"

@@ -4,9 +4,9 @@ Imports Infragistics.Win.UltraWinStatusBar
 Imports Infragistics.Win.UltraWinDock
 
 ''' <summary>
-''' Test helper: the main window's side of a mapping editor, made the way 013's Document.vb makes
-''' it (MDI parent, toolbars with the editor's tool keys, status bar panels, dock manager, lists,
-''' owner with options).
+''' Test helper: the main window's side of a mapping editor, made the way the main program's
+''' Document.vb makes it (MDI parent, toolbars with the editor's tool keys, status bar panels,
+''' dock manager, lists, owner with options).
 ''' </summary>
 Public NotInheritable Class EditorHost
     Implements IDisposable

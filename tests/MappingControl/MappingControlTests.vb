@@ -134,11 +134,11 @@ Public Class MappingControlTests
             Assert.False(c.pnlSource.Visible)
             Assert.True(c.CtrlXMLeditor1.Visible)
             Assert.False(c.CtrlXMLeditor1.Text_ReadOnly)
-            c.XSLView = modMain.E_XSLView.Result
+            c.XSLView = modMain.E_XSLView.eCodeWorkView
             Assert.True(c.CtrlXMLeditor1.Text_ReadOnly)
             c.PanelDestination_Status = modMain.ActivIs.ePreview
             Assert.True(c.txtDestinationPreview.Visible)
-            Assert.Equal(New modMain.E_XSLView() {modMain.E_XSLView.eCodeView, modMain.E_XSLView.eDisplay}, seen.ToArray())
+            Assert.Equal(New modMain.E_XSLView() {modMain.E_XSLView.eCodeView, modMain.E_XSLView.eCodeWorkView}, seen.ToArray())
         End Using
     End Sub
 

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports System.Xml
 Imports Xunit
 
-''' <summary>The mapping editor (005) around the mapping control, joined the way the main program joins it.</summary>
+''' <summary>The mapping editor around the mapping control, joined the way the main program joins it.</summary>
 Public Class MappingEditorTests
 
     <Fact>
